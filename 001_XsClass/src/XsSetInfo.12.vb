@@ -17,8 +17,6 @@ Imports AliPayClass.Com.Alipay
 Partial Public Class XsSetInfo
     Implements IDisposable
     '//==============取得方式====
-    <System.Xml.Serialization.XmlIgnore()> _
-    Public XsUse As XsUseInfo
     '============扩展类
 
 #Region "外部函数调用"

@@ -11,8 +11,6 @@ Partial Public Class XsSetInfo
     ''' <summary>
     ''' XsUse is left out of XML serialization.
     ''' </summary>
-    <System.Xml.Serialization.XmlIgnore()>
-    Public XsUse As XsUseInfo
 
     ''' <summary>
     ''' 支付宝支付销售条码明细

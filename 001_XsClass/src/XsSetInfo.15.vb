@@ -5,7 +5,6 @@ Imports ICCard_APP
 Partial Public Class XsSetInfo
     Implements System.IDisposable
 
-    <System.Xml.Serialization.XmlIgnore()> Public XsUse As XsUseInfo
     ''' <summary>
     ''' Dumps the items with their states, the discounts and the payments to the log, then clears
     ''' the whole sale. The log is written first so the contents are still there.

@@ -22,8 +22,6 @@ Partial Public Class XsSetInfo
     ''' 销售使用参数
     ''' </summary>
     ''' <remarks></remarks>
-    <Xml.Serialization.XmlIgnore>
-    Public XsUse As XsUseInfo
 
 #End Region
 

@@ -5,7 +5,6 @@ Imports seaPosTableInfo
 Imports VipTableInfo
 Partial Public Class XsSetInfo
     Implements IDisposable
-    <System.Xml.Serialization.XmlIgnore()> Public XsUse As XsUseInfo
 
     Private Function ScanSp(ByVal sText As String) As GetSpClass
         Dim oGetSp As New GetSpClass

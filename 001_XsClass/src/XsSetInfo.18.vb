@@ -5,7 +5,6 @@ Imports Microsoft.Win32
 Imports System.Windows.Forms
 Partial Public Class XsSetInfo
 
-    <System.Xml.Serialization.XmlIgnore()> Public XsUse As XsUseInfo
 
 
 #Region "单品操作折扣,批发价自定义等(计算器)"

@@ -3,7 +3,6 @@ Imports seaPosTableInfo
 Partial Public Class XsSetInfo
     Implements IDisposable
 
-    <System.Xml.Serialization.XmlIgnore> Public XsUse As XsUseInfo
 
 #Region "函数列表"
 

@@ -22,7 +22,6 @@ Partial Public Class XsSetInfo
     ''' <summary>
     ''' Kept out of XML serialization.
     ''' </summary>
-    <System.Xml.Serialization.XmlIgnore()> Public XsUse As XsUseInfo
 #Region "---事件声明"
 
 #End Region '---事件声明

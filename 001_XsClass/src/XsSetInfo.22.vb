@@ -1,6 +1,5 @@
 Partial Public Class XsSetInfo
     Implements IDisposable
-    <System.Xml.Serialization.XmlIgnore()> Public XsUse As XsUseInfo
 
 
 #Region "积分业务"

@@ -3,7 +3,6 @@ Partial Public Class XsSetInfo
     Implements IDisposable
 
 #Region "销售"
-    <System.Xml.Serialization.XmlIgnore()> Public XsUse As XsUseInfo
     ''' <summary>
     ''' Vip积分调用时
     ''' </summary>

@@ -10,8 +10,6 @@ Partial Public Class XsSetInfo
     Implements IDisposable
 
 
-    <System.Xml.Serialization.XmlIgnore>
-    Public XsUse As XsUseInfo
 
 #Region "卡集計"
 

@@ -78,9 +78,6 @@ Partial Public Class XsSetInfo
         Me.EndChange("CHANGE")
     End Sub
 
-    <System.Xml.Serialization.XmlIgnore> Public XsUse As XsClass.XsUseInfo
-    Public Property XjZkItems As List(Of XjZkItemInfo)
-    Public Property XsItems As List(Of XsItemInfo)
     'IC卡充值
     Private Function Sub_IC_Card(ByVal oIC As ICCard_APP.ICProperty, ByVal nJe As Decimal, ByVal nJf As Decimal) As Boolean
         Dim oIcFrom As ICCard_APP.frmScanICCard = New ICCard_APP.frmScanICCard(AddressOf checkICCard_StateOk)

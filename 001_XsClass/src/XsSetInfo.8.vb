@@ -16,12 +16,7 @@ Partial Public Class XsSetInfo
     ''' <summary>
     ''' This field is excluded from XML serialization of this object.
     ''' </summary>
-    <Xml.Serialization.XmlIgnore()> Public XsUse As XsUseInfo
 
-    Public Property XjZkItems As List(Of XjZkItemInfo)
-    Public Property XsItems As List(Of XsItemInfo)
-    Public Property XsFkItems As List(Of XsfkItemInfo)
-    Public Property XsMode As UiMode
 
     Public Function VipICFillV2(ByVal sMode As String, ByVal oIC As ICCard_APP.ICProperty, ByVal sPassword As String, ByVal sJe As String) As String
         If oIC Is Nothing Then
