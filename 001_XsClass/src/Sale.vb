@@ -144,7 +144,7 @@ Public Class M_SaleStateItem
         End If
         ' A matched property must hold a non-null InfoBase, or the cast or the assignment
         ' throws.
-        Dim mObject As InfoBase = CType(oP.GetValue(obj, Nothing), InfoBase)
+        Dim mObject As seaPosTableInfo.InfoBase = CType(oP.GetValue(obj, Nothing), seaPosTableInfo.InfoBase)
         mObject.value = sValue
 
     End Sub
@@ -242,6 +242,24 @@ Public Enum XsItemState
     GloBalSale = 18 '全局销售
     cstTime = 19
     cstTime_JE = 20
+    IC_POINTLSJ = 21 'IC卡领用价
+    IC_LSJ = 22      'IC卡会员价
+    POINTLSJ = 23    '会员卡价格
+    POINTZK = 24     '会员卡折扣率
+    DPJEYHDJ = 25    '单品金额优惠
+    ZDJGXJ = 26      '优惠到新价格
+    DPZDSLJE = 27    '改数量到指定金额
+    YH_PFJ = 28      '使用批发价销售
+    CXSHOW = 29      '促销显示
+    GLOBAL_CX = 30   '全局促销显示
+    TMZ = 31         '条码组优惠
+    SXJG = 32        '时效价格
+    Del = 33         '删除
+    DelJe = 34       '删除金额
+    DelName = 35     '删除名称
+    DelSl = 36       '删除数量
+    ZDZJE = 37       '指定总金额
+    DPBJ = 38        '单品变价
 End Enum
 <Serializable()> _
 Public Class SaleStateClass

@@ -116,6 +116,7 @@ Public Class XjZkItemInfo
         End Set
     End Property
     Public oGlobalSale As GlobalSaleItem = Nothing
+    Public dDeleted As Boolean = False
     Public Sub SaveToFile(ByVal sFile As String, ByVal nIndex As Integer)
         Dim sSection, sSection2, sKey, sKey2, sL, sL2 As String
         Dim nGsIndex As Integer

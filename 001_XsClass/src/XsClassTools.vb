@@ -287,7 +287,7 @@ Public Module XsClassTools
 		End If
 		Return sReturn
 	End Function
-	Public Function GetObjPropertyString(ByVal obj As Object, ByVal oLw() As Object) As String
+	Public Function GetObjPropertyString(ByVal obj As Object, ByVal ParamArray oLw() As Object) As String
 		Dim oPros() As System.Reflection.PropertyInfo = obj.GetType.GetProperties
 		Dim sFinal As String = ""
 		Dim sTmp As String = ""

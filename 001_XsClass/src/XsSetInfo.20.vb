@@ -91,14 +91,14 @@ Partial Public Class XsSetInfo
     Private Sub WIni(ByVal filename As String, ByVal Section As String, ByVal key As String, ByVal Value As String)
         Dim sTempValue As String = New String(Chr(32), 2048)
         sTempValue = Value & Chr(0)
-        WritePrivateProfileString(Section, key, sTempValue, filename)
+        GetS.WIni(filename, Section, key, Value)
     End Sub
     Private Function RIni(ByVal filename As String, ByVal Section As String, ByVal key As String, ByVal idefault As String) As String
         Dim StrSection As String
         Dim sTempValue As String = New String(Chr(32), 2048)
         Dim n As Long
-        GetPrivateProfileString(Section, key, idefault, sTempValue, 2048, filename)
-        ' The API fills the buffer and ends the text with Chr(0); only the part before it is kept
+        sTempValue = GetS.RIni(filename, Section, key, idefault) & Chr(0)
+        ' The INI helper's text gets Chr(0) appended; only the part before it is kept
         ' and trimmed.
         n = InStr(sTempValue, Chr(0))
         StrSection = Trim(Mid(sTempValue, 1, CInt(n - 1)))

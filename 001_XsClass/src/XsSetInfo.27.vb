@@ -365,6 +365,8 @@ Partial Public Class XsSetInfo
 	Public Enum UiMode
 		SaleMode
 		JzMode
+		MIRAVAN
+		PEIJIAN
 	End Enum
 
 	Public Delegate Sub XsFkItemAddedEventHandler(ByVal oXsFkItem As XsfkItemInfo)

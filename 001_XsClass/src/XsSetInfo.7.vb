@@ -101,7 +101,7 @@ Partial Public Class XsSetInfo
             oIC.is_Sub_OK = True
             Return True
         Catch ex As Exception
-            Call Tools.ShowErr(ex, "")
+            Call smartOneLight.Tools.ShowErr(ex, "")
             Return False
         Finally
             If oIcFrom IsNot Nothing Then oIcFrom.Dispose()
@@ -235,7 +235,7 @@ Partial Public Class XsSetInfo
             End If
             Return sFlag
         Catch ex As Exception
-            Call Tools.ShowErr(ex, "")
+            Call smartOneLight.Tools.ShowErr(ex, "")
             Return ex.Message
         Finally
             ' Runs on every return path, so the progress form shown at the start is always closed.
@@ -343,7 +343,7 @@ Partial Public Class XsSetInfo
             ILIc = Nothing
             Return "OK"
         Catch ex As Exception
-            Call Tools.ShowErr(ex, "")
+            Call smartOneLight.Tools.ShowErr(ex, "")
             Return ex.Message
         Finally
             If oIcFrom IsNot Nothing Then oIcFrom.Dispose()
@@ -384,7 +384,7 @@ Partial Public Class XsSetInfo
             End If
             Return True
         Catch ex As Exception
-            Call Tools.ShowErr(ex, "")
+            Call smartOneLight.Tools.ShowErr(ex, "")
             Return False
         Finally
             If oIcFrom IsNot Nothing Then oIcFrom.Dispose()
