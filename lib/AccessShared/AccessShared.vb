@@ -1,0 +1,3 @@
+''' <summary>Access database wrapper; the program only declares fields of this type.</summary>
+Public Class AccessShared
+End Class

@@ -1,0 +1,24 @@
+Imports System.ComponentModel
+
+''' <summary>Touch picture button: shows clickColor while pressed, then oldColor again.</summary>
+Public Class MicroPic
+    Inherits PictureBox
+
+    Public Sub New()
+    End Sub
+    Public Sub New(container As IContainer)
+        container.Add(Me)
+    End Sub
+
+    Public Property clickColor As Color
+    Public Property oldColor As Color
+
+    Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
+        If Not clickColor.IsEmpty Then BackColor = clickColor
+        MyBase.OnMouseDown(e)
+    End Sub
+    Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
+        If Not clickColor.IsEmpty Then BackColor = oldColor
+        MyBase.OnMouseUp(e)
+    End Sub
+End Class

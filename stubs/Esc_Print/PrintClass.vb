@@ -1,0 +1,75 @@
+' Stand-in for the ESC/POS receipt printer, customer display and cash-drawer driver (devices on LPT/COM ports).
+' What would go to a device is appended as text to "<program folder>\<device name>.txt"; the device name is the
+' printer name given to LoadPrintAidFile (e.g. Printer, Display, Drawer). Receipts and display sections come from a
+' plain text template (see Receipt.txt), filled by calling back into the sale (ReplFieldValue, GetForNum ...).
+Imports System.IO
+Imports System.Xml.Serialization
+
+Public Delegate Function D_Make_FRX_Data(oFrx As FRX_Class, sSend As String) As Boolean
+Public Delegate Function D_CheckAidSendHave(sSend As String) As Boolean
+Public Delegate Function D_CheckAidSendHave_ForOne(nIndex As Integer, sSend As String) As Boolean
+Public Delegate Function D_ReplFieldValue(nForNum As Integer, RowAttach As _RowAttach, sField As String, dIsFormat As Boolean, sFormat As String, sDefalutValue As String, ParentBz As String, ParentForNum As Integer, sSend As String) As String
+Public Delegate Function D_GetForNum(RowAttach As _RowAttach, nForBz As String, ParentBz As String, ParentForNum As Integer) As Integer
+
+''' <summary>Template section: Print is the receipt, the others are display/drawer events.</summary>
+Public Enum _RowAttach
+    Print
+    ShowAllXs
+    Change
+    ReSet
+    Jz_Huaji
+    OpenBox
+End Enum
+
+Public Class PrintClass
+    Public Enum E_device
+        LPTCOMPUTER
+    End Enum
+
+    Private _PrintData As New EscPrintData With {.oOwner = Me}
+    Public Property PrintData As EscPrintData
+        Get
+            Return _PrintData
+        End Get
+        Set(value As EscPrintData)
+            _PrintData = value
+            value.oOwner = Me
+        End Set
+    End Property
+    <XmlIgnore> Public Property oFRX As FRX_Class
+    <XmlIgnore> Public Property MakeFRX_Data As D_Make_FRX_Data
+    <XmlIgnore> Public Property CheckAidSendHave As D_CheckAidSendHave
+    <XmlIgnore> Public Property checkAidSendHave_ForOne As D_CheckAidSendHave_ForOne
+    <XmlIgnore> Public Property ReplFieldValue As D_ReplFieldValue
+    <XmlIgnore> Public Property GetForNum As D_GetForNum
+
+    Friend sDevice As String = "Printer"
+    Friend sTemplateFile As String = ""
+    Friend oSections As New Dictionary(Of String, List(Of String))(StringComparer.OrdinalIgnoreCase)
+
+    ''' <summary>Re-reads the template, so an edited template takes effect at the next print.</summary>
+    Public Sub InitPrint()
+        oSections.Clear()
+        If sTemplateFile = "" OrElse Not File.Exists(sTemplateFile) Then Return
+        Dim oLines As List(Of String) = Nothing
+        For Each sLine As String In File.ReadAllLines(sTemplateFile)
+            If sLine.StartsWith("[") AndAlso sLine.TrimEnd.EndsWith("]") Then
+                oLines = New List(Of String)
+                oSections(sLine.Trim.Trim("["c, "]"c)) = oLines
+            ElseIf oLines IsNot Nothing Then
+                oLines.Add(sLine)
+            End If
+        Next
+    End Sub
+
+    ''' <summary>sPrinterName names the device file; sTemplateFile is the text template (relative to the program folder).</summary>
+    Public Sub LoadPrintAidFile(eDevice As E_device, sPrinterName As String, sTemplateFile As String, sLogoFile As String, sImageFile As String, oPara As Object)
+        sDevice = sPrinterName
+        Me.sTemplateFile = If(Path.IsPathRooted(sTemplateFile), sTemplateFile, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, sTemplateFile))
+        InitPrint()
+    End Sub
+
+    Friend Sub Output(sText As String)
+        File.AppendAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, sDevice & ".txt"), sText & vbCrLf)
+    End Sub
+End Class

@@ -1,0 +1,157 @@
+' Stand-in for the card-reader dialogs (reader on a COM port). The card "in the reader" on port n is the text file
+' "<program folder>\ICCard_COM<n>.txt" (n from setting ICCardPort, e.g. COM3); no file = no card. Lines are key=value:
+' type (E_ICType name), company, password, state (E_IcNotUse name) and the card values by their property names
+' (vipId, vipMid, vipMc, vipIf_Hy, ..., Cash_data_Syje, Hy_data_TotalJf ...). Each dialog reads the card when shown,
+' does its work, writes the card back and closes with OK, or with Cancel (reason in its label).
+Imports System.IO
+
+Public Enum E_ICType
+    M1
+    SLE4442
+End Enum
+
+Public Class ICMakerPart
+    Public Property TempIC_Property As ICProperty
+End Class
+
+Public Class ICCardForm
+    Inherits Form
+    Public Property ICType As E_ICType
+    Public Property sPassword As String = ""
+    Public Property nPort As Integer
+    Public Property CompanyID As String = ""
+    Protected labMsg As New Label With {.Dock = DockStyle.Fill, .TextAlign = ContentAlignment.MiddleCenter}
+
+    Public Sub New()
+        Text = "IC卡" : ClientSize = New Size(320, 100) : StartPosition = FormStartPosition.CenterScreen
+        Controls.Add(labMsg)
+    End Sub
+
+    Protected ReadOnly Property CardFile As String
+        Get
+            Return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ICCard_COM" & nPort & ".txt")
+        End Get
+    End Property
+
+    Protected Overridable Function Work(d As Dictionary(Of String, String)) As String
+        Return "OK"
+    End Function
+
+    Protected Overrides Sub OnShown(e As EventArgs)
+        MyBase.OnShown(e)
+        Dim d As Dictionary(Of String, String) = Nothing
+        If File.Exists(CardFile) Then
+            d = New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+            For Each s In File.ReadAllLines(CardFile)
+                If s.Contains("=") Then d(s.Substring(0, s.IndexOf("=")).Trim) = s.Substring(s.IndexOf("=") + 1).Trim
+            Next
+        End If
+        labMsg.Text = Work(d)
+        DialogResult = If(labMsg.Text = "OK", DialogResult.OK, DialogResult.Cancel)
+    End Sub
+
+    Protected Function CheckCard(d As Dictionary(Of String, String)) As String
+        If d Is Nothing Then Return "没有检测到IC卡"
+        If CompanyID <> "" AndAlso Value(d, "company") <> CompanyID Then Return "此IC卡不是本公司的卡"
+        If Value(d, "password") <> "" AndAlso Value(d, "password") <> sPassword Then Return "IC卡密码错误"
+        Return "OK"
+    End Function
+
+    Protected Function Value(d As Dictionary(Of String, String), sKey As String) As String
+        Return If(d.ContainsKey(sKey), d(sKey), "")
+    End Function
+
+    Protected Sub Save(d As Dictionary(Of String, String))
+        File.WriteAllLines(CardFile, d.Select(Function(kv) kv.Key & "=" & kv.Value))
+    End Sub
+
+    ''' <summary>Upgrade: rewrites a card of another type as ICType, then hands it to the caller's record callback.</summary>
+    Protected Function Convert(d As Dictionary(Of String, String), dOk As Func(Of ICProperty, String)) As String
+        Dim s As String = CheckCard(d)
+        If s <> "OK" Then Return s
+        If String.Equals(Value(d, "type"), ICType.ToString, StringComparison.OrdinalIgnoreCase) Then Return "此IC卡不需要升级"
+        d("type") = ICType.ToString
+        Save(d)
+        Dim oIc As New ICProperty
+        oIc.FromCard(d)
+        Return dOk(oIc)
+    End Function
+End Class
+
+Public Class frmScanICCard
+    Inherits ICCardForm
+    Public Delegate Function D_CheckICState(oIc As ICProperty) As String
+    Public Enum E_ICWorkType
+        Normal
+        Buy
+        IC_Fill
+        IC_Sub_Jf
+        读卡识别
+        Read_Vip_Id_Info
+    End Enum
+    Public Property IC_Work_Type As E_ICWorkType
+    Public Property ICMaker As New ICMakerPart
+    Public Property _CancKey As Integer
+    Public Property _ShowMsgBox As Boolean
+    Private dCheck As D_CheckICState
+
+    Public Sub New(dCheck As D_CheckICState)
+        Me.dCheck = dCheck
+    End Sub
+
+    ''' <summary>Reads the card; Buy debits XfJe and adds JfDs*JfBs points, IC_Fill adds Fillje/Filljf, IC_Sub_Jf debits Subje/Subjf.</summary>
+    Protected Overrides Function Work(d As Dictionary(Of String, String)) As String
+        Dim oIc As ICProperty = ICMaker.TempIC_Property
+        oIc._LastState = ICProperty.E_ReturnIsOK.NodNeed
+        Dim s As String = CheckCard(d)
+        If s <> "OK" Then Return s
+        If Not String.Equals(Value(d, "type"), ICType.ToString, StringComparison.OrdinalIgnoreCase) Then
+            oIc._LastState = ICProperty.E_ReturnIsOK.NoMoneyYet
+            Return "IC卡类型不符,需要升级"
+        End If
+        Dim oCard As New ICProperty
+        oCard.FromCard(d)
+        Dim nJe As Decimal = 0, nJf As Decimal = 0
+        Select Case IC_Work_Type
+            Case E_ICWorkType.Buy : nJe = -oIc.XfJe : nJf = If(oCard.VipHy.Hy_info_ifJf, oIc.JfDs * oIc.JfBs, 0)
+            Case E_ICWorkType.IC_Fill : nJe = oIc.Fillje : nJf = oIc.Filljf
+            Case E_ICWorkType.IC_Sub_Jf : nJe = -oIc.Subje : nJf = -oIc.Subjf
+        End Select
+        If (nJe <> 0 OrElse nJf <> 0) AndAlso oIc.vipInfo.vipId <> "" AndAlso oIc.vipInfo.vipId <> oCard.vipInfo.vipId Then Return "此IC卡不是原来的卡"
+        If dCheck IsNot Nothing Then
+            s = dCheck(oCard)
+            If s <> "OK" Then Return s
+        End If
+        If nJe < 0 AndAlso oCard.XFSyje + nJe < 0 Then Return "IC卡内金额不足"
+        If nJf < 0 AndAlso oCard.VipHy.Hy_data_TotalJf + nJf < 0 Then Return "IC卡内积分不足"
+        If nJe <> 0 OrElse nJf <> 0 Then
+            oCard.VipCash.Cash_data_Syje += nJe
+            oCard.VipHy.Hy_data_TotalJf += nJf
+            oCard.ToCard(d)
+            Save(d)
+        End If
+        oIc.FromCard(d)
+        oIc._LastState = ICProperty.E_ReturnIsOK.OK
+        Return "OK"
+    End Function
+End Class
+
+Public Class frm_Update_OtherM1
+    Inherits ICCardForm
+    Public Delegate Function dd_ConvertOK(oIC As ICProperty) As String
+    Public Property d_ConvertOK As dd_ConvertOK
+
+    Protected Overrides Function Work(d As Dictionary(Of String, String)) As String
+        Return Convert(d, AddressOf d_ConvertOK.Invoke)
+    End Function
+End Class
+
+Public Class frmOldConvertToNewV1
+    Inherits ICCardForm
+    Public Delegate Function dd_ConvertOK(oIC As ICProperty) As String
+    Public Property d_ConvertOK As dd_ConvertOK
+
+    Protected Overrides Function Work(d As Dictionary(Of String, String)) As String
+        Return Convert(d, AddressOf d_ConvertOK.Invoke)
+    End Function
+End Class
