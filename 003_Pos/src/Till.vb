@@ -38,6 +38,66 @@ Public Class Till
         Sale.getPlatBySpxx = AddressOf Scale.Scale.GetPlatBySpxx
     End Sub
 
+    ''' <summary>
+    ''' Runs the function of the function-key table with this id, as its key does. Typed input is
+    ''' in Sale.XsUse.Text. Returns False for an id that is not the engine's (the screen's own).
+    ''' </summary>
+    Public Function Run(ByVal sId As String) As Boolean
+        Dim X = Sale
+        Select Case UCase(sId)
+            Case "XSBZ" : X.XsUse.SetXssl()
+            Case "QXXS" : X.DeleteSp("")
+            Case "XSTH" : X.SpTh()
+            Case "ZKDP_DJE" : X.DpJeZk()
+            Case "ZKDP_BFB" : X.DpBfbZk(0)
+            Case "ZKQT_ZDJG" : X.ZdJg()
+            Case "ZKQT_ZDJE" : X.DpZdJe()
+            Case "ZKQT_ZDJESL" : X.DpZdJeChgXssl()
+            Case "ZKQT_PFJ" : X.ZdPfJg()
+            Case "ZKQT_ZS" : X.ZsSp()
+            Case "XJ" : X.JZMore()
+            Case "ZKXJ_JE" : X.XJJEZK()
+            Case "ZKXJ_BFB" : X.XjBfbZk()
+            Case "ZKXJ_XJ0" : X.XjQl()
+            Case "ZKXJ_CANCXJ" : X.RemoveXjZk()
+            Case "XJJZ", "ZPJZ" : X.JzFs(UCase(sId))
+            Case "XYKJZ" : X.JzFs("XYK")
+            Case "JZOWN1", "JZOWN2", "JZOWN3" : X.JzFs("USER" & Right(sId, 1))
+            Case "VOUJZ" : X.JzFs("VOU")
+            Case "SFJZ" : X.JzFs("3PAY")
+            Case "SCFK" : X.DeleteXsfk("")
+            Case "SCQBFK" : X.DeleteAllXsfk("")
+            Case "JZOK" : X.JzOk()
+            Case "HY_SK", "HYKJZ" : X.ScanVip(If(X.XsMode = XsSetInfo.UiMode.JzMode, "JZ", "XS"))
+            Case "HY_CX" : X.SeekVip()
+            Case "HY_JH" : X.active_KarGo()
+            Case "IC_XS" : X.ICCard_Sale()
+            Case "IC_JZ" : X.ICCard_Sale_Jz()
+            Case "IC_CX" : X.SeekICVip()
+            Case "IC_SJ" : X.OtherM1_Update()
+            Case "IC_SJ4442" : X.Old4442_Update()
+            Case "QT_OPENBOX" : X.OpenBox(True)
+            Case "QT_LSH" : X.SeekLsh()
+            Case "QT_GD"
+                If X.XsItems.Count > 0 AndAlso X.SaveToFile(X.XsUse.GetXsFile()(0)) Then X.ClearMe(True, True)
+            Case "QT_QD"
+                Dim sDir = X.XsUse.Para.XsDataPath
+                Dim sFiles = If(IO.Directory.Exists(sDir), IO.Directory.GetFiles(sDir, "*.Ini", IO.SearchOption.AllDirectories), New String() {})
+                If sFiles.Length = 0 Then
+                    X.XsUse.DisplayText = "没有挂单!"
+                Else
+                    Dim sFile = sFiles.OrderBy(Function(f) IO.File.GetLastWriteTime(f)).Last
+                    X.LoadFromFile(sFile, "QD")
+                    IO.File.Delete(sFile)
+                End If
+            Case "QT_RJ" : X.XsUse.JzOk(If(X.XsUse.Text = "", Format(Date.Now, "yyyy-MM-dd"), X.XsUse.Text))
+            Case "QT_BB" : X.DoReports()
+            Case "QT_DC" : X.WriteCx(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, X.oId & ".xml"))
+            Case Else : Return False
+        End Select
+        Return True
+    End Function
+
     Private Function Device(ByVal sName As String, ByVal sSetup As String) As PrintClass
         Dim o As New PrintClass
         o.ReplFieldValue = AddressOf Sale.ReplFieldValue

@@ -8,8 +8,8 @@ Public Class SaleTests
         Assert.Equal("OK", Sell(t, "6901234567892"))
         Assert.Equal("OK", Sell(t, "00000001"))
         t.Sale.XsUse.Text = "10"
-        t.Sale.JzFs("XJJZ")
-        t.Sale.JzOk()
+        t.Run("XJJZ")
+        t.Run("JZOK")
         t.AccXs.SetMode(IAccSqliteInterFace.E_SetMode.Xs)
         Dim d = t.AccXs.GetDataTable("select * from xs", "xs")
         Assert.Equal(2, d.Rows.Count)
