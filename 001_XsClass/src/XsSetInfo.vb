@@ -495,7 +495,7 @@ Partial Public Class XsSetInfo
 
     Private _HaveVipJz As Boolean
 
-    Private _isDelOk As Boolean
+    Private _isDelOk As Boolean = True
     Public getPlatBySpxx As D_getPlatformValueBySpxx
 
     Public Event ShowVipForm As ShowVipFormEventHandler
