@@ -105,7 +105,6 @@ Public Class MainForm
 
 #Region "The sale screen follows the engine"
     Private Sub Sale_XsItemAdded(ByVal oXsItem As XsItemInfo) Handles Sale.XsItemAdded
-        Sale.NowXs = oXsItem
         Dim o As New SaleItemGroup With {.oXsItem = oXsItem, .oiSale = View.ISaleI}
         o.SetHandler()
         View.Additem(o)
@@ -134,7 +133,6 @@ Public Class MainForm
     End Sub
 
     Private Sub Sale_XsFkItemAdded(ByVal oXsFkItem As XsfkItemInfo) Handles Sale.XsFkItemAdded
-        Sale.NowXsfk = oXsFkItem
         Dim o As New SaleJzItem With {.oXsFkItem = oXsFkItem}
         View.Additem(o)
         o.FkIndex = View.JzList.Count

@@ -36,6 +36,10 @@ Public Class Till
         Sale.EscDisPlay = Device("Display", sSetup)
         Sale.EscOpenBox = Device("Drawer", sSetup)
         Sale.getPlatBySpxx = AddressOf Scale.Scale.GetPlatBySpxx
+        ' The line or payment just added is the one the next job works on.
+        AddHandler Sale.XsItemAdded, Sub(o) Sale.NowXs = o
+        AddHandler Sale.XsFkItemAdded, Sub(o) Sale.NowXsfk = o
+        AddHandler Sale.XsItemDeleted, Sub(s) If Not Sale.XsItems.Contains(Sale.NowXs) Then Sale.NowXs = Sale.XsItems.LastOrDefault
     End Sub
 
     ''' <summary>
