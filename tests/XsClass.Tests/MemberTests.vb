@@ -1,0 +1,276 @@
+Imports XsClass
+Imports System.Windows.Forms
+Imports MicrocodeShared.MicrocodeStrIoClass
+
+''' <summary>Member card, voucher and third-party pay jobs against the head-office and payment stand-ins.</summary>
+Public Class MemberTests
+    ''' <summary>Runs SQL on the head-office stand-in's own file (Wcf.Ini DbFile); returns the first value.</summary>
+    Private Shared Function Hq(ByVal t As Pos.Till, ByVal sSql As String, ParamArray a() As Object) As Object
+        Call New GetWcfDataSet.AccWcfData(t.Para.WcfSetupFile).RunOneOnev2("select 1", "") ' creates the file when missing
+        Using cn = CType(Activator.CreateInstance(Type.GetType("Mono.Data.Sqlite.SqliteConnection, Mono.Data.Sqlite, Version=4.0.0.0, Culture=neutral, PublicKeyToken=0738eb9f132ed756")), IDbConnection)
+            cn.ConnectionString = "Data Source=" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, GetS.RIni(t.Para.WcfSetupFile, "Wcf", "DbFile", "Wcf.db"))
+            cn.Open()
+            Using c = cn.CreateCommand
+                c.CommandText = sSql
+                For i = 0 To a.Length - 1
+                    Dim p = c.CreateParameter
+                    p.ParameterName = "@p" & i : p.Value = a(i)
+                    c.Parameters.Add(p)
+                Next
+                Return c.ExecuteScalar
+            End Using
+        End Using
+    End Function
+
+    ''' <summary>A card in its own business group with one rule (type, valuefield, valuemain); 100 of stored value and points.</summary>
+    Private Shared Function NewCard(ByVal t As Pos.Till, ByVal sType As String, Optional ByVal sField As String = "", Optional ByVal sMain As String = "") As String
+        Dim sId = "C" & Guid.NewGuid.ToString("N").Substring(0, 12)
+        Hq(t, "insert into card(id,mid,mc,pid,syje,jfds) values(@p0,@p0,'张三',@p0,100,100); insert into yw_group values(@p0,'金卡');" &
+              "insert into yw_lists(id,pid,type,valuefield,valuemain) values(@p0||'L',@p0,@p1,@p2,@p3)", sId, sType, sField, sMain)
+        t.Sale.GetCardId = Function(m) New String() {m, "VIP", sId}
+        Return sId
+    End Function
+
+    Private Shared Function Printed(ByVal n As Long) As String
+        Dim s = IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Printer.txt"))
+        Return s.Substring(CInt(n))
+    End Function
+
+    Private Shared Function PrinterLen() As Long
+        Dim f = New IO.FileInfo(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Printer.txt"))
+        Return If(f.Exists, IO.File.ReadAllText(f.FullName).Length, 0)
+    End Function
+
+    ''' <summary>Texts of the message boxes Answering closed.</summary>
+    Private Shared Boxes As New List(Of String)
+
+    ''' <summary>Answers the code's modal dialogs as a cashier would: types sCode in the id box and presses OK; closes message boxes.</summary>
+    Private Shared Function Answering(ByVal sCode As String) As Timer
+        Dim tm As New Timer With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                For Each f In Application.OpenForms.Cast(Of Form).ToList
+                                    Dim box = f.Controls.Find("text_DId", True)
+                                    If box.Length > 0 Then
+                                        box(0).Text = sCode
+                                        CType(f.Controls.Find("OK_Button", True)(0), Button).PerformClick()
+                                    ElseIf f.GetType.Name.Contains("MessageBox") Then
+                                        Boxes.AddRange(f.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(f))))
+                                        f.Close()
+                                    End If
+                                Next
+                            End Sub
+        tm.Start()
+        Return tm
+    End Function
+
+    <Fact>
+    Public Sub SwipedCardPutsMemberPriceOnLines()
+        Dim t = NewTill()
+        AddGoods(t, "00000011", "6900000000111", "牛奶", 10D)
+        t.Acc.RunSqlIud("update sc0 set hyj=8 where spno='00000011'")
+        Sell(t, "00000011")
+        NewCard(t, "价格", "hyj")
+        t.Run("HY_SK")
+        Assert.Equal("刷卡成功!", t.Sale.XsUse.DisplayText)
+        Assert.Equal(8D, t.Sale.XsItems(0).Xs.xsje.value)
+        Assert.True(t.Sale.XsUse.VipMode)
+    End Sub
+
+    <Fact>
+    Public Sub LostOrExpiredCardIsRefused()
+        Dim t = NewTill()
+        Dim sFix = ""
+        AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, d) sFix = b
+        Dim sId = NewCard(t, "价格", "hyj")
+        Hq(t, "update card set zt='GS' where id=@p0", sId)
+        t.Run("HY_SK")
+        Assert.Equal("此会员信息已经[挂失]", t.Sale.XsUse.DisplayText)
+        Hq(t, "update card set zt='Y',yxq='2000-01-01' where id=@p0", sId)
+        t.Run("HY_SK")
+        Assert.Equal("此会员信息已经[过期]", t.Sale.XsUse.DisplayText)
+        Assert.Equal("此会员信息已经[过期]!!!", sFix)
+        Assert.Equal(0, t.Sale.SaleCardItems.Count)
+    End Sub
+
+    <Fact>
+    Public Sub TopUpIsReadByTheNextLookup()
+        Dim t = NewTill()
+        Dim sId = NewCard(t, "支付")
+        Dim n = PrinterLen()
+        Assert.StartsWith("OK:100,50,150,", t.Sale.VipFill("JE", sId, "张三", "", "50"))
+        Assert.Contains("充值后金额:150.00", Printed(n))
+        Assert.Contains("备份打印张三", Printed(n))
+        Dim oSeen As XsCardItemInfo = Nothing
+        AddHandler t.Sale.ShowSeekVip, Sub(a, b, c, d) oSeen = c
+        t.Run("HY_CX")
+        Assert.Equal(150D, CDec(oSeen.Card.syje.value))
+        ' a service that wants a top-up password refuses a wrong one
+        Dim sIni = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".Ini")
+        IO.File.WriteAllText(sIni, "[Wcf]" & vbCrLf & "DbFile=" & GetS.RIni(t.Para.WcfSetupFile, "Wcf", "DbFile", "Wcf.db") & vbCrLf & "FillPassword=9" & vbCrLf)
+        t.Para.WcfSetupFile = sIni
+        Assert.Equal("NZ", t.Sale.VipFill("JE", sId, "张三", "8", "50"))
+        Assert.Equal("(error) Vip服务器 没有发现安全认证码！！", t.Sale.XsUse.DisplayText)
+        Assert.Equal(150D, CDec(Hq(t, "select syje from card where id=@p0", sId)))
+    End Sub
+
+    <Fact>
+    Public Sub PasswordChangeReachesTheCard()
+        Dim t = NewTill()
+        Dim sFix = ""
+        AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, d) sFix = b
+        Dim sId = NewCard(t, "支付")
+        Assert.True(t.Sale.VipChangePassword(sId, "1234"))
+        Assert.Equal("1234", Hq(t, "select kl from card where id=@p0", sId))
+        Assert.False(t.Sale.VipChangePassword(sId & "X", "1234"))
+        Assert.Equal("错误!!没有找到这个会员信息", sFix)
+    End Sub
+
+    <Fact>
+    Public Sub PointsAreRedeemed()
+        Dim t = NewTill()
+        Dim sId = NewCard(t, "积分", "10", "1")
+        Dim sSpno = "J" & sId
+        Hq(t, "insert into jfdh(onlyid,parentid,spno,longmc,dssl,jg) values(@p0,'G1',@p0,'雨伞',5,30)", sSpno)
+        Dim ds = t.Sale.VipJfdh(sId)
+        Assert.Equal(100D, CDec(ds.Tables("VIP").Rows(0)("jfds")))
+        Dim d As New DataTable(sId)
+        For Each c In {"parentid", "ctype", "spno", "longmc", "usesl", "usejf"}
+            d.Columns.Add(c)
+        Next
+        d.Rows.Add("G1", "JF", sSpno, "雨伞", "1", "30")
+        Dim n = PrinterLen()
+        Assert.Equal("OK", t.Sale.VipSubJfdh(sId, 100, 30, 70, d))
+        Assert.Equal(70D, CDec(Hq(t, "select jfds from card where id=@p0", sId)))
+        Assert.Equal(4D, CDec(Hq(t, "select dssl from jfdh where onlyid=@p0", sSpno)))
+        Assert.Contains("卡内剩余积分:70.00", Printed(n))
+        ' a card with no points gets the code's own refusal
+        Dim sFix = ""
+        AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c2, e) sFix = b
+        Hq(t, "update card set jfds=0 where id=@p0", sId)
+        Assert.Null(t.Sale.VipJfdh(sId))
+        Assert.Equal("此会员的积分是0!!", sFix)
+    End Sub
+
+    <Fact>
+    Public Sub PointsPreviewCountsWholeSteps()
+        Dim t = NewTill()
+        AddGoods(t, "00000012", "6900000000122", "面包", 25D)
+        Sell(t, "00000012")
+        NewCard(t, "积分", "10", "1")
+        t.Run("HY_SK")
+        Assert.Equal({"25:2"}, t.Sale.GetVipJf().ToArray)
+        Assert.Equal(2D, t.Sale.XsUse.VipNowJf)
+    End Sub
+
+    <Fact>
+    Public Sub MemberPaysFromStoredValueWithItsPassword()
+        Dim t = NewTill()
+        Dim sFix = ""
+        AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, d) sFix &= b & "|"
+        AddGoods(t, "00000013", "6900000000133", "饼干", 10D)
+        Sell(t, "00000013")
+        Dim sId = NewCard(t, "支付")
+        Hq(t, "update card set kl='1234' where id=@p0", sId)
+        t.Run("XJ")
+        t.Run("HYKJZ")
+        Assert.Equal("VIP", t.Sale.XsFkItems(0).Xsfk.fkid.value)
+        Assert.Equal(10D, t.Sale.XsFkItems(0).Xsfk.fkje.value)
+        t.Sale.GetPassword = Function(s) "0000"
+        t.Run("JZOK")
+        Assert.StartsWith("【消费密码】输入【错误】!!|", sFix)
+        Assert.Equal(100D, CDec(Hq(t, "select syje from card where id=@p0", sId)))
+        t.Sale.GetPassword = Function(s) "1234"
+        t.Run("JZOK")
+        Assert.Equal(90D, CDec(Hq(t, "select syje from card where id=@p0", sId)))
+    End Sub
+
+    <Fact>
+    Public Sub KargoCardIsActivated()
+        Dim t = NewTill()
+        Dim sId = Guid.NewGuid.ToString("N")
+        Hq(t, "insert into card(id,mid,mc,zt,syje) values(@p0,'K1','李四','NJ',30)", sId)
+        Dim n = PrinterLen()
+        Using Answering(sId)
+            t.Run("HY_JH")
+        End Using
+        Assert.Equal("Y", Hq(t, "select zt from card where id=@p0", sId))
+        Assert.Contains("Kargo卡激活成功", Printed(n))
+        ' a second activation of the same card is refused with the service's reason
+        Dim sFix = ""
+        AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, d) sFix = b
+        Using Answering(sId)
+            t.Run("HY_JH")
+        End Using
+        Assert.Equal("此卡不能激活,状态:Y", sFix)
+    End Sub
+
+    <Fact>
+    Public Sub VoucherPaysUpToWhatIsDue()
+        Dim t = NewTill()
+        AddGoods(t, "00000014", "6900000000144", "果汁", 30D)
+        Sell(t, "00000014")
+        Dim sVou = "V" & Guid.NewGuid.ToString("N").Substring(0, 10)
+        Hq(t, "insert into vouchers(id,pid,je) values(@p0,'券50',50)", sVou)
+        Using Answering(sVou)
+            t.Run("VOUJZ")
+        End Using
+        Assert.Equal("V:50", t.Sale.XsFkItems(0).Xsfk.fkid.value)
+        Assert.Equal(30D, t.Sale.XsFkItems(0).Xsfk.fkje.value)
+        t.Run("JZOK")
+        Assert.Equal("N", Hq(t, "select zt from vouchers where id=@p0", sVou))
+        ' the used voucher is refused on the next sale
+        Dim t2 = NewTill()
+        AddGoods(t2, "00000014", "6900000000144", "果汁", 30D)
+        Sell(t2, "00000014")
+        Using Answering(sVou)
+            t2.Run("VOUJZ")
+        End Using
+        Assert.Equal(0, t2.Sale.XsFkItems.Count)
+        Assert.Contains("代金券已经使用:" & sVou, Boxes)
+    End Sub
+
+    <Fact>
+    Public Sub UnpaidThirdPartyPayAddsNoPayment()
+        Dim t = NewTill()
+        Dim sFix = ""
+        AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, d) sFix = b
+        Dim sIni = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".Ini")
+        GetS.WIni(sIni, "alipay", "alipay_1_md", t.Para.Scno.Value)
+        GetS.WIni(sIni, "alipay", "alipay_partner_1", EnDe.EnDe.EnAes("2088000000000001", "YOUR_ALIPAY_P_KEY"))
+        GetS.WIni(sIni, "alipay", "alipay_Key_1", EnDe.EnDe.EnAes("k", "YOUR_ALIPAY_K_KEY"))
+        GetS.WIni(sIni, "alipay", "alipay_SID_1", EnDe.EnDe.EnAes("2088000000000001", "YOUR_ALIPAY_SID_KEY"))
+        GetS.WIni(sIni, "alipay", "alipay_SEM_1", EnDe.EnDe.EnAes("shop@example.com", "YOUR_ALIPAY_SEM_KEY"))
+        t.Para.WcfParaSetupFile = sIni
+        AddGoods(t, "00000015", "6900000000155", "咖啡", 12D)
+        Sell(t, "00000015")
+        Using Answering("281234567890123456")
+            t.Run("SFJZ")
+        End Using
+        Assert.Equal("第三方支付失败!!", t.Sale.XsUse.DisplayText)
+        Assert.Contains("未付款", sFix)
+        Assert.Equal(0, t.Sale.XsFkItems.Count)
+        ' WeChat answers "not paid" too
+        For Each k In {"AppId", "Key", "MchId"}
+            GetS.WIni(sIni, "WeiXinPay", "WeiXinPay_" & k & "_1", EnDe.EnDe.EnAes("wx" & k, "YOUR_WEIXINPAY_" & If(k = "AppId", "P", If(k = "Key", "K", "MCH_ID")) & "_KEY"))
+        Next
+        GetS.WIni(sIni, "WeiXinPay", "WeiXinPay_1_md", t.Para.Scno.Value)
+        Using Answering("134567890123456789")
+            t.Run("SFJZ")
+        End Using
+        Assert.Equal("第三方支付失败!!", t.Sale.XsUse.DisplayText)
+        Assert.Contains("支付失败:用户未支付(USERPAYING_FAIL)", Boxes)
+        Assert.Equal(0, t.Sale.XsFkItems.Count)
+        ' once the gateway answers paid, the payment line is taken and the sale is closed
+        AliPayClass.Tools.TestPaid = True
+        Try
+            Using Answering("281234567890123456")
+                t.Run("SFJZ")
+            End Using
+        Finally
+            AliPayClass.Tools.TestPaid = False
+        End Try
+        Assert.Equal("ALIPAY", t.Sale.XsFkItems(0).Xsfk.fkid.value)
+        t.AccXs.SetMode(IAccSqliteInterFace.E_SetMode.Xs)
+        Assert.Equal(12D, t.AccXs.GetDataTable("select sum(fkje) as s from xsfk where fkid='ALIPAY'", "x").Rows(0)("s"))
+    End Sub
+End Class
