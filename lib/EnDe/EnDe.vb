@@ -13,6 +13,7 @@ Public Class EnDe
     End Function
 
     Public Shared Function DeAes(ByVal sCipher As String, ByVal sKey As String) As String
+        If sCipher.Trim = "" Then Return ""  ' an empty setting stays empty
         Using a = MakeAes(sKey), t = a.CreateDecryptor
             Dim b = Convert.FromBase64String(sCipher.Trim)
             Return Encoding.UTF8.GetString(t.TransformFinalBlock(b, 0, b.Length))
