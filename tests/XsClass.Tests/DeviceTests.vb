@@ -47,8 +47,8 @@ Public Class DeviceTests
         Return t
     End Function
 
-    Private Shared Function Rows(t As Pos.Till, sSql As String) As DataTable
-        t.AccXs.SetMode(IAccSqliteInterFace.E_SetMode.Xs)
+    Private Shared Function Rows(t As Pos.Till, sSql As String, Optional eMode As IAccSqliteInterFace.E_SetMode = IAccSqliteInterFace.E_SetMode.Xs) As DataTable
+        t.AccXs.SetMode(eMode)
         Return t.AccXs.GetDataTable(sSql, "t")
     End Function
 
@@ -72,7 +72,7 @@ Public Class DeviceTests
         Dim t = NewTill()
         Assert.Contains("OPEN DRAWER", Output("Drawer", Sub() t.Run("QT_OPENBOX")))
         Dim sShown = ""
-        AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, d) sShown = b
+        AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, e) sShown = b
         t.Para.MustJzOpenBox.Value = "Y"
         Assert.Equal("", Output("Drawer", Sub() Assert.Equal("NO", t.Sale.OpenBox(True))))
         Assert.Equal("系统设置为【只能结账时开钱箱】!!", sShown)
@@ -81,10 +81,16 @@ Public Class DeviceTests
     <Fact>
     Public Sub IcSaleGivesMemberPrice()
         Dim t = SaleOf(10D, 8D)
+        Dim sShown = ""
+        AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, e) sShown = b
+        t.Run("IC_XS")
+        Assert.Equal("没有启用IC不能使用【IC卡结账】功能", sShown)
         Card(t, NewId, "vipIf_Hy=True", "Hy_Info_ifHyj=True")
         t.Run("IC_XS")
         Assert.NotNull(t.Sale.Xs_IC_Card)
         Assert.Equal(8D, CDec(t.Sale.XsItems(0).Xs.xsje.value))
+        t.Run("IC_XS")
+        Assert.Equal("已经打卡，如果想换卡，请先取消所有商品！", t.Sale.XsUse.DisplayText)
     End Sub
 
     <Fact>
@@ -98,6 +104,10 @@ Public Class DeviceTests
         Assert.Null(t.Sale.Xs_IC_Card)
         Assert.Equal("没有正确的识别IC卡", t.Sale.XsUse.DisplayText)
         Assert.Equal(10D, CDec(t.Sale.XsItems(0).Xs.xsje.value))
+        ' The reason is on the reader's own dialog, given by the check the sale hands to it.
+        Dim oIc As New ICProperty
+        oIc.vipInfo.vipId = sId
+        Assert.Equal("此卡已经挂失,不允许正常使用", GetType(XsSetInfo).GetMethod("checkICCard_StateOk", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(t.Sale, {oIc}))
     End Sub
 
     <Fact>
@@ -135,5 +145,135 @@ Public Class DeviceTests
         Card(t, sId)
         t.Run("IC_CX")
         Assert.Equal(sId, sSeen)
+    End Sub
+
+    <Fact>
+    Public Sub IcTopUpIsRecordedOnServerThenCard()
+        Dim t = NewTill()
+        Dim sId = NewId()
+        Dim f = Card(t, sId, "Cash_data_Syje=50")
+        Dim oIc As New ICProperty
+        oIc.vipInfo.vipId = sId : oIc.vipInfo.vipMid = sId : oIc.VipCash.Cash_data_Syje = 50
+        Assert.Equal("【" & sId & "】 在服务器上没有注册!!", t.Sale.VipICFill("JE", oIc, "", "30"))
+        Wcf(t, "insert into card (id,mid,mc,syje) values ('" & sId & "','" & sId & "','王',50)")
+        Dim s = Output("Printer", Sub() Assert.StartsWith("OK:50,30,80,", t.Sale.VipICFill("JE", oIc, "", "30")))
+        Assert.Equal("80", CardValue(f, "Cash_data_Syje"))
+        Assert.Contains("充值后金额:80.00", s)
+        Assert.Contains("备份打印" & sId, s)
+    End Sub
+
+    <Fact>
+    Public Sub IcTopUpV2IsRecordedLocallyOnce()
+        Dim t = NewTill()
+        Dim sId = NewId()
+        Dim f = Card(t, sId, "Cash_data_Syje=5")
+        Dim oIc As New ICProperty
+        oIc.vipInfo.vipId = sId
+        Assert.Equal("OK:", t.Sale.VipICFillV2("JE", oIc, "", "20"))
+        Assert.Equal("25", CardValue(f, "Cash_data_Syje"))
+        Dim sSql = "select xsje,dssl from xs where bz='FILL' and spno='BCCARD' and cd='" & sId & "'"
+        Assert.Equal(20D, CDec(Rows(t, sSql, IAccSqliteInterFace.E_SetMode.Sync).Rows(0)("xsje")))
+        Assert.Equal(1, Rows(t, sSql, IAccSqliteInterFace.E_SetMode.Unsync).Rows.Count)
+        Assert.Equal("本卡本次已经充值成功!!已经重复操作!!", t.Sale.VipICFillV2("JE", oIc, "", "20"))
+        IO.File.Delete(f)
+        Assert.Equal("Error!!读卡器上没有发现IC卡!!", t.Sale.VipICFillV2("JE", New ICProperty, "", "20"))
+    End Sub
+
+    <Fact>
+    Public Sub IcPointsRedemptionDebitsCardAndServer()
+        Dim t = NewTill()
+        Dim sId = NewId(), sShown = ""
+        AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, e) sShown = b
+        Dim oIc As ICProperty = Nothing
+        Card(t, sId, "Hy_data_TotalJf=100")
+        Assert.Null(t.Sale.VipJfdh_IC("", oIc))
+        Assert.Equal("没有积分功能不允许兑换", sShown)
+        Dim f = Card(t, sId, "Hy_info_ifJf=True", "Hy_data_TotalJf=100")
+        Wcf(t, "insert into card (id,mid,jfds) values ('" & sId & "','" & sId & "',10)")
+        Wcf(t, "insert into jfdh (onlyid,parentid,spno,longmc,dssl) values ('" & sId & "','P','" & sId & "','杯子',5)")
+        Dim ds = t.Sale.VipJfdh_IC("", oIc)
+        Assert.Equal(sId, oIc.vipInfo.vipId)
+        Dim dTab As New DataTable(sId)
+        For Each c In {"parentid", "ctype", "spno", "longmc", "usesl", "usejf"} : dTab.Columns.Add(c) : Next
+        dTab.Rows.Add("P", "JF", sId, "杯子", "1", "30")
+        ' The head office has only 10 points: refused, and the card gets its 30 points back.
+        Assert.Equal("对不起积分不足!不能兑换!!", t.Sale.VipSubJfdh_IC(oIc, 100, 30, 70, dTab))
+        Assert.Equal("100", CardValue(f, "Hy_data_TotalJf"))
+        Wcf(t, "update card set jfds=100 where id='" & sId & "'")
+        Assert.Equal("OK", t.Sale.VipSubJfdh_IC(oIc, 100, 30, 70, dTab))
+        Assert.Equal("70", CardValue(f, "Hy_data_TotalJf"))
+        Using o As New GetWcfDataSet.AccWcfData(t.Para.WcfSetupFile)
+            Assert.Equal("4", o.RunOneOnev2("select dssl from jfdh where onlyid='" & sId & "'", ""))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub IcUpgradeRewritesCardAndRecordsIt()
+        Dim t = NewTill()
+        Dim sId = NewId(), sShown = ""
+        AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, e) sShown = b
+        Dim f = Card(t, sId, "Cash_data_Syje=12")
+        t.Run("IC_SJ")
+        Assert.StartsWith("此IC卡不需要升级", sShown)
+        IO.File.WriteAllText(f, IO.File.ReadAllText(f).Replace("type=M1", "type=SLE4442"))
+        t.Run("IC_SJ")
+        Assert.Equal("M1", CardValue(f, "type"))
+        IO.File.WriteAllText(f, IO.File.ReadAllText(f).Replace("type=M1", "type=SLE4442"))
+        t.Run("IC_SJ4442")
+        Dim sSql = "select viptype,je from XsVipSub_u where mode='UP' and vipid='" & sId & "' order by viptype"
+        Dim d = Rows(t, sSql, IAccSqliteInterFace.E_SetMode._SetInsert)
+        Assert.Equal({"升级M1", "升级V1"}, d.Rows.Cast(Of DataRow).Select(Function(r) r("viptype").ToString))
+        Assert.Equal(12D, CDec(d.Rows(0)("je")))
+        Assert.Equal(2, Rows(t, sSql, IAccSqliteInterFace.E_SetMode._UpLoadInsert).Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub IcFillReportByCashierOrTill()
+        Dim t = NewTill()
+        Dim sNy = NewId()
+        For Each sCzy In {"01", "02"}
+            Wcf(t, "insert into bccard (No1,ny,id,xz,blr,czy,bcje) values ('" & t.Para.Scno.Value & "','" & sNy & "','X','JE','" & t.Sale.XsUse.Skj & "','" & sCzy & "',5)")
+        Next
+        Assert.Equal(1, t.Sale.getFilldataTable(sNy, "SKY", "JE", t.Sale.XsUse.Skj, "01").Rows.Count)
+        Assert.Equal(2, t.Sale.getFilldataTable(sNy, "SKJ", "JE", t.Sale.XsUse.Skj, "01").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub IcPointsCountWholeBlocksOfSpend()
+        Dim t = NewTill()
+        AddGoods(t, "00000001", "6901234567892", "矿泉水", 12.5D, ",ifdel", ",'N'")
+        Sell(t, "00000001") : Sell(t, "00000001")
+        Card(t, NewId, "vipIf_Hy=True", "Hy_info_ifJf=True", "Hy_Info_nJfSale=10", "Hy_Info_nJfDs=2")
+        t.Run("IC_XS")
+        t.Sale.JsIC_JF(t.Sale.Xs_IC_Card)
+        Assert.Equal(4D, t.Sale.Xs_IC_Card.JfDs)
+        Assert.Equal(25D, t.Sale.Xs_IC_Card.JfXfJe)
+    End Sub
+
+    <Fact>
+    Public Sub AidPrintersGetOnlyTheirDepartmentsLines()
+        Dim t = NewTill()
+        AddGoods(t, "00000001", "6901234567892", "可乐", 3D, ",flno2", ",'A'")
+        AddGoods(t, "00000002", "6901234567893", "雪碧", 4D, ",flno2", ",'B'")
+        Sell(t, "00000001") : Sell(t, "00000002")
+        Dim sId = NewId(), sFrx = IO.Path.Combine(IO.Path.GetTempPath(), sId & ".frx")
+        IO.File.WriteAllLines(IO.Path.ChangeExtension(sFrx, ".config"), {"[tables]", "XS_Fields=spno=编号,longmc=品名,xsje=金额"})
+        Dim oList As New PrintList With {.saveFile = IO.Path.Combine(sBin, "..", "PrintList.Xml")}
+        oList.items.Add(New PrinterItem With {.printerName = sId & "A", .BmId = "A", .printerTemplate = IO.Path.Combine(sBin, "Setup", "Receipt.txt")})
+        oList.items.Add(New PrinterItem With {.printerName = sId & "B", .BmId = "B", .printerTemplate = sFrx})
+        Try
+            oList.SaveToFile()
+            t.Para.usePrintAid.Value = "Y"
+            t.Sale.LoadPrintAidList(t.Sale.XsUse)
+        Finally
+            IO.File.Delete(oList.saveFile)
+        End Try
+        t.Sale.XsUse.Text = "10"
+        t.Run("XJJZ")
+        t.Run("JZOK")
+        Dim sA = IO.File.ReadAllText(IO.Path.Combine(sBin, sId & "A.txt"))
+        Assert.Contains("00000001 可乐", sA)
+        Assert.DoesNotContain("雪碧", sA)
+        Assert.Contains(String.Join(Environment.NewLine, "[Table_XS]", "编号" & vbTab & "品名" & vbTab & "金额", "00000002" & vbTab & "雪碧" & vbTab & "4"), IO.File.ReadAllText(IO.Path.Combine(sBin, sId & "B.txt")))
     End Sub
 End Class
