@@ -18,7 +18,7 @@ Public Class DeviceTests
     ' Turns IC cards on (M1, a port of this test's own) and puts a card with these key=value lines in the reader.
     Private Shared Function Card(t As Pos.Till, sId As String, ParamArray sKv() As String) As String
         t.Para.ICCardType.Value = "M1"
-        t.Para.ICCardPort.Value = "COM" & New Random().Next(1000, 999999)
+        t.Para.ICCardPort.Value = "COM" & (1000 + (Guid.NewGuid.GetHashCode And &HFFFFF))
         Dim f = IO.Path.Combine(sBin, "ICCard_" & t.Para.ICCardPort.Value & ".txt")
         IO.File.WriteAllLines(f, {"type=M1", "company=" & t.Para.ICCardQyId.Value, "vipId=" & sId, "vipMid=" & sId, "vipMc=王" & sId}.Concat(sKv))
         Return f
