@@ -35,6 +35,7 @@ Public Class Till
         Sale.EscPrint = Device("Printer", sSetup)
         Sale.EscDisPlay = Device("Display", sSetup)
         Sale.EscOpenBox = Device("Drawer", sSetup)
+        Sale.LoadPrintAidList(Sale.XsUse)
         Sale.getPlatBySpxx = AddressOf Scale.Scale.GetPlatBySpxx
         ' The line or payment just added is the one the next job works on.
         AddHandler Sale.XsItemAdded, Sub(o) Sale.NowXs = o
