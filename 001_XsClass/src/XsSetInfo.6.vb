@@ -80,8 +80,8 @@ Partial Class XsSetInfo
 
         For Each oCItem As CanSelectInfo In oCxList
             sJustType = oCItem.GlobalId
-            ' A selection whose guid matches no global sale item is skipped without notice.
-            Dim tes = From c In _GlobalSale.Items Where c.CstA0.guid.value = sJustType
+            ' A selection whose id matches no global sale item is skipped without notice.
+            Dim tes = From c In _GlobalSale.Items Where c.CstA0.id.value = sJustType
             If tes.Count > 0 Then
                 oGSaleItem = tes(0)
                 AddCxState(oGSaleItem, oCItem)

@@ -4,14 +4,13 @@ Imports XsClass
 Public Class PromotionTests
     Private Const A = "00000001", B = "00000002"
 
-    ''' <summary>A till with A (10.00) and B (6.00), wired as the screen does: NowXs follows XsItemAdded,
+    ''' <summary>A till with A (10.00) and B (6.00), wired as the screen does (the start sets NowXs):
     ''' ECxMakeCxslAfter runs CxLShow.MakeCxslAfter, whose StartCx goes to XsSetInfo.StartCx.</summary>
     Private Function CxTill() As Pos.Till
         Dim t = NewTill()
         AddGoods(t, A, "6900000000011", "甲", 10D)
         AddGoods(t, B, "6900000000028", "乙", 6D)
         Dim v As New MiraVan.CxLShow With {.oCxs = t.Sale.Critical}
-        AddHandler t.Sale.XsItemAdded, Sub(o) t.Sale.NowXs = o
         AddHandler t.Sale.ECxMakeCxslAfter, Sub()
                                                 v.oXsNow = t.Sale.NowXs
                                                 v.MakeCxslAfter()
@@ -31,7 +30,8 @@ Public Class PromotionTests
         Return t.Sale.XsItems.Sum(Function(o) CDec(o.Xs.xsje.value))
     End Function
 
-    ''' <summary>E1: each mode's own rule, on the fewest units that qualify.</summary>
+    ''' <summary>E1: each mode's own rule, on the fewest units that qualify; a tier count short of a set or past it
+    ''' keeps the item's price; an unknown mode changes nothing.</summary>
     <Theory>
     <InlineData("本身降价", A, 0, 8, "", 0, "1", 1, 8)>
     <InlineData("其他降价", A, 0, 0, B, 5, "12", 2, 15)>
@@ -40,6 +40,9 @@ Public Class PromotionTests
     <InlineData("第N个降价", A, 0, 0, "2*" & A, 5, "11", 2, 15)>
     <InlineData("够数全降价", A, 0, 0, "3*" & A, 8, "111", 3, 24)>
     <InlineData("够数变金额", A, 0, 0, "3*" & A, 25, "111", 3, 25)>
+    <InlineData("够数全降价", A, 0, 0, "3*" & A, 8, "11", 2, 20)>
+    <InlineData("够数变金额", A, 0, 0, "3*" & A, 25, "1111", 4, 35)>
+    <InlineData("未知", A, 0, 8, "", 0, "1", 1, 10)>
     Public Sub ItemPromotionByMode(sMode As String, sSpz0 As String, nJe As Decimal, nDj As Decimal, sSpz1 As String, nJe1 As Decimal, sSells As String, nLines As Integer, nTotal As Decimal)
         Dim t = CxTill()
         Rule(t, sMode, sSpz0, nJe, nDj, sSpz1, nJe1)
@@ -48,5 +51,86 @@ Public Class PromotionTests
         Next
         Assert.Equal(nLines, t.Sale.XsItems.Count)
         Assert.Equal(nTotal, Total(t))
+    End Sub
+
+    ''' <summary>E1: a rule short of a set changes nothing; removing a promoted line first undoes the promotion
+    ''' (gift line gone, prices back), then the line; its units are given back, so one more unit gives the gift again.</summary>
+    <Fact>
+    Public Sub GiftWaitsForTheSetAndGoesWithItsLine()
+        Dim t = CxTill()
+        Rule(t, "赠送", "2*" & A, 0, 0, B, 0)
+        Sell(t, A)
+        Assert.Equal(1, t.Sale.XsItems.Count)
+        Sell(t, A)
+        Assert.Equal(B, t.Sale.XsItems(2).Xs.spno.value)
+        Assert.Equal(0D, CDec(t.Sale.XsItems(2).Xs.xsje.value))
+        t.Sale.NowXs = t.Sale.XsItems(1)
+        t.Run("QXXS")
+        Assert.Equal(2, t.Sale.XsItems.Count)
+        Assert.True(t.Sale.XsItems.All(Function(o) o.CxList.Count = 0))
+        t.Run("QXXS")
+        Assert.Equal(1, t.Sale.XsItems.Count)
+        Sell(t, A)
+        Assert.Equal(3, t.Sale.XsItems.Count)
+        Assert.Equal(20D, Total(t))
+    End Sub
+
+    ''' <summary>E2: time-slot rows (csttime, loaded into cstTimeTab as the start should): a fixed price applies
+    ''' at once; a 够数 row waits for its count.</summary>
+    <Fact>
+    Public Sub TimeSlotPrice()
+        Dim t = CxTill()
+        t.Acc.SetMode(IAccSqliteInterFace.E_SetMode.销售)
+        t.Acc.RunSqlIud("insert into csttime (ny1,ny2,t1,t2,spno,lwspno,mdz,lwno1,spnomarkbz,ost1,oje1,cbmode,jemode,je,cb) values " &
+                        "('2000-01-01','2099-12-31','00:00:00','23:59:59','" & A & "','','','','SPNO','','','','FIX',7,0)," &
+                        "('2000-01-01','2099-12-31','00:00:00','23:59:59','" & B & "','','','','SPNO','够数','2','','JIX',5,0)")
+        t.Sale.cstTimeTab = t.Acc.GetDataTable("select * from csttime", "csttime")
+        t.Sale.P_spnoLen = 8
+        Sell(t, A)
+        Sell(t, B)
+        Assert.Equal(7D, CDec(t.Sale.XsItems(0).Xs.xsje.value))
+        Assert.Equal("*固定售价:7", t.Sale.XsItems(0).Xs.dcsm2.value)
+        Assert.Equal(6D, CDec(t.Sale.XsItems(1).Xs.xsje.value))
+    End Sub
+
+    ''' <summary>E3: whole-order rule from csta0/csta1 (set as the start should); checkout (GlobalJz) applies it
+    ''' only once the order reaches its threshold; sRows: the csta1 rows (a gift is chosen through GetGlobalSelect).</summary>
+    Private Function GlobalTill(sTjtype As String, nJe As Decimal, ParamArray sRows() As String) As Pos.Till
+        Dim t = CxTill()
+        t.Acc.SetMode(IAccSqliteInterFace.E_SetMode.销售)
+        t.Acc.RunSqlIud("insert into csta0 (id,subject,cxmode,no1,ny1,ny2,time1,time2,spz,tjtype,tabletype,repeat,guid,je,dj,selectrow) values " &
+                        "('G1','t','ALL','ALL','2000-01-01','2099-12-31','00:00:00','23:59:59','ALL','" & sTjtype & "','','Y','a1b2'," & nJe & ",0,1)")
+        For Each r In sRows
+            t.Acc.RunSqlIud("insert into csta1 (id,typename,idsp,lw,spz,isonce,ifmustselect,other1,je,selectnum) values ('G1'," & r & ",1)")
+        Next
+        t.Sale.GlobalSale.SetDataTableV2(t.Acc.GetDataTable("select * from csta0", "csta0"), t.Acc.GetDataTable("select * from csta1", "csta1"))
+        t.Sale.GlobalSale.GetGlobalSelect = Function(g)
+                                                Dim s = ""
+                                                Return New List(Of seaPosTableInfo.CanSelectInfo) From {g.GetCstA1SpSelect(s, g.CstA1(1).spz.value, g.CstA1(1))}
+                                            End Function
+        Return t
+    End Function
+
+    <Fact>
+    Public Sub WholeOrderAmountOff()
+        Dim t = GlobalTill("金额", 20, "'金额优惠','ALL','','','N','N','',-5")
+        Sell(t, A)
+        Assert.Equal("(够20.00)促销", t.Sale.XjZkItems(0).XjZk.mc.value)
+        t.Sale.GlobalSale.GlobalJz()
+        Assert.Equal(0D, CDec(t.Sale.XjZkItems(0).XjZk.zkje.value))
+        Sell(t, A)
+        t.Sale.GlobalSale.GlobalJz()
+        Assert.Equal(-5D, CDec(t.Sale.XjZkItems(0).XjZk.zkje.value))
+    End Sub
+
+    <Fact>
+    Public Sub WholeOrderGiftChosen()
+        Dim t = GlobalTill("数量", 2, "'赠送:赠送','ALL','','1*" & A & "','N','N','',0", "'赠送:赠送','ALL','','1*" & B & "','N','N','',1")
+        Sell(t, A)
+        Sell(t, A)
+        t.Sale.GlobalSale.GlobalJz()
+        Assert.Equal(3, t.Sale.XsItems.Count)
+        Assert.Equal(B, t.Sale.XsItems(2).Xs.spno.value)
+        Assert.Equal(1D, CDec(t.Sale.XsItems(2).Xs.xsje.value))
     End Sub
 End Class
