@@ -32,6 +32,13 @@ Public Class Till
         Sale.XsUse.NowKey = New SkyCodeInfo With {.SkyId = GetS.RIni(sSetup & "Para.Ini", "Store", "Sky", "01"), .Skymc = GetS.RIni(sSetup & "Para.Ini", "Store", "SkyMc", "")}
         Sale.XsUse.LoadSale()
         Sale.SetAcc(Acc, AccXs)
+        Sale.P_spnoLen = Val(GetS.RIni(sSetup & "Para.Ini", "Store", "SpnoLen", "8"))
+        ' The time-slot prices and the whole-order promotions come from the goods store.
+        Acc.SetMode(IAccSqliteInterFace.E_SetMode.销售)
+        Sale.cstTimeTab = Acc.GetDataTable("select * from csttime", "csttime")
+        Sale.spCxGroupTab = Acc.GetDataTable("select parentid, spno from spgroupmx", "spgroupmx")
+        Sale.GlobalSale.SetDataTableV2(Acc.GetDataTable("select * from csta0", "csta0"), Acc.GetDataTable("select * from csta1", "csta1"))
+        Sale.GlobalSale.SetCxSpGroupDataTableV2(Sale.spCxGroupTab)
         Sale.EscPrint = Device("Printer", sSetup)
         Sale.EscDisPlay = Device("Display", sSetup)
         Sale.EscOpenBox = Device("Drawer", sSetup)
@@ -60,7 +67,10 @@ Public Class Till
             Case "ZKQT_ZDJESL" : X.DpZdJeChgXssl()
             Case "ZKQT_PFJ" : X.ZdPfJg()
             Case "ZKQT_ZS" : X.ZsSp()
-            Case "XJ" : X.JZMore()
+            Case "XJ"
+                X.JZMore()
+                ' The whole-order promotions are worked out when checkout begins.
+                If X.XsMode = XsSetInfo.UiMode.JzMode Then X.GlobalSale.GlobalJz()
             Case "ZKXJ_JE" : X.XJJEZK()
             Case "ZKXJ_BFB" : X.XjBfbZk()
             Case "ZKXJ_XJ0" : X.XjQl()
