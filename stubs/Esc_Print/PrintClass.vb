@@ -69,7 +69,11 @@ Public Class PrintClass
         InitPrint()
     End Sub
 
+    ' One writer at a time: the display timer and other sales write the same device files.
+    Private Shared ReadOnly oOutputLock As New Object
     Friend Sub Output(sText As String)
-        File.AppendAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, sDevice & ".txt"), sText & vbCrLf)
+        SyncLock oOutputLock
+            File.AppendAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, sDevice & ".txt"), sText & vbCrLf)
+        End SyncLock
     End Sub
 End Class

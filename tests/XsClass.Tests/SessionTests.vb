@@ -1,0 +1,236 @@
+Imports XsClass
+Imports MicrocodeShared.MicrocodeStrIoClass
+
+''' <summary>Session jobs: build, serial and date, quantity, totals, clear, logging, hold/recall, reports, sync flags. NowXs is set as the screen sets it on the chosen line.</summary>
+Public Class SessionTests
+    Private Shared ReadOnly SaleIni As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "Sale.Ini"))
+
+    Private Shared Function Goods() As Pos.Till
+        Dim t = NewTill()
+        AddGoods(t, "00000001", "6901234567892", "矿泉水", 2.5D)
+        AddGoods(t, "00000002", "6901234567908", "面包", 4D)
+        Return t
+    End Function
+
+    Private Shared Function TempDir() As String
+        Dim s = IO.Path.Combine(IO.Path.GetTempPath(), "PosSession_" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(s)
+        Return s
+    End Function
+
+    ''' <summary>Runs a test that writes the shared Sale.Ini, then puts the file back.</summary>
+    Private Shared Sub KeepSaleIni(ByVal a As Action)
+        Dim sOld = IO.File.ReadAllText(SaleIni)
+        Try
+            a()
+        Finally
+            IO.File.WriteAllText(SaleIni, sOld)
+        End Try
+    End Sub
+
+    ' A1
+    <Fact>
+    Public Sub NewTillStartsEmptyAndCountsUse()
+        Dim t = Goods()
+        Assert.Empty(t.Sale.XsItems)
+        Assert.Empty(t.Sale.XsFkItems)
+        Assert.Empty(t.Sale.XjZkItems)
+        Assert.Equal("NOWUSE", t.Sale.UseTable.TableName)
+        Assert.Equal("spno,oldsl,canusesl,usesl,repeatsl", String.Join(",", t.Sale.UseTable.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName)))
+        Sell(t, "00000001")
+        Sell(t, "6901234567892")
+        Assert.Equal(2D, CDec(t.Sale.UseTable.Select("spno='00000001'")(0)("oldsl")))
+    End Sub
+
+    ' A2
+    <Fact>
+    Public Sub SerialIsPaddedAndCheckoutCountsOn()
+        KeepSaleIni(Sub()
+                        Dim t = NewTill()
+                        Dim u = t.Sale.XsUse
+                        GetS.WIni(SaleIni, "PosPara", "lsh", "00012")
+                        u.LoadSale()
+                        Assert.Equal("000012", u.Lsh)
+                        u.Para.LshWs.Value = "8"
+                        Assert.Equal("00000012", u.Lsh)
+                        Dim g = u.GuidString
+                        u.SetJzOk()
+                        Assert.Equal("00000013", u.Lsh)
+                        Assert.NotEqual(g, u.GuidString)
+                        Assert.Equal("13", GetS.RIni(SaleIni, "PosPara", "lsh", ""))
+                    End Sub)
+    End Sub
+
+    ' A3
+    <Fact>
+    Public Sub DayCloseSetsDateAndRestartsSerial()
+        KeepSaleIni(Sub()
+                        Dim t = NewTill()
+                        t.Sale.XsUse.Lsh = "57"
+                        t.Sale.XsUse.Text = "2030-01-02"
+                        t.Run("QT_RJ")
+                        Assert.Equal("2030-01-02", t.Sale.XsUse.Ny)
+                        Assert.Equal("2030-01-02", GetS.RIni(SaleIni, "PosPara", "jzrq", ""))
+                        t.Sale.XsUse.LoadSale()
+                        Assert.Equal("000001", t.Sale.XsUse.Lsh)
+                    End Sub)
+    End Sub
+
+    ' A4
+    <Fact>
+    Public Sub QuantityIsUsedByTheNextItemOnly()
+        Dim t = Goods()
+        t.Sale.XsUse.Text = "3"
+        t.Run("XSBZ")
+        Assert.Equal("设置数量:3", t.Sale.XsUse.DisplayText)
+        Sell(t, "00000001")
+        Sell(t, "00000002")
+        Assert.Equal(3D, t.Sale.XsItems(0).Xs.xssl.value)
+        Assert.Equal(7.5D, t.Sale.XsItems(0).Xs.xsje.value)
+        Assert.Equal(1D, t.Sale.XsItems(1).Xs.xssl.value)
+    End Sub
+
+    <Fact>
+    Public Sub WrongQuantityFallsBackToOne()
+        Dim t = NewTill()
+        Dim u = t.Sale.XsUse
+        For Each c In New String()() {({"abc", "数量输入错误!!!设置为原数量:1.00"}), ({"-2", "设置为原数量:1.00"}), ({"100000", "销售数量不能大于99999!!重新设置为1.00"})}
+            u.Text = "5"
+            t.Run("XSBZ")
+            u.Text = c(0)
+            t.Run("XSBZ")
+            Assert.Equal(c(1), u.DisplayText)
+            Assert.Equal(1D, u.Xssl)
+        Next
+        u.Text = "99999"
+        t.Run("XSBZ")
+        Assert.Equal(99999D, u.Xssl)
+    End Sub
+
+    ' A5
+    <Fact>
+    Public Sub TotalsFollowDiscountAndPayment()
+        Dim t = Goods()
+        Sell(t, "00000001")
+        Sell(t, "00000002")
+        t.Sale.NowXs = t.Sale.XsItems(1)
+        t.Sale.XsUse.Text = "1"
+        t.Run("ZKDP_DJE")
+        t.Sale.XsUse.Text = "10"
+        t.Run("XJJZ")
+        Assert.Equal(5.5D, t.Sale.Hjje(XsSetInfo.HjMode.XS))
+        Assert.Equal(-1D, t.Sale.Hjje(XsSetInfo.HjMode.ZK))
+        Assert.Equal(10D, t.Sale.Hjje(XsSetInfo.HjMode.SK))
+        Assert.Equal(4.5D, t.Sale.Hjje(XsSetInfo.HjMode.ZQ))
+    End Sub
+
+    ' A6
+    <Fact>
+    Public Sub ClearMeEmptiesTheSale()
+        Dim t = Goods()
+        Sell(t, "00000001")
+        t.Sale.XsUse.Text = "10"
+        t.Run("XJJZ")
+        Assert.Equal(XsSetInfo.UiMode.JzMode, t.Sale.XsMode)
+        t.Sale.ClearMe(True, True)
+        Assert.Empty(t.Sale.XsItems)
+        Assert.Empty(t.Sale.XsFkItems)
+        Assert.Equal(0, t.Sale.UseTable.Rows.Count)
+        Assert.Equal(XsSetInfo.UiMode.SaleMode, t.Sale.XsMode)
+    End Sub
+
+    ' A7
+    <Fact>
+    Public Sub ErrorsAndListEntriesAreLogged()
+        Dim sDay = Format(Date.Now, "yyyyMMdd")
+        Dim sDir = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Log", sDay)
+        Dim Added = Function(sFile As String, a As Action) As String
+                        Dim f = IO.Path.Combine(sDir, sFile)
+                        Dim n = If(IO.File.Exists(f), IO.File.ReadAllBytes(f).Length, 0)
+                        a()
+                        Dim b = If(IO.File.Exists(f), IO.File.ReadAllBytes(f), New Byte() {})
+                        Return Text.Encoding.Default.GetString(b, n, b.Length - n)
+                    End Function
+        Dim s = Added(sDay & ".Log", Sub() XsSetInfo.WriteError(New Exception("磁盘已满"), "SessionTests"))
+        Assert.Contains("SessionTests", s)
+        Assert.Contains("[1级错误描述]磁盘已满", s)
+        Assert.Contains(":...", Added(sDay & "_List.Log", Sub() XsSetInfo.WriteString("...")))
+        Assert.Equal("", Added(sDay & "_List.Log", Sub() XsSetInfo.WriteString("SessionTests")))
+    End Sub
+
+    ' H7 (and the line states and LyClass written through Sale.vb / LyClass.vb)
+    <Fact>
+    Public Sub HeldSaleIsRecalledWithItsStates()
+        Dim t = Goods()
+        t.Para.XsDataPath = TempDir()
+        Sell(t, "00000001")
+        Sell(t, "00000002")
+        t.Sale.NowXs = t.Sale.XsItems(1)
+        t.Sale.XsUse.Text = "1"
+        t.Run("ZKDP_DJE")
+        t.Run("QT_GD")
+        Assert.Empty(t.Sale.XsItems)
+        t.Run("QT_QD")
+        Assert.Equal({"00000001", "00000002"}, t.Sale.XsItems.Select(Function(x) CStr(x.Xs.spno.value)))
+        Assert.Equal(3D, t.Sale.XsItems(1).Xs.xsje.value)
+        Dim st = t.Sale.XsItems(1).State.M_State.Single
+        Assert.Equal(XsItemState.DPJEZK, st.Id)
+        Assert.Equal(-1D, st.Value)
+        Assert.Empty(IO.Directory.GetFiles(t.Para.XsDataPath, "*.Ini", IO.SearchOption.AllDirectories))
+    End Sub
+
+    <Fact>
+    Public Sub StateLineAndLyClassReadBackFromIni()
+        Dim f = IO.Path.Combine(TempDir(), "hold.Ini")
+        Dim cx As New List(Of XsCxState) From {New XsCxState, New XsCxState}
+        Dim st As New M_SaleStateItem(XsItemState.DPBFBZK) With {.Ms = "折扣", .Value = -1.5D, .ZKL = 85D, .newLsj = 2.13D, .CxState = cx(1)}
+        st.SaveToFile(f, "Xs0_State", "State0", 0, 1)
+        Dim back As New M_SaleStateItem
+        back.LoadFromFile(f, "Xs0_State", "State0", cx)
+        Assert.Equal(XsItemState.DPBFBZK, back.Id)
+        Assert.Equal(-1.5D, back.Value)
+        Assert.Equal(85D, back.ZKL)
+        Assert.Equal(2.13D, back.newLsj)
+        Assert.Same(cx(1), back.CxState)
+        Dim ly As New LyClass With {.spno = "00000001", .jg = 9.8D, .JgList = "12.00:9.80"}
+        ly.SaveToFile(f, "Xs0")
+        Dim ly2 As New LyClass
+        ly2.LoadFromFile(f, "Xs0")
+        Assert.Equal({"00000001", "12.00:9.80"}, {ly2.spno, ly2.JgList})
+        Assert.Equal(9.8D, ly2.jg)
+        ly2.LoadFromFile(f, "Xs9")
+        Assert.Equal("NOTHING", ly2.spno)
+    End Sub
+
+    ' H9
+    <Fact>
+    Public Sub ReportKeyRaisesTheTypedId()
+        Dim t = NewTill()
+        Dim got As New List(Of String)
+        AddHandler t.Sale.E_DoReports, Sub(s) got.Add(s)
+        t.Run("QT_BB")
+        t.Sale.XsUse.Text = "R07"
+        t.Run("QT_BB")
+        Assert.Equal({"R07"}, got)
+        Assert.Equal("", t.Sale.XsUse.Text)
+    End Sub
+
+    ' D7
+    <Fact>
+    Public Sub SyncCountAndHoldCount()
+        Dim t = NewTill()
+        t.Para.WcfSetupPath = TempDir()
+        Dim f = IO.Path.Combine(t.Para.WcfSetupPath, "DataChanged.Ini")
+        t.Sale.WriteCount(0)
+        Assert.False(IO.File.Exists(f))
+        t.Sale.WriteCount(5)
+        t.Sale.WriteCount(3)
+        Assert.Equal("8", GetS.RIni(f, "Count", "Xs", ""))
+        GetS.WIni(f, "Send", "canSend", "False")
+        t.Sale.setCanSend()
+        Assert.Equal("True", GetS.RIni(f, "Send", "canSend", ""))
+        Assert.Equal(3S, t.Sale.getGzCount())
+        GetS.WIni(IO.Path.Combine(t.Para.WcfSetupPath, "parasetup.Ini"), "xsgz", "count", "0")
+        Assert.Equal(1S, t.Sale.getGzCount())
+    End Sub
+End Class
