@@ -197,8 +197,6 @@ Partial Public Class XsSetInfo
     End Sub
     Private Sub SaveXsItemsToFile(ByVal sFile As String)
         Dim i As Integer = 1
-        ' Index keys each line's sections and partner links; loading gives each line its position.
-        XsItems.ForEach(Sub(x) x.Index = XsItems.IndexOf(x))
         For Each oitem As XsItemInfo In XsItems
             ' Items are renumbered 0001, 0002… in list order. Past 9999 only the last four digits
             ' remain, e.g. 10001 becomes "0001".

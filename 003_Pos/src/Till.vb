@@ -44,10 +44,20 @@ Public Class Till
         Sale.EscOpenBox = Device("Drawer", sSetup)
         Sale.LoadPrintAidList(Sale.XsUse)
         Sale.getPlatBySpxx = AddressOf Scale.Scale.GetPlatBySpxx
-        ' The line or payment just added is the one the next job works on.
-        AddHandler Sale.XsItemAdded, Sub(o) Sale.NowXs = o
+        ' The line or payment just added is the one the next job works on; lines keep their
+        ' place in the list as their index, as the screen numbers them.
+        AddHandler Sale.XsItemAdded, Sub(o)
+                                         Sale.NowXs = o
+                                         o.Index = Sale.XsItems.IndexOf(o)
+                                     End Sub
         AddHandler Sale.XsFkItemAdded, Sub(o) Sale.NowXsfk = o
-        AddHandler Sale.XsItemDeleted, Sub(s) If Not Sale.XsItems.Contains(Sale.NowXs) Then Sale.NowXs = Sale.XsItems.LastOrDefault
+        AddHandler Sale.XsItemDeleted, Sub(s) FollowDelete()
+        AddHandler Sale.XsOtherItemDeleted, Sub(o, s) FollowDelete()
+    End Sub
+
+    Private Sub FollowDelete()
+        Sale.XsItems.ForEach(Sub(x) x.Index = Sale.XsItems.IndexOf(x))
+        If Not Sale.XsItems.Contains(Sale.NowXs) Then Sale.NowXs = Sale.XsItems.LastOrDefault
     End Sub
 
     ''' <summary>

@@ -1,4 +1,5 @@
 Imports XsClass
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>Builds the sale with the start's own composition over fresh stores in a temporary folder.</summary>
 Public Module TestTill
