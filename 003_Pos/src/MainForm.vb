@@ -6,7 +6,7 @@ Imports MiraVan
 ''' engine's events. Typed text goes to XsUse.Text; Enter sells it; each function key of the
 ''' key table (ProcInfo) runs its job by id.
 ''' </summary>
-Public Class MainForm
+Partial Public Class MainForm
     Inherits Form
 
     Public oTill As Till
@@ -249,9 +249,4 @@ Public Class MainForm
         Sale.StartCx(oCx, oCx0SelectEd, oCx1SelectEd)
     End Sub
 #End Region
-
-    ''' <summary>Jobs that open a dialog of the screen; False for the engine's own.</summary>
-    Private Function RunScreenJob(ByVal sId As String) As Boolean
-        Return False
-    End Function
 End Class
