@@ -36,6 +36,9 @@ Partial Public Class MainForm
                 If oQuick Is Nothing Then
                     oQuick = New frmQuickSl With {.Kpro = oTill.Kpro, .RightP = New Panel With {.Height = Right.Height}, .TopLevel = False}
                     AddHandler oQuick.TouchGn, Sub(sGn, sKey, oKey) RunKey(sGn)
+                    ' Its quantity key (Cr) and 消 send their keys by SendKeys, which does nothing under Mono.
+                    AddHandler CType(oQuick.Controls.Find("s_Key", True)(0), TouchPro.NumKey_S).CrEnter, Sub(sKey) If UCase(sKey) = "CR" Then RunKey("XSBZ")
+                    AddHandler oQuick.Controls.Find("labQuit", True)(0).Click, Sub(o, e) RunKey("QXXS")
                     Controls.Add(oQuick)
                 End If
                 oQuick.Show()
@@ -80,8 +83,9 @@ Partial Public Class MainForm
         End If
         Dim t = Sale.getFilldataTable(XsUse.Ny, "SKY", "JE", XsUse.Skj, XsUse.Sky)
         If t Is Nothing Then Return
-        Using f As New Form With {.Text = "充值记录 " & XsUse.Ny, .Size = New Size(900, 500), .StartPosition = FormStartPosition.CenterParent}
-            f.Controls.Add(New DataGridView With {.Dock = DockStyle.Fill, .DataSource = t, .ReadOnly = True})
+        Using f As New Form With {.Text = "充值记录 " & XsUse.Ny, .Size = New Size(900, 500), .StartPosition = FormStartPosition.CenterParent, .KeyPreview = True}
+            f.Controls.Add(New DataGridView With {.Dock = DockStyle.Fill, .DataSource = t, .ReadOnly = True, .AllowUserToAddRows = False})
+            AddHandler f.KeyDown, Sub(o, e) If e.KeyCode = Keys.Escape Then f.Close()
             f.ShowDialog(Me)
         End Using
     End Sub
