@@ -43,15 +43,21 @@ Partial Public Class MainForm
         TextInput.Font = New Font(Font.FontFamily, 14)
         LabDisplay.Dock = DockStyle.Fill
         pBottom.Controls.AddRange({LabDisplay, TextInput})
-        Right.Dock = DockStyle.Right
+        Dim pRight As New Panel With {.Dock = DockStyle.Right, .Width = Right.Width}
+        Right.Dock = DockStyle.Fill
+        pRight.Controls.Add(Right)
         Cx.Dock = DockStyle.Bottom
         Cx.Height = 120
         Cx.oParent = New Panel
         View.Dock = DockStyle.Fill
         oJzOk.Visible = False
-        Controls.AddRange({oJzOk, View, Cx, Right, pBottom})
+        Controls.AddRange({oJzOk, View, Cx, pRight, pBottom})
+        ' The quick-sale tiles open their form over the right panel and type into the input.
+        Right._ParentRight = pRight
+        Right._TextBox = TextInput
         Right.SetValue(XsUse)
         Right.ShowClickPara()
+        Right.InitQuickSale()
     End Sub
 
     Private Sub MainForm_Shown(sender As Object, e As EventArgs) Handles Me.Shown
