@@ -18,7 +18,8 @@ Public Module XsClassTools
 	Public Declare Function ReleaseCapture Lib "user32.dll" () As Boolean
 
 	Public Sub DropForm_No_Title(ByVal ptr_Handle As IntPtr)
-
+		' user32 is Windows' own: elsewhere (Mono) the dialog is not dragged.
+		If Environment.OSVersion.Platform <> PlatformID.Win32NT Then Exit Sub
 		ReleaseCapture()
 		' ReleaseCapture must come first so the mouse is freed for the move. SC_MOVE + HTCAPTION
 		' (&HF012) then starts a move as if the caption bar were dragged, which lets a window with
