@@ -11,6 +11,7 @@ Imports DbFactory
 Public Class GlobalSaleS
     Public Event StartCx(ByVal oCxList As List(Of seaPosTableInfo.CanSelectInfo))
     Public Delegate Function D_GetGlobalSelect(ByVal oCxs As GlobalSaleItem) As List(Of seaPosTableInfo.CanSelectInfo)
+    <Xml.Serialization.XmlIgnore()>
     Public GetGlobalSelect As D_GetGlobalSelect = Nothing
     Public Delegate Function D_GetXsIndex(ByVal oXsItem As XsItemInfo) As Integer
 
@@ -408,6 +409,7 @@ Public Class GlobalSaleS
             _JzGroup = value
         End Set
     End Property
+    <Xml.Serialization.XmlIgnore()>
     Public GetXsIndex As D_GetXsIndex = Nothing
 
     Public Sub SaveToFile(ByVal sFile As String, ByVal sMode As String)

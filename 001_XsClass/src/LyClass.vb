@@ -17,8 +17,8 @@
     Public TcSpId As String = ""
 
     <NonSerialized()> Private _VipListItem As VipTableInfo.Yw_ListsInfo = Nothing
-    <NonSerialized()> Public getChangeSPList As D_GetChangeSPList
-    <NonSerialized()> Public DgetTcJe As DD_GetTcJe
+    <NonSerialized(), Xml.Serialization.XmlIgnore()> Public getChangeSPList As D_GetChangeSPList
+    <NonSerialized(), Xml.Serialization.XmlIgnore()> Public DgetTcJe As DD_GetTcJe
     ''' <summary>
     ''' Deep copy through an in-memory binary round trip. A caller must call setVipItem and
     ''' reassign getChangeSPList and DgetTcJe on the copy before using the members that depend

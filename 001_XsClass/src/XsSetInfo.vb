@@ -391,7 +391,9 @@ Partial Public Class XsSetInfo
 
     Private _JzError As String
 
+    <XmlIgnore>
     Public Acc As DbFactory.DbFactory
+    <XmlIgnore>
     Public AccXs As DbFactory.DbFactory
     Public sMode As String
 
@@ -481,7 +483,9 @@ Partial Public Class XsSetInfo
     Private _XsMode As UiMode
     Private _mRightMode As _RightMode
 
+    <XmlIgnore>
     Public GetPassword As D_GetPassWord
+    <XmlIgnore>
     Public GetCardId As D_GetCardId
     Public XjOk As Boolean
 
@@ -496,10 +500,12 @@ Partial Public Class XsSetInfo
     Private _HaveVipJz As Boolean
 
     Private _isDelOk As Boolean = True
+    <XmlIgnore>
     Public getPlatBySpxx As D_getPlatformValueBySpxx
 
     Public Event ShowVipForm As ShowVipFormEventHandler
     Public Event ShowVipFormFix As ShowVipFormFixEventHandler
+    <XmlIgnore>
     Public D_ShowVipJfDh As DD_ShowVipJfDh
 
     Public Event ShowSeekVip As ShowSeekVipEventHandler

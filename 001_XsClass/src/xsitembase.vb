@@ -32,6 +32,7 @@ Imports MicrocodeShared
         End Set
     End Property
     Public Delegate Function DD_GetValues(ByVal sBz As String) As Object
+    <Xml.Serialization.XmlIgnore()>
     Public D_GetValues As DD_GetValues = Nothing
     Property NowLyclass() As LyClass
         Get

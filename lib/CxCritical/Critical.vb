@@ -21,6 +21,10 @@ Public Class Critical
     Private ReadOnly _Sl As New Dictionary(Of String, Decimal)(StringComparer.OrdinalIgnoreCase)
     Private ReadOnly _Ok As New Dictionary(Of String, Decimal)(StringComparer.OrdinalIgnoreCase)
 
+    ''' <summary>For XmlSerializer (XsSetInfo.WriteCx/LoadCx).</summary>
+    Public Sub New()
+    End Sub
+
     Friend Sub New(oCst0 As cst0Info, oCst1 As IEnumerable(Of cst1Info), oParent As Criticals)
         Cst0 = oCst0 : Parent = oParent
         Cst1.AddRange(oCst1)
