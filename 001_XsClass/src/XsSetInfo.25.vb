@@ -500,6 +500,7 @@ Partial Public Class XsSetInfo
                     ' longmc and dw keep their earlier text.
                     sInfo.XjZk.xsdj.value = Val(nValue)
                     XjZkEndChange("CHG", sInfo)
+                    EndChange("CHANGE")
                     Exit Sub
                 End If
             Next

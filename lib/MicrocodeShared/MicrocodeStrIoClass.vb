@@ -19,6 +19,7 @@ Public Class MicrocodeStrIoClass
 
         ''' <summary>Sets sKey=sValue in [sSection] of sFile; the key, section and file are made when missing.</summary>
         Public Shared Sub WIni(ByVal sFile As String, ByVal sSection As String, ByVal sKey As String, ByVal sValue As String)
+            SyncLock Ini.FileLock
             Dim lines = Ini.ReadLines(sFile)
             Dim sLine As String = sKey & "=" & sValue
             Dim i = Ini.FindKey(lines, sSection, sKey)
@@ -39,6 +40,7 @@ Public Class MicrocodeStrIoClass
                 End If
             End If
             File.WriteAllLines(sFile, lines.ToArray, New UTF8Encoding(False))
+            End SyncLock
         End Sub
 
         ''' <summary>Left-pads sText with sChar to nLen characters; longer text is kept whole.</summary>
@@ -121,9 +123,13 @@ Public Class MicrocodeStrIoClass
             Return r
         End Function
 
+        ''' <summary>One reader or writer at a time: the sale's INI files are shared by every sale object.</summary>
+        Friend Shared ReadOnly FileLock As New Object
         Friend Shared Function ReadLines(ByVal sFile As String) As List(Of String)
-            If Not File.Exists(sFile) Then Return New List(Of String)
-            Return New List(Of String)(File.ReadAllLines(sFile, Encoding.UTF8))
+            SyncLock FileLock
+                If Not File.Exists(sFile) Then Return New List(Of String)
+                Return New List(Of String)(File.ReadAllLines(sFile, Encoding.UTF8))
+            End SyncLock
         End Function
 
         ''' <summary>Key name of a "key=value" line; "" for blank, comment (;) and section lines.</summary>
