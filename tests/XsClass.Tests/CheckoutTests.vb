@@ -186,6 +186,19 @@ Public Class CheckoutTests
     End Sub
 
     <Fact>
+    Public Sub ChangePasswordDialogReturnsNewPassword()
+        Using f As New frmChgPassWord With {.sOldPassword = "111"}
+            f.SetValue("修改会员密码")
+            f.Show()
+            Ctl(f, "textPassword").Text = "111"
+            Ctl(f, "text_PasswordNew").Text = "222"
+            Ctl(f, "text_PasswordNewTow").Text = "222"
+            CType(Ctl(f, "buttYes"), Button).PerformClick()
+            Assert.Equal("222", f.sPassWord)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub InputDialogReturnsNumberOrCancel()
         Using f As New frmSr With {._show = "充值金额"}
             f.setValue()
