@@ -20,6 +20,7 @@ Public Class SessionTests
 
     ''' <summary>Runs a test that writes the shared Sale.Ini, then puts the file back.</summary>
     Private Shared Sub KeepSaleIni(ByVal a As Action)
+        NewTill() ' the first till puts Sale.Ini in place
         Dim sOld = IO.File.ReadAllText(SaleIni)
         Try
             a()
