@@ -1,0 +1,243 @@
+Imports XsClass
+Imports System.Windows.Forms
+Imports MicrocodeShared.MicrocodeStrIoClass
+
+''' <summary>Jobs through the main window as a cashier runs them: keys, typed text and the dialogs they open, answered headless.</summary>
+Public Class ScreenTests
+    Implements IDisposable
+    Private Const A = "00000001", B = "00000002", C = "00000003"
+    Private Forms As New List(Of Form)
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Forms.ForEach(Sub(f) f.Dispose())
+    End Sub
+
+    ''' <summary>The main window over fresh stores, shown, with A (10.00), B (6.00) and C (4.00).</summary>
+    Private Function NewForm() As Pos.MainForm
+        Dim sBase = IO.Path.Combine(IO.Path.GetTempPath(), "PosTest_" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(IO.Path.Combine(sBase, "Setup"))
+        For Each s In IO.Directory.GetFiles(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Setup"))
+            IO.File.Copy(s, IO.Path.Combine(sBase, "Setup", IO.Path.GetFileName(s)))
+        Next
+        Dim f As New Pos.MainForm(sBase)
+        Forms.Add(f)
+        f.Show()
+        Application.DoEvents()
+        AddGoods(f.oTill, A, "6900000000011", "甲", 10D)
+        AddGoods(f.oTill, B, "6900000000028", "乙", 6D)
+        AddGoods(f.oTill, C, "6900000000035", "丙", 4D)
+        Return f
+    End Function
+
+    ''' <summary>Types the text into the input box and presses the key.</summary>
+    Private Shared Sub Key(f As Pos.MainForm, sId As String, Optional sText As String = "")
+        f.TextInput.Text = sText
+        f.RunKey(sId)
+    End Sub
+
+    ''' <summary>Calls a protected member of a control (its key or mouse handling) as Windows would.</summary>
+    Private Shared Function Raise(o As Object, sName As String, ParamArray a() As Object) As Object
+        Return o.GetType.GetMethod(sName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(o, a)
+    End Function
+
+    Private Shared Sub Press(f As Form, ParamArray k() As Keys)
+        For Each x In k
+            Raise(f, "ProcessCmdKey", New Message, x)
+        Next
+    End Sub
+
+    Private Shared Function Find(f As Control, sName As String) As Control
+        Return f.Controls.Find(sName, True)(0)
+    End Function
+
+    ''' <summary>Texts of the message boxes answered.</summary>
+    Private Shared Boxes As New List(Of String)
+
+    ''' <summary>Answers each dialog named in the map once its answer returns True (after the key it runs);
+    ''' message boxes are answered with their first button (Yes/OK) and their texts kept.</summary>
+    Private Shared Function Answering(ParamArray a() As KeyValuePair(Of String, Func(Of Form, Boolean))) As Timer
+        Dim tm As New Timer With {.Interval = 150}
+        Dim done As New HashSet(Of Form)
+        AddHandler tm.Tick, Sub()
+                                For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible AndAlso Not done.Contains(x)).ToList
+                                    If f.GetType.Name.Contains("MessageBox") Then
+                                        done.Add(f)
+                                        Boxes.AddRange(f.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(f))))
+                                        Dim oYes = f.Controls.OfType(Of Button).FirstOrDefault ' Yes or OK comes first
+                                        f.BeginInvoke(Sub() If oYes IsNot Nothing Then oYes.PerformClick() Else f.Close())
+                                    Else
+                                        Dim p = a.FirstOrDefault(Function(x) x.Key = f.GetType.Name)
+                                        If p.Value IsNot Nothing Then
+                                            done.Add(f)
+                                            f.BeginInvoke(Sub() If Not p.Value(f) Then done.Remove(f))
+                                        End If
+                                    End If
+                                Next
+                            End Sub
+        tm.Start()
+        Return tm
+    End Function
+
+    Private Shared Function Answer(sForm As String, fn As Func(Of Form, Boolean)) As KeyValuePair(Of String, Func(Of Form, Boolean))
+        Return New KeyValuePair(Of String, Func(Of Form, Boolean))(sForm, fn)
+    End Function
+
+    ''' <summary>frmScanVip: the card id typed into its box, then Enter.</summary>
+    Private Shared Function Scan(sId As String) As KeyValuePair(Of String, Func(Of Form, Boolean))
+        Return Answer("frmScanVip", Function(f)
+                                        Find(f, "textId").Text = sId
+                                        Raise(f, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+                                        Return True
+                                    End Function)
+    End Function
+
+    ''' <summary>A picker (SelectZs/SelectGlobalZs/SelectCx): the keys, then Enter.</summary>
+    Private Shared Function Pick(sForm As String, ParamArray k() As Keys) As KeyValuePair(Of String, Func(Of Form, Boolean))
+        Return Answer(sForm, Function(f)
+                                 Press(f, k.Concat({Keys.Enter}).ToArray)
+                                 Return True
+                             End Function)
+    End Function
+
+    ''' <summary>Runs SQL on the head-office stand-in's own file (as MemberTests does); returns the first value.</summary>
+    Private Shared Function Hq(ByVal t As Pos.Till, ByVal sSql As String, ParamArray a() As Object) As Object
+        Call New GetWcfDataSet.AccWcfData(t.Para.WcfSetupFile).RunOneOnev2("select 1", "")
+        Using cn = CType(Activator.CreateInstance(Type.GetType("Mono.Data.Sqlite.SqliteConnection, Mono.Data.Sqlite, Version=4.0.0.0, Culture=neutral, PublicKeyToken=0738eb9f132ed756")), IDbConnection)
+            cn.ConnectionString = "Data Source=" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, GetS.RIni(t.Para.WcfSetupFile, "Wcf", "DbFile", "Wcf.db"))
+            cn.Open()
+            Using c = cn.CreateCommand
+                c.CommandText = sSql
+                For i = 0 To a.Length - 1
+                    Dim p = c.CreateParameter
+                    p.ParameterName = "@p" & i : p.Value = a(i)
+                    c.Parameters.Add(p)
+                Next
+                Return c.ExecuteScalar
+            End Using
+        End Using
+    End Function
+
+    ''' <summary>A card in its own business group with one rule; 100 points.</summary>
+    Private Shared Function NewCard(t As Pos.Till, sType As String, sField As String, sMain As String) As String
+        Dim sId = "C" & Guid.NewGuid.ToString("N").Substring(0, 12)
+        Hq(t, "insert into card(id,mid,mc,pid,jfds) values(@p0,@p0,'张三',@p0,100); insert into yw_group values(@p0,'金卡');" &
+              "insert into yw_lists(id,pid,type,valuefield,valuemain) values(@p0||'L',@p0,@p1,@p2,@p3)", sId, sType, sField, sMain)
+        Return sId
+    End Function
+
+    Private Shared Function Lines(f As Pos.MainForm) As String
+        Return String.Join(",", f.Sale.XsItems.Select(Function(x) x.Xs.spno.value & ":" & CDec(x.Xs.xsje.value)))
+    End Function
+
+    ''' <summary>Enter sells the typed barcode onto the screen; subtotal, cash and JZOK show the finished
+    ''' sale until the next key clears it.</summary>
+    <Fact>
+    Public Sub TypedBarcodeSellsAndCheckoutShowsUntilNextKey()
+        Dim f = NewForm()
+        Key(f, "XS", "6900000000011")
+        Key(f, "XS", "6900000000028")
+        Assert.Equal(2, f.View.ISaleI.Items.OfType(Of MiraVan.SaleItemGroup).Count)
+        Assert.Equal(16D, f.View.oSaleTotal.Xsje)
+        Key(f, "XJ")
+        Key(f, "XJJZ", "20")
+        Key(f, "JZOK")
+        Assert.True(f.oJzOk.Visible)
+        Assert.Equal(16D, f.oJzOk.Xsje)
+        Assert.Equal(20D, f.oJzOk.Skje)
+        Key(f, "XS", "6900000000035")
+        Assert.False(f.oJzOk.Visible)
+        Assert.Equal(C & ":4", Lines(f))
+        Assert.Equal(1, f.View.ISaleI.Items.Count)
+    End Sub
+
+    ''' <summary>HY_SK opens frmScanVip; the card typed there gives the line its member price.</summary>
+    <Fact>
+    Public Sub ScannedCardGivesMemberPrice()
+        Dim f = NewForm()
+        f.oTill.Acc.RunSqlIud("update sc0 set hyj=8 where spno='" & A & "'")
+        Key(f, "XS", A)
+        Dim sId = NewCard(f.oTill, "价格", "hyj", "")
+        Using Answering(Scan(sId))
+            Key(f, "HY_SK")
+        End Using
+        Assert.Equal("刷卡成功!", f.XsUse.DisplayText)
+        Assert.Equal(A & ":8", Lines(f))
+    End Sub
+
+    Private Shared Sub Rule(f As Pos.MainForm, sId As String, sMode As String, sSpz0 As String, nDj As Decimal, sSpz1 As String, nSelect As Integer)
+        f.oTill.Acc.RunSqlIud("insert into cst0 (id,subject,cxmode,no1,ny1,ny2,time1,time2,spz,isonce,cxsl,je,dj,selectrow,selectspz) values " &
+                              "('" & sId & "','t','" & sMode & "','ALL','2000-01-01','2099-12-31','00:00:00','23:59:59','" & sSpz0 & "','N',0,0," & nDj & ",1,1)")
+        If sSpz1 <> "" Then f.oTill.Acc.RunSqlIud("insert into cst1 (id,typename,spz,isonce,ifmustselect,other1,cxsl,je,selectnum) values ('" & sId & "','','" & sSpz1 & "','N','N','',0,0," & nSelect & ")")
+    End Sub
+
+    ''' <summary>A gift of one of two items is chosen in SelectZs (the last, C); two promotions for one
+    ''' item are chosen between in SelectCx (the second).</summary>
+    <Fact>
+    Public Sub PromotionChoicesAreAnsweredInTheirDialogs()
+        Dim f = NewForm()
+        Rule(f, "C1", "赠送", "1*" & A, 0, B & "," & C, 1)
+        Using Answering(Pick("SelectZs", Keys.Add))
+            Key(f, "XS", A)
+        End Using
+        Assert.Equal(A & ":10," & C & ":0", Lines(f))
+        Dim g = NewForm()
+        Rule(g, "C1", "本身降价", B, 5, "", 0)
+        Rule(g, "C2", "本身降价", B, 4, "", 0)
+        Using Answering(Pick("SelectCx", Keys.Right))
+            Key(g, "XS", B)
+        End Using
+        Assert.Equal(B & ":4", Lines(g))
+    End Sub
+
+    ''' <summary>XJ offers the whole-order gifts in SelectGlobalZs; the chosen one (the last, B at 1.00) is added.</summary>
+    <Fact>
+    Public Sub WholeOrderGiftIsChosenAtSubtotal()
+        Dim f = NewForm()
+        Dim t = f.oTill
+        t.Acc.RunSqlIud("insert into csta0 (id,subject,cxmode,no1,ny1,ny2,time1,time2,spz,tjtype,tabletype,repeat,guid,je,dj,selectrow) values " &
+                        "('G1','t','ALL','ALL','2000-01-01','2099-12-31','00:00:00','23:59:59','ALL','数量','','Y','a1b2',2,0,1)")
+        For Each r In {"'1*" & A & "',0", "'1*" & B & "',1"}
+            t.Acc.RunSqlIud("insert into csta1 (id,typename,idsp,lw,spz,isonce,ifmustselect,other1,je,selectnum) values ('G1','赠送:赠送','ALL',''," & r.Split(","c)(0) & ",'N','N',''," & r.Split(","c)(1) & ",1)")
+        Next
+        f.Sale.GlobalSale.SetDataTableV2(t.Acc.GetDataTable("select * from csta0", "csta0"), t.Acc.GetDataTable("select * from csta1", "csta1"))
+        Key(f, "XS", A)
+        Key(f, "XS", A)
+        Using Answering(Pick("SelectGlobalZs", Keys.Add))
+            Key(f, "XJ")
+        End Using
+        Assert.Equal(A & ":10," & A & ":10," & B & ":1", Lines(f))
+    End Sub
+
+    ''' <summary>HY_DH: the card is scanned, one unit of the catalogue item is added (+) and submitted (Y, confirmed).</summary>
+    <Fact>
+    Public Sub PointsRedeemedInTheRedemptionDialog()
+        Dim f = NewForm()
+        Dim sId = NewCard(f.oTill, "积分", "10", "1")
+        Dim sSpno = "J" & sId
+        Hq(f.oTill, "insert into jfdh(onlyid,parentid,spno,longmc,dssl,jg) values(@p0,'G1',@p0,'雨伞',5,30)", sSpno)
+        Dim dh = Answer("frmVipDh", Function(d)
+                                        If Not Find(d, "labMid").Text.Contains(sId) Then Return False
+                                        Press(d, Keys.Add, Keys.Y)
+                                        Return True
+                                    End Function)
+        Using Answering(Scan(sId), dh)
+            Key(f, "HY_DH")
+        End Using
+        Assert.Equal(70D, CDec(Hq(f.oTill, "select jfds from card where id=@p0", sId)))
+        Assert.Equal(4D, CDec(Hq(f.oTill, "select dssl from jfdh where onlyid=@p0", sSpno)))
+        Assert.Contains("★兑换成功★", Boxes)
+    End Sub
+
+    ''' <summary>QT_QUICK opens the touch keys; the cash tile pays with the typed amount.</summary>
+    <Fact>
+    Public Sub TouchKeyRunsItsJob()
+        Dim f = NewForm()
+        Key(f, "XS", A)
+        Key(f, "QT_QUICK")
+        Dim q = f.Controls.OfType(Of MiraVan.frmQuickSl).Single
+        Application.DoEvents()
+        f.TextInput.Text = "10"
+        Raise(Find(q, "Item0"), "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+        Assert.Equal("XJJZ:10", String.Join(",", f.Sale.XsFkItems.Select(Function(x) x.Xsfk.fkid.value & ":" & CDec(x.Xsfk.fkje.value))))
+    End Sub
+End Class
