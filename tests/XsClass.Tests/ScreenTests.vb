@@ -214,6 +214,7 @@ Public Class ScreenTests
         Dim f = NewForm()
         Dim sId = NewCard(f.oTill, "积分", "10", "1")
         Dim sSpno = "J" & sId
+        Hq(f.oTill, "delete from jfdh") ' the catalogue shows this item alone, first
         Hq(f.oTill, "insert into jfdh(onlyid,parentid,spno,longmc,dssl,jg) values(@p0,'G1',@p0,'雨伞',5,30)", sSpno)
         Dim dh = Answer("frmVipDh", Function(d)
                                         If Not Find(d, "labMid").Text.Contains(sId) Then Return False
