@@ -99,24 +99,6 @@ Public Class ScreenTests
                              End Function)
     End Function
 
-    ''' <summary>Runs SQL on the head-office stand-in's own file (as MemberTests does); returns the first value.</summary>
-    Private Shared Function Hq(ByVal t As Pos.Till, ByVal sSql As String, ParamArray a() As Object) As Object
-        Call New GetWcfDataSet.AccWcfData(t.Para.WcfSetupFile).RunOneOnev2("select 1", "")
-        Using cn = CType(Activator.CreateInstance(Type.GetType("Mono.Data.Sqlite.SqliteConnection, Mono.Data.Sqlite, Version=4.0.0.0, Culture=neutral, PublicKeyToken=0738eb9f132ed756")), IDbConnection)
-            cn.ConnectionString = "Data Source=" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, GetS.RIni(t.Para.WcfSetupFile, "Wcf", "DbFile", "Wcf.db"))
-            cn.Open()
-            Using c = cn.CreateCommand
-                c.CommandText = sSql
-                For i = 0 To a.Length - 1
-                    Dim p = c.CreateParameter
-                    p.ParameterName = "@p" & i : p.Value = a(i)
-                    c.Parameters.Add(p)
-                Next
-                Return c.ExecuteScalar
-            End Using
-        End Using
-    End Function
-
     ''' <summary>A card in its own business group with one rule; 100 points.</summary>
     Private Shared Function NewCard(t As Pos.Till, sType As String, sField As String, sMain As String) As String
         Dim sId = "C" & Guid.NewGuid.ToString("N").Substring(0, 12)

@@ -23,4 +23,23 @@ Public Module TestTill
         oTill.Sale.XsUse.Text = sCode
         Return oTill.Sale.AddSp()
     End Function
+
+    ''' <summary>Runs SQL on the head-office stand-in's own file (Wcf.Ini DbFile); returns the first value.</summary>
+    Public Function Hq(ByVal t As Pos.Till, ByVal sSql As String, ParamArray a() As Object) As Object
+        Call New GetWcfDataSet.AccWcfData(t.Para.WcfSetupFile).RunOneOnev2("select 1", "") ' creates the file when missing
+        Using cn = CType(Activator.CreateInstance(Type.GetType("Mono.Data.Sqlite.SqliteConnection, Mono.Data.Sqlite, Version=4.0.0.0, Culture=neutral, PublicKeyToken=0738eb9f132ed756")), IDbConnection)
+            cn.ConnectionString = "Data Source=" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, MicrocodeShared.MicrocodeStrIoClass.GetS.RIni(t.Para.WcfSetupFile, "Wcf", "DbFile", "Wcf.db"))
+            cn.Open()
+            Using c = cn.CreateCommand
+                c.CommandText = sSql
+                For i = 0 To a.Length - 1
+                    Dim p = c.CreateParameter
+                    p.ParameterName = "@p" & i : p.Value = a(i)
+                    c.Parameters.Add(p)
+                Next
+                Return c.ExecuteScalar
+            End Using
+        End Using
+    End Function
+
 End Module
