@@ -18,6 +18,7 @@ Public Module XsClassTools
 	Public Declare Function ReleaseCapture Lib "user32.dll" () As Boolean
 
 	Public Sub DropForm_No_Title(ByVal ptr_Handle As IntPtr)
+
 		' user32 is Windows' own: elsewhere (Mono) the dialog is not dragged.
 		If Environment.OSVersion.Platform <> PlatformID.Win32NT Then Exit Sub
 		ReleaseCapture()

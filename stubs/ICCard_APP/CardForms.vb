@@ -146,12 +146,7 @@ Public Class frm_Update_OtherM1
     End Function
 End Class
 
+''' <summary>The old 4442 card's upgrade: the same rewrite as frm_Update_OtherM1.</summary>
 Public Class frmOldConvertToNewV1
-    Inherits ICCardForm
-    Public Delegate Function dd_ConvertOK(oIC As ICProperty) As String
-    Public Property d_ConvertOK As dd_ConvertOK
-
-    Protected Overrides Function Work(d As Dictionary(Of String, String)) As String
-        Return Convert(d, AddressOf d_ConvertOK.Invoke)
-    End Function
+    Inherits frm_Update_OtherM1
 End Class
