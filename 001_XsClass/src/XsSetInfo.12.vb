@@ -242,7 +242,6 @@ Partial Public Class XsSetInfo
                 ' With no payments yet, anything left over in "Code" mode is cleared first.
                 If XsFkItems.Count <= 0 Then   '09-08
                     DeleteAllXsfk("Code")
-                    DeleteXsfk("Code")
                 End If
                 ' 3PAY does not set the mode here; it is set further down, once the wallet type is
                 ' known.

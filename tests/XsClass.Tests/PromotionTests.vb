@@ -133,4 +133,20 @@ Public Class PromotionTests
         Assert.Equal(B, t.Sale.XsItems(2).Xs.spno.value)
         Assert.Equal(1D, CDec(t.Sale.XsItems(2).Xs.xsje.value))
     End Sub
+
+    ''' <summary>E3: the gift chosen at XJ stays through the first payment and is written with the sale.</summary>
+    <Fact>
+    Public Sub WholeOrderChoiceKeptThroughPayment()
+        Dim t = GlobalTill("金额", 20, "'金额优惠','ALL','','','N','N','',5", "'赠送:赠送','ALL','','1*" & B & "','N','N','',1")
+        Sell(t, A)
+        Sell(t, A)
+        t.Run("XJ")
+        t.Sale.XsUse.Text = "100"
+        t.Run("XJJZ")
+        Assert.DoesNotContain("没有付款信息", t.Sale.XsUse.DisplayText)
+        t.Run("JZOK")
+        t.AccXs.SetMode(IAccSqliteInterFace.E_SetMode.Xs)
+        Dim d = t.AccXs.GetDataTable("select bz, spno, xsje from xs order by rowid", "xs")
+        Assert.Equal("销售:" & A & ":10|销售:" & A & ":10|赠送:" & B & ":1|XJZK:GloBalSale:0", String.Join("|", d.Rows.Cast(Of DataRow).Select(Function(r) r(0) & ":" & r(1) & ":" & CDec(r(2)))))
+    End Sub
 End Class
