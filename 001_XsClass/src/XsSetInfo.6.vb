@@ -172,11 +172,11 @@ Partial Class XsSetInfo
         Dim oCstXjZkOld As XjZkItemInfo = tes(0)
 
 
-        ' A fixed-amount discount goes into both zkje and xsje. Any other discount keeps its rate
-        ' in xsdj and its condition amount in dcje1.
+        ' A fixed-amount discount goes into both zkje and xsje, negative as it lowers the total. Any
+        ' other discount keeps its rate in xsdj and its condition amount in dcje1.
         If UCase(sCxBz) = "金额优惠" Then
-            oCstXjZkOld.XjZk.zkje.value = nJeZk
-            oCstXjZkOld.XjZk.xsje.value = nJeZk
+            oCstXjZkOld.XjZk.zkje.value = -nJeZk
+            oCstXjZkOld.XjZk.xsje.value = -nJeZk
         Else
             oCstXjZkOld.XjZk.xsdj.value = nJeZk
             oCstXjZkOld.XjZk.spgg.value = sCxBz

@@ -113,7 +113,7 @@ Public Class PromotionTests
 
     <Fact>
     Public Sub WholeOrderAmountOff()
-        Dim t = GlobalTill("金额", 20, "'金额优惠','ALL','','','N','N','',-5")
+        Dim t = GlobalTill("金额", 20, "'金额优惠','ALL','','','N','N','',5")
         Sell(t, A)
         Assert.Equal("(够20.00)促销", t.Sale.XjZkItems(0).XjZk.mc.value)
         t.Sale.GlobalSale.GlobalJz()
