@@ -193,6 +193,7 @@ Partial Public Class XsSetInfo : Implements IDisposable
             ss_xsj = Math.Round(ss_xsj, 1)
             oXsInfo.Xs.xsdj.value = ss_xsj
             oXsInfo.Xs.dcsm2.value = "*百分比售价:" + ss_xsj.ToString
+            ss_xsj -= oXsInfo.Xs.lsj.value
         End If
         If ss_jemode = "JIX" Then
             ss_xsj = ss_je

@@ -93,6 +93,15 @@ Public Class PromotionTests
         Assert.Equal(6D, CDec(t.Sale.XsItems(1).Xs.xsje.value))
     End Sub
 
+    ''' <summary>E2: a BFB row prices the line at lsj times je (6.00 x 0.8).</summary>
+    <Fact>
+    Public Sub TimeSlotPercentPrice()
+        Dim t = CxTill()
+        t.Sale.cstTimeTab.Rows.Add("2000-01-01", "2099-12-31", "00:00:00", "23:59:59", B, "", "", "", "SPNO", "", "", "", "BFB", 0.8, 0)
+        Sell(t, B)
+        Assert.Equal(4.8D, CDec(t.Sale.XsItems(0).Xs.xsje.value))
+    End Sub
+
     ''' <summary>E3: whole-order rule from csta0/csta1 (set as the start should); checkout (GlobalJz) applies it
     ''' only once the order reaches its threshold; sRows: the csta1 rows (a gift is chosen through GetGlobalSelect).</summary>
     Private Function GlobalTill(sTjtype As String, nJe As Decimal, ParamArray sRows() As String) As Pos.Till
