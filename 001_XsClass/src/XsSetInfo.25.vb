@@ -496,9 +496,11 @@ Partial Public Class XsSetInfo
             ' each kind exists while dIsOnly is True.
             For Each sInfo As XjZkItemInfo In XjZkItems
                 If UCase(sInfo.XjZk.spno.value) = UCase(sZkId.ToString) Then
-                    ' On a match, only xsdj is overwritten and the method leaves at once. mc,
-                    ' longmc and dw keep their earlier text.
+                    ' On a match, xsdj is overwritten and zkje cleared, so the amount is worked out
+                    ' again from the new rate, and the method leaves at once. mc, longmc and dw keep
+                    ' their earlier text.
                     sInfo.XjZk.xsdj.value = Val(nValue)
+                    sInfo.XjZk.zkje.value = 0
                     XjZkEndChange("CHG", sInfo)
                     EndChange("CHANGE")
                     Exit Sub

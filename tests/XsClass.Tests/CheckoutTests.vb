@@ -72,6 +72,15 @@ Public Class CheckoutTests
     End Sub
 
     <Fact>
+    Public Sub SubtotalPercentDiscountReplaced()
+        Dim t = Till("00000001")
+        Key(t, "XJ")
+        Key(t, "ZKXJ_BFB", "90")
+        Key(t, "ZKXJ_BFB", "80")
+        Assert.Equal(8D, t.Sale.Hjje(XsSetInfo.HjMode.XS))
+    End Sub
+
+    <Fact>
     Public Sub RoundOffThenCancelLastSubtotalDiscount()
         Dim t = Till("00000002")
         Assert.Equal("没有可取消的总状态!!", Key(t, "ZKXJ_CANCXj"))
