@@ -117,8 +117,14 @@ Partial Public Class MainForm
         o.SetValue()
     End Sub
 
+    ''' <summary>The row of the line the sale dropped leaves the screen.</summary>
     Private Sub Sale_XsItemDeleted(ByVal sMode As String) Handles Sale.XsItemDeleted
-        View.RemoveItem()
+        For Each o As GroupTools.iGroupItem In View.ISaleI.Items
+            If TypeOf o Is SaleItemGroup AndAlso Not Sale.XsItems.Contains(CType(o, SaleItemGroup).oXsItem) Then
+                View.ISaleI.RemoveItem(o)
+                Exit For
+            End If
+        Next
         SelectNow()
     End Sub
 
@@ -161,28 +167,53 @@ Partial Public Class MainForm
 
     Private Sub Sale_EndChange(ByVal sMode As String) Handles Sale.EEndChange, Sale.FEndChange, Sale.EAllStateEndChange
         View.oSaleTotal.Xsje = Sale.Hjje(XsSetInfo.HjMode.XS)
-        View.oJzZq.Xsje = Sale.Hjje(XsSetInfo.HjMode.XS) + Sale.Hjje(XsSetInfo.HjMode.XJZK)
+        View.oJzZq.Xsje = Sale.Hjje(XsSetInfo.HjMode.XS)
         View.oJzZq.Skje = Sale.Hjje(XsSetInfo.HjMode.SK)
         View.oJzZq.Zqje = Sale.Hjje(XsSetInfo.HjMode.ZQ)
         View.oJzZq.ItemSetValue()
         If View.GetXsItem IsNot Nothing Then View.ReSetItemShow()
+        ' The subtotal bar and the discount tiles show the figures the change ended with.
+        For Each oXj As SaleXj In View.ISaleI.Items.OfType(Of SaleXj)()
+            oXj.XsJe = Sale.Hjje(XsSetInfo.HjMode.XS)
+            oXj.Zkje = Sale.Hjje(XsSetInfo.HjMode.XJZK)
+        Next
+        View.ReDrawXjzk()
     End Sub
 
     Private Sub Sale_AllStateEndDelete(ByVal sMode As String) Handles Sale.EAllStateEndDelete
         View.AllStateEndDelete(sMode)
     End Sub
 
+    ''' <summary>A subtotal discount added gets its tile, a deleted one loses it (the strip hides when
+    ''' empty); a changed one is redrawn when the change ends (Sale_EndChange).</summary>
     Private Sub Sale_XjZkEndChange(ByVal sMode As String, ByVal oChangeXj As XjZkItemInfo) Handles Sale.EXjZkEndChange
-        View.oXjzk.AddItems(oChangeXj, sMode)
-        View.ShowXj()
+        If sMode = "ADD" Then
+            View.oXjzk.AddItems(oChangeXj, sMode)
+            View.ShowXj()
+        ElseIf sMode = "DELETED" Then
+            View.RemoveXjzk(oChangeXj)
+        End If
     End Sub
 
-    Private Sub Sale_XjZkEndDeleteed(ByVal oDeleteXj As XjZkItemInfo, ByVal sMode As String) Handles Sale.EXjZkEndDeleteed
-        View.oXjzk.RemoveItem(oDeleteXj)
-        If View.oXjzk.GetCount <= 0 Then View.HideXj()
+    ''' <summary>A recalled sale: its lines, payments and subtotal discounts come back on the screen; the
+    ''' last line and payment are the current ones, as for an added line.</summary>
+    Private Sub Sale_LoadXsItemAll(ByVal sMode As String) Handles Sale.ELoadXsItemAll
+        For Each oXsItem As XsItemInfo In Sale.XsItems
+            oXsItem.Index = Sale.XsItems.IndexOf(oXsItem)
+            Sale.NowXs = oXsItem
+            Sale_XsItemAdded(oXsItem)
+        Next
+        For Each oXsFkItem As XsfkItemInfo In Sale.XsFkItems
+            Sale.NowXsfk = oXsFkItem
+            Sale_XsFkItemAdded(oXsFkItem)
+        Next
+        View.LoadAllXjzk(Sale.XjZkItems, "SALE")
+        If View.oXjzk.GetCount > 0 Then View.ShowXj()
     End Sub
 
     Private Sub Sale_ClearMe(ByVal sClear As String) Handles Sale._ClearMe
+        ' The totals of the emptied sale, for the EEndChange that follows.
+        Sale.JsXsHj()
         View.ClearMe()
         Cx.Clear()
         Right.SetValue(XsUse)
@@ -217,7 +248,13 @@ Partial Public Class MainForm
         View.ShowXx = sShow
     End Sub
 
+    ''' <summary>The clicked row (the row of the list holding the control clicked) is chosen before the list chooses it.</summary>
     Private Sub View_ItemClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles View.ItemClick
+        Dim oRow As Control = sender
+        Do Until TypeOf oRow Is GroupTools.iGroupItem AndAlso oRow.Parent Is View.ISaleI
+            oRow = oRow.Parent
+        Loop
+        View.SelectItem(oRow)
         SelectNow()
     End Sub
 

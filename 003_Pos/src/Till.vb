@@ -113,6 +113,8 @@ Public Class Till
                 Else
                     Dim sFile = sFiles.OrderBy(Function(f) IO.File.GetLastWriteTime(f)).Last
                     X.LoadFromFile(sFile, "QD")
+                    ' The recalled lines take the serial of the sale they now belong to.
+                    X.SyncHfSj()
                     IO.File.Delete(sFile)
                 End If
             Case "QT_RJ" : X.XsUse.JzOk(If(X.XsUse.Text = "", Format(Date.Now, "yyyy-MM-dd"), X.XsUse.Text))

@@ -223,4 +223,79 @@ Public Class ScreenTests
         Raise(Find(q, "Item0"), "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
         Assert.Equal("XJJZ:10", String.Join(",", f.Sale.XsFkItems.Select(Function(x) x.Xsfk.fkid.value & ":" & CDec(x.Xsfk.fkje.value))))
     End Sub
+
+    ''' <summary>The key after a finished sale clears it: the subtotal shows 0.00.</summary>
+    <Fact>
+    Public Sub ClearedSaleShowsZeroSubtotal()
+        Dim f = NewForm()
+        Key(f, "XS", A)
+        Key(f, "XJ")
+        Key(f, "XJJZ", "10")
+        Key(f, "JZOK")
+        Key(f, "XJ")
+        Assert.Equal(0D, f.View.oSaleTotal.Xsje)
+    End Sub
+
+    ''' <summary>A replaced subtotal discount keeps one tile; the subtotal bar follows it; cancelling it hides the strip.</summary>
+    <Fact>
+    Public Sub SubtotalDiscountStripAndBarFollowTheDiscounts()
+        Dim f = NewForm()
+        Key(f, "XS", A)
+        Key(f, "XJ")
+        Key(f, "ZKXJ_JE", "1.2")
+        Key(f, "ZKXJ_JE", "1.5")
+        Dim oXj = f.View.ISaleI.Items.OfType(Of MiraVan.SaleXj).Single
+        Assert.Equal(1, f.View.oXjzk.GetCount)
+        Assert.Equal({8.5D, -1.5D}, {oXj.XsJe, oXj.Zkje})
+        Key(f, "ZKXJ_CANCXJ")
+        Assert.Equal(0, f.View.oXjzk.GetCount)
+        Assert.False(Find(f.View, "pXj").Visible)
+        Assert.Equal({10D, 0D}, {oXj.XsJe, oXj.Zkje})
+    End Sub
+
+    ''' <summary>8.50 due after a 1.50 subtotal discount, 8.00 paid: the change panel shows 0.50 short.</summary>
+    <Fact>
+    Public Sub ChangePanelCountsTheSubtotalDiscountOnce()
+        Dim f = NewForm()
+        Key(f, "XS", A)
+        Key(f, "XJ")
+        Key(f, "ZKXJ_JE", "1.5")
+        Key(f, "XJJZ", "8")
+        Assert.Equal(-0.5D, f.View.oJzZq.Zqje)
+    End Sub
+
+    ''' <summary>A click on line 1, then Delete: the sale and the screen both drop line 1.</summary>
+    <Fact>
+    Public Sub DeleteWorksOnTheClickedLine()
+        Dim f = NewForm()
+        Key(f, "XS", A)
+        Key(f, "XS", B)
+        Raise(f.View.ISaleI.Items(0), "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+        Key(f, "QXXS")
+        Assert.Equal(B & ":6", Lines(f))
+        Assert.Same(f.Sale.XsItems(0), CType(f.View.ISaleI.Items.Single, MiraVan.SaleItemGroup).oXsItem)
+    End Sub
+
+    ''' <summary>A sale held at checkout with a payment, another sale finished, then Ctrl+R: the lines and the
+    ''' payment are back on the screen, the last line is current and the lines take the new serial.</summary>
+    <Fact>
+    Public Sub RecalledSaleShowsOnTheScreen()
+        Dim f = NewForm()
+        f.oTill.Para.XsDataPath = IO.Path.Combine(IO.Path.GetTempPath(), "PosHold_" & Guid.NewGuid.ToString("N"))
+        Key(f, "XS", A)
+        Key(f, "XS", B)
+        Key(f, "XJ")
+        Key(f, "XJJZ", "5")
+        Key(f, "QT_GD")
+        Key(f, "XS", C)
+        Key(f, "XJ")
+        Key(f, "XJJZ", "4")
+        Key(f, "JZOK")
+        Key(f, "QT_QD")
+        Assert.Equal(3, f.View.ISaleI.Items.Count)
+        Assert.Equal(1, f.View.JzList.Count)
+        Assert.Equal(16D, f.View.oSaleTotal.Xsje)
+        Assert.Same(f.Sale.XsItems(1), f.Sale.NowXs)
+        Assert.All(f.Sale.XsItems, Sub(x) Assert.Equal(f.XsUse.Lsh, x.Xs.lsh.value))
+    End Sub
 End Class
