@@ -92,6 +92,8 @@ Partial Public Class MainForm
         ElseIf Not RunScreenJob(sId) Then
             oTill.Run(sId)
         End If
+        ' The day close changes the date and serial the right panel shows.
+        If UCase(sId) = "QT_RJ" Then Right.SetValue(XsUse)
         TextInput.Focus()
     End Sub
 

@@ -115,7 +115,10 @@ Public Class Till
                     X.LoadFromFile(sFile, "QD")
                     IO.File.Delete(sFile)
                 End If
-            Case "QT_RJ" : X.XsUse.JzOk(If(X.XsUse.Text = "", Format(Date.Now, "yyyy-MM-dd"), X.XsUse.Text))
+            Case "QT_RJ"
+                X.XsUse.JzOk(If(X.XsUse.Text = "", Format(Date.Now, "yyyy-MM-dd"), X.XsUse.Text))
+                ' The session takes the new date and serial from Sale.Ini.
+                X.XsUse.LoadSale()
             Case "QT_BB" : X.DoReports()
             Case "QT_DC" : X.WriteCx(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, X.oId & ".xml"))
             Case Else : Return False

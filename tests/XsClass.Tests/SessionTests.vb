@@ -62,18 +62,25 @@ Public Class SessionTests
                     End Sub)
     End Sub
 
-    ' A3
+    ' A3: through the main window, as Ctrl+Shift+J runs it
     <Fact>
-    Public Sub DayCloseSetsDateAndRestartsSerial()
+    Public Sub DayCloseStartsTheNextSaleOnTheNewDate()
         KeepSaleIni(Sub()
-                        Dim t = NewTill()
-                        t.Sale.XsUse.Lsh = "57"
-                        t.Sale.XsUse.Text = "2030-01-02"
-                        t.Run("QT_RJ")
-                        Assert.Equal("2030-01-02", t.Sale.XsUse.Ny)
-                        Assert.Equal("2030-01-02", GetS.RIni(SaleIni, "PosPara", "jzrq", ""))
-                        t.Sale.XsUse.LoadSale()
-                        Assert.Equal("000001", t.Sale.XsUse.Lsh)
+                        Using f As New Pos.MainForm(Goods().Acc.Path)
+                            f.XsUse.Lsh = "2"
+                            f.TextInput.Text = "2026-12-20"
+                            f.RunKey("QT_RJ")
+                            Assert.StartsWith("结帐日期:2026-12-20", f.Right.Controls.Find("labNy", True)(0).Text)
+                            Assert.Equal("当前流水号:000001", f.Right.Controls.Find("labLsh", True)(0).Text)
+                            f.TextInput.Text = "00000001"
+                            f.RunKey("XS")
+                            f.RunKey("XJJZ")
+                            f.RunKey("JZOK")
+                            f.oTill.AccXs.SetMode(IAccSqliteInterFace.E_SetMode.Xs)
+                            Dim d As DataTable = f.oTill.AccXs.GetDataTable("select ny, lsh from xs", "xs")
+                            Assert.Equal({"2026-12-20", "000001"}, {d.Rows(0)("ny").ToString, d.Rows(0)("lsh").ToString})
+                            Assert.Equal("2", GetS.RIni(SaleIni, "PosPara", "lsh", ""))
+                        End Using
                     End Sub)
     End Sub
 
