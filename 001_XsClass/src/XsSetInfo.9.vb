@@ -274,6 +274,8 @@ Partial Public Class XsSetInfo
             End If
 
         Next
+        ' The points of the card's rule are worked out first; the dialog credits JfDs.
+        JsIC_JF(Xs_IC_Card)
         ' Balances before payment are saved now, because the dialog updates the card object.
         XsUse.VipJfQ = Xs_IC_Card.VipHy.Hy_data_TotalJf
         XsUse.VipNowJf = Xs_IC_Card.JfDs

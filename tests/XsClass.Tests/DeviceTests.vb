@@ -208,6 +208,20 @@ Public Class DeviceTests
     End Sub
 
     <Fact>
+    Public Sub IcCheckoutCreditsThePointsOfTheCardsRule()
+        Dim t = NewTill()
+        AddGoods(t, "00000001", "6901234567892", "面包", 8.5D, ",ifdel", ",'N'")
+        Sell(t, "00000001")
+        Dim f = Card(t, NewId, "vipIf_Hy=True", "Hy_info_ifJf=True", "Hy_Info_nJfSale=2", "Hy_Info_nJfDs=3", "Hy_data_TotalJf=50")
+        t.Run("IC_XS")
+        t.Run("XJJZ")
+        t.Run("JZOK")
+        Assert.Equal("62", CardValue(f, "Hy_data_TotalJf"))
+        Dim d = Rows(t, "select je, je1 from XsVipSub_u")
+        Assert.Equal({8.5D, 12D}, {CDec(d.Rows(0)("je")), CDec(d.Rows(0)("je1"))})
+    End Sub
+
+    <Fact>
     Public Sub IcUpgradeRewritesCardAndRecordsIt()
         Dim t = NewTill()
         Dim sId = NewId(), sShown = ""
