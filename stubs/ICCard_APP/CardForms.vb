@@ -99,7 +99,7 @@ Public Class frmScanICCard
         Me.dCheck = dCheck
     End Sub
 
-    ''' <summary>Reads the card; Buy debits XfJe and adds JfDs*JfBs points, IC_Fill adds Fillje/Filljf, IC_Sub_Jf debits Subje/Subjf.</summary>
+    ''' <summary>Reads the card; Buy debits XfJe and adds JfDs*JfBs points, IC_Fill adds Fillje/Filljf, IC_Sub_Jf takes Subjf points for Subje of stored value.</summary>
     Protected Overrides Function Work(d As Dictionary(Of String, String)) As String
         Dim oIc As ICProperty = ICMaker.TempIC_Property
         oIc._LastState = ICProperty.E_ReturnIsOK.NodNeed
@@ -115,7 +115,7 @@ Public Class frmScanICCard
         Select Case IC_Work_Type
             Case E_ICWorkType.Buy : nJe = -oIc.XfJe : nJf = If(oCard.VipHy.Hy_info_ifJf, oIc.JfDs * oIc.JfBs, 0)
             Case E_ICWorkType.IC_Fill : nJe = oIc.Fillje : nJf = oIc.Filljf
-            Case E_ICWorkType.IC_Sub_Jf : nJe = -oIc.Subje : nJf = -oIc.Subjf
+            Case E_ICWorkType.IC_Sub_Jf : nJe = oIc.Subje : nJf = -oIc.Subjf
         End Select
         If (nJe <> 0 OrElse nJf <> 0) AndAlso oIc.vipInfo.vipId <> "" AndAlso oIc.vipInfo.vipId <> oCard.vipInfo.vipId Then Return "此IC卡不是原来的卡"
         If dCheck IsNot Nothing Then

@@ -222,6 +222,25 @@ Public Class DeviceTests
     End Sub
 
     <Fact>
+    Public Sub IcPointsForStoredValueCreditTheCardAsTheHeadOffice()
+        Dim t = NewTill()
+        Dim sId = NewId()
+        Dim f = Card(t, sId, "Hy_data_TotalJf=100", "Cash_data_Syje=50")
+        Hq(t, "insert into card (id,mid,jfds,syje) values (@p0,@p0,100,50)", sId)
+        Dim oIc As New ICProperty
+        oIc.vipInfo.vipId = sId
+        Dim dTab As New DataTable(sId)
+        For Each c In {"parentid", "ctype", "spno", "longmc", "usesl", "usejf"}
+            dTab.Columns.Add(c)
+        Next
+        dTab.Rows.Add("P", "JE", "________", "积分转现金", "2", "20")
+        Assert.Equal("OK", t.Sale.VipSubJfdh_IC(oIc, 100, 20, 80, dTab))
+        Assert.Equal(52D, CDec(Hq(t, "select syje from card where id=@p0", sId)))
+        Assert.Equal("52", CardValue(f, "Cash_data_Syje"))
+        Assert.Equal("80", CardValue(f, "Hy_data_TotalJf"))
+    End Sub
+
+    <Fact>
     Public Sub IcUpgradeRewritesCardAndRecordsIt()
         Dim t = NewTill()
         Dim sId = NewId(), sShown = ""
