@@ -53,6 +53,12 @@ Public Class Till
         AddHandler Sale.XsFkItemAdded, Sub(o) Sale.NowXsfk = o
         AddHandler Sale.XsItemDeleted, Sub(s) FollowDelete()
         AddHandler Sale.XsOtherItemDeleted, Sub(o, s) FollowDelete()
+        AddHandler Sale.EJzOk, AddressOf CountSale
+    End Sub
+
+    ''' <summary>A finished sale counts itself for the sync: DataChanged.Ini [Count] Xs, and [Send] canSend.</summary>
+    Private Sub CountSale(ByVal sMode As String)
+        Sale.WriteCount(1)
     End Sub
 
     Private Sub FollowDelete()
@@ -104,7 +110,15 @@ Public Class Till
             Case "QT_OPENBOX" : X.OpenBox(True)
             Case "QT_LSH" : X.SeekLsh()
             Case "QT_GD"
-                If X.XsItems.Count > 0 AndAlso X.SaveToFile(X.XsUse.GetXsFile()(0)) Then X.ClearMe(True, True)
+                ' No more than getGzCount() sales are held at once.
+                Dim sDir As String = X.XsUse.Para.XsDataPath
+                Dim nHeld As Integer = 0
+                If IO.Directory.Exists(sDir) Then nHeld = IO.Directory.GetFiles(sDir, "*.Ini", IO.SearchOption.AllDirectories).Length
+                If X.XsItems.Count > 0 AndAlso nHeld >= X.getGzCount() Then
+                    X.XsUse.DisplayText = "挂单已经有【" & nHeld & "】单,不能再挂单!!请先取单"
+                ElseIf X.XsItems.Count > 0 AndAlso X.SaveToFile(X.XsUse.GetXsFile()(0)) Then
+                    X.ClearMe(True, True)
+                End If
             Case "QT_QD"
                 Dim sDir = X.XsUse.Para.XsDataPath
                 Dim sFiles = If(IO.Directory.Exists(sDir), IO.Directory.GetFiles(sDir, "*.Ini", IO.SearchOption.AllDirectories), New String() {})

@@ -223,6 +223,26 @@ Public Class SessionTests
         Assert.Equal("", t.Sale.XsUse.Text)
     End Sub
 
+    ' D7 joined: a finished sale counts itself; the hold key stops at the hold count
+    <Fact>
+    Public Sub FinishedSaleIsCountedAndHoldsStopAtTheHoldCount()
+        Dim t = Goods()
+        t.Para.WcfSetupPath = TempDir()
+        t.Para.XsDataPath = TempDir()
+        Dim f = IO.Path.Combine(t.Para.WcfSetupPath, "DataChanged.Ini")
+        GetS.WIni(IO.Path.Combine(t.Para.WcfSetupPath, "parasetup.Ini"), "xsgz", "count", "1")
+        Sell(t, "00000001")
+        t.Run("QT_GD")
+        Sell(t, "00000002")
+        t.Run("QT_GD")
+        Assert.Equal("挂单已经有【1】单,不能再挂单!!请先取单", t.Sale.XsUse.DisplayText)
+        Assert.Equal(1, t.Sale.XsItems.Count)
+        t.Run("XJJZ")
+        t.Run("JZOK")
+        Assert.Equal("1", GetS.RIni(f, "Count", "Xs", ""))
+        Assert.Equal("True", GetS.RIni(f, "Send", "canSend", ""))
+    End Sub
+
     ' D7
     <Fact>
     Public Sub SyncCountAndHoldCount()
