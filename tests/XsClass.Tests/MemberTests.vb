@@ -216,13 +216,7 @@ Public Class MemberTests
         Dim t = NewTill()
         Dim sFix = ""
         AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, d) sFix = b
-        Dim sIni = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".Ini")
-        GetS.WIni(sIni, "alipay", "alipay_1_md", t.Para.Scno.Value)
-        GetS.WIni(sIni, "alipay", "alipay_partner_1", EnDe.EnDe.EnAes("2088000000000001", "YOUR_ALIPAY_P_KEY"))
-        GetS.WIni(sIni, "alipay", "alipay_Key_1", EnDe.EnDe.EnAes("k", "YOUR_ALIPAY_K_KEY"))
-        GetS.WIni(sIni, "alipay", "alipay_SID_1", EnDe.EnDe.EnAes("2088000000000001", "YOUR_ALIPAY_SID_KEY"))
-        GetS.WIni(sIni, "alipay", "alipay_SEM_1", EnDe.EnDe.EnAes("shop@example.com", "YOUR_ALIPAY_SEM_KEY"))
-        t.Para.WcfParaSetupFile = sIni
+        ' the shipped Setup\WcfPara.Ini opens both gateways to this store
         AddGoods(t, "00000015", "6900000000155", "咖啡", 12D)
         Sell(t, "00000015")
         Using Answering("281234567890123456")
@@ -232,10 +226,6 @@ Public Class MemberTests
         Assert.Contains("未付款", sFix)
         Assert.Equal(0, t.Sale.XsFkItems.Count)
         ' WeChat answers "not paid" too
-        For Each k In {"AppId", "Key", "MchId"}
-            GetS.WIni(sIni, "WeiXinPay", "WeiXinPay_" & k & "_1", EnDe.EnDe.EnAes("wx" & k, "YOUR_WEIXINPAY_" & If(k = "AppId", "P", If(k = "Key", "K", "MCH_ID")) & "_KEY"))
-        Next
-        GetS.WIni(sIni, "WeiXinPay", "WeiXinPay_1_md", t.Para.Scno.Value)
         Using Answering("134567890123456789")
             t.Run("SFJZ")
         End Using
