@@ -23,7 +23,9 @@ Public Class ICCardForm
     Protected labMsg As New Label With {.Dock = DockStyle.Fill, .TextAlign = ContentAlignment.MiddleCenter}
 
     Public Sub New()
-        Text = "IC卡" : ClientSize = New Size(320, 100) : StartPosition = FormStartPosition.CenterScreen
+        Text = "IC卡"
+        ClientSize = New Size(320, 100)
+        StartPosition = FormStartPosition.CenterScreen
         Controls.Add(labMsg)
     End Sub
 
@@ -33,54 +35,59 @@ Public Class ICCardForm
         End Get
     End Property
 
-    Protected Overridable Function Work(d As Dictionary(Of String, String)) As String
+    Protected Overridable Function Work(ByVal oValues As Dictionary(Of String, String)) As String
         Return "OK"
     End Function
 
-    Protected Overrides Sub OnShown(e As EventArgs)
+    Protected Overrides Sub OnShown(ByVal e As EventArgs)
         MyBase.OnShown(e)
-        Dim d As Dictionary(Of String, String) = Nothing
+        Dim oValues As Dictionary(Of String, String) = Nothing
         If File.Exists(CardFile) Then
-            d = New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
-            For Each s In File.ReadAllLines(CardFile)
-                If s.Contains("=") Then d(s.Substring(0, s.IndexOf("=")).Trim) = s.Substring(s.IndexOf("=") + 1).Trim
+            oValues = New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+            For Each sLine As String In File.ReadAllLines(CardFile)
+                If sLine.Contains("=") Then oValues(sLine.Substring(0, sLine.IndexOf("=")).Trim) = sLine.Substring(sLine.IndexOf("=") + 1).Trim
             Next
         End If
-        labMsg.Text = Work(d)
+        labMsg.Text = Work(oValues)
         DialogResult = If(labMsg.Text = "OK", DialogResult.OK, DialogResult.Cancel)
     End Sub
 
-    Protected Function CheckCard(d As Dictionary(Of String, String)) As String
-        If d Is Nothing Then Return "没有检测到IC卡"
-        If CompanyID <> "" AndAlso Value(d, "company") <> CompanyID Then Return "此IC卡不是本公司的卡"
-        If Value(d, "password") <> "" AndAlso Value(d, "password") <> sPassword Then Return "IC卡密码错误"
+    Protected Function CheckCard(ByVal oValues As Dictionary(Of String, String)) As String
+        If oValues Is Nothing Then Return "没有检测到IC卡"
+        If CompanyID <> "" AndAlso Value(oValues, "company") <> CompanyID Then Return "此IC卡不是本公司的卡"
+        If Value(oValues, "password") <> "" AndAlso Value(oValues, "password") <> sPassword Then Return "IC卡密码错误"
         Return "OK"
     End Function
 
-    Protected Function Value(d As Dictionary(Of String, String), sKey As String) As String
-        Return If(d.ContainsKey(sKey), d(sKey), "")
+    Protected Function Value(ByVal oValues As Dictionary(Of String, String), ByVal sKey As String) As String
+        If oValues.ContainsKey(sKey) Then Return oValues(sKey)
+        Return ""
     End Function
 
-    Protected Sub Save(d As Dictionary(Of String, String))
-        File.WriteAllLines(CardFile, d.Select(Function(kv) kv.Key & "=" & kv.Value))
+    Protected Sub Save(ByVal oValues As Dictionary(Of String, String))
+        Dim sLines As New List(Of String)
+        For Each oKv As KeyValuePair(Of String, String) In oValues
+            sLines.Add(oKv.Key & "=" & oKv.Value)
+        Next
+        File.WriteAllLines(CardFile, sLines)
     End Sub
 
     ''' <summary>Upgrade: rewrites a card of another type as ICType, then hands it to the caller's record callback.</summary>
-    Protected Function Convert(d As Dictionary(Of String, String), dOk As Func(Of ICProperty, String)) As String
-        Dim s As String = CheckCard(d)
+    Protected Function Convert(ByVal oValues As Dictionary(Of String, String), ByVal oOk As Func(Of ICProperty, String)) As String
+        Dim s As String = CheckCard(oValues)
         If s <> "OK" Then Return s
-        If String.Equals(Value(d, "type"), ICType.ToString, StringComparison.OrdinalIgnoreCase) Then Return "此IC卡不需要升级"
-        d("type") = ICType.ToString
-        Save(d)
+        If String.Equals(Value(oValues, "type"), ICType.ToString, StringComparison.OrdinalIgnoreCase) Then Return "此IC卡不需要升级"
+        oValues("type") = ICType.ToString
+        Save(oValues)
         Dim oIc As New ICProperty
-        oIc.FromCard(d)
-        Return dOk(oIc)
+        oIc.FromCard(oValues)
+        Return oOk(oIc)
     End Function
 End Class
 
 Public Class frmScanICCard
     Inherits ICCardForm
-    Public Delegate Function D_CheckICState(oIc As ICProperty) As String
+    Public Delegate Function D_CheckICState(ByVal oIc As ICProperty) As String
     Public Enum E_ICWorkType
         Normal
         Buy
@@ -95,27 +102,34 @@ Public Class frmScanICCard
     Public Property _ShowMsgBox As Boolean
     Private dCheck As D_CheckICState
 
-    Public Sub New(dCheck As D_CheckICState)
+    Public Sub New(ByVal dCheck As D_CheckICState)
         Me.dCheck = dCheck
     End Sub
 
     ''' <summary>Reads the card; Buy debits XfJe and adds JfDs*JfBs points, IC_Fill adds Fillje/Filljf, IC_Sub_Jf takes Subjf points for Subje of stored value.</summary>
-    Protected Overrides Function Work(d As Dictionary(Of String, String)) As String
+    Protected Overrides Function Work(ByVal oValues As Dictionary(Of String, String)) As String
         Dim oIc As ICProperty = ICMaker.TempIC_Property
         oIc._LastState = ICProperty.E_ReturnIsOK.NodNeed
-        Dim s As String = CheckCard(d)
+        Dim s As String = CheckCard(oValues)
         If s <> "OK" Then Return s
-        If Not String.Equals(Value(d, "type"), ICType.ToString, StringComparison.OrdinalIgnoreCase) Then
+        If Not String.Equals(Value(oValues, "type"), ICType.ToString, StringComparison.OrdinalIgnoreCase) Then
             oIc._LastState = ICProperty.E_ReturnIsOK.NoMoneyYet
             Return "IC卡类型不符,需要升级"
         End If
         Dim oCard As New ICProperty
-        oCard.FromCard(d)
-        Dim nJe As Decimal = 0, nJf As Decimal = 0
+        oCard.FromCard(oValues)
+        Dim nJe As Decimal = 0
+        Dim nJf As Decimal = 0
         Select Case IC_Work_Type
-            Case E_ICWorkType.Buy : nJe = -oIc.XfJe : nJf = If(oCard.VipHy.Hy_info_ifJf, oIc.JfDs * oIc.JfBs, 0)
-            Case E_ICWorkType.IC_Fill : nJe = oIc.Fillje : nJf = oIc.Filljf
-            Case E_ICWorkType.IC_Sub_Jf : nJe = oIc.Subje : nJf = -oIc.Subjf
+            Case E_ICWorkType.Buy
+                nJe = -oIc.XfJe
+                If oCard.VipHy.Hy_info_ifJf Then nJf = oIc.JfDs * oIc.JfBs
+            Case E_ICWorkType.IC_Fill
+                nJe = oIc.Fillje
+                nJf = oIc.Filljf
+            Case E_ICWorkType.IC_Sub_Jf
+                nJe = oIc.Subje
+                nJf = -oIc.Subjf
         End Select
         If (nJe <> 0 OrElse nJf <> 0) AndAlso oIc.vipInfo.vipId <> "" AndAlso oIc.vipInfo.vipId <> oCard.vipInfo.vipId Then Return "此IC卡不是原来的卡"
         If dCheck IsNot Nothing Then
@@ -127,10 +141,10 @@ Public Class frmScanICCard
         If nJe <> 0 OrElse nJf <> 0 Then
             oCard.VipCash.Cash_data_Syje += nJe
             oCard.VipHy.Hy_data_TotalJf += nJf
-            oCard.ToCard(d)
-            Save(d)
+            oCard.ToCard(oValues)
+            Save(oValues)
         End If
-        oIc.FromCard(d)
+        oIc.FromCard(oValues)
         oIc._LastState = ICProperty.E_ReturnIsOK.OK
         Return "OK"
     End Function
@@ -138,11 +152,11 @@ End Class
 
 Public Class frm_Update_OtherM1
     Inherits ICCardForm
-    Public Delegate Function dd_ConvertOK(oIC As ICProperty) As String
+    Public Delegate Function dd_ConvertOK(ByVal oIC As ICProperty) As String
     Public Property d_ConvertOK As dd_ConvertOK
 
-    Protected Overrides Function Work(d As Dictionary(Of String, String)) As String
-        Return Convert(d, AddressOf d_ConvertOK.Invoke)
+    Protected Overrides Function Work(ByVal oValues As Dictionary(Of String, String)) As String
+        Return Convert(oValues, AddressOf d_ConvertOK.Invoke)
     End Function
 End Class
 

@@ -1,5 +1,5 @@
 ' Stand-in for the IC smart-card (4442 / M1) data of the card-reader library. The card itself is a text file
-' of key=value lines (see CardFile.vb); FromCard/ToCard move the card's values in and out of this object.
+' of key=value lines (see CardForms.vb); FromCard/ToCard move the card's values in and out of this object.
 Imports System.Globalization
 
 Public Class ICProperty
@@ -48,33 +48,42 @@ Public Class ICProperty
     End Function
 
     ''' <summary>Rate kept (90 = pay 90%) of the highest enabled tier whose amount nHj reaches; 0 = none.</summary>
-    Public Function getZkL(nHj As Decimal) As Decimal
-        Dim nD As Decimal = -1, nV As Decimal = 0
-        With VipZk
-            For Each t In {(.Zk_info_IfD1, .ZK_Info_IfD1D, .ZK_Info_IfD1V), (.Zk_info_IfD2, .ZK_Info_IfD2D, .ZK_Info_IfD2V), (.Zk_info_IfD3, .ZK_Info_IfD3D, .ZK_Info_IfD3V)}
-                If t.Item1 AndAlso nHj >= t.Item2 AndAlso t.Item2 > nD Then nD = t.Item2 : nV = t.Item3
-            Next
-        End With
-        Return nV
+    Public Function getZkL(ByVal nHj As Decimal) As Decimal
+        Dim dIf() As Boolean = {VipZk.Zk_info_IfD1, VipZk.Zk_info_IfD2, VipZk.Zk_info_IfD3}
+        Dim nD() As Decimal = {VipZk.ZK_Info_IfD1D, VipZk.ZK_Info_IfD2D, VipZk.ZK_Info_IfD3D}
+        Dim nV() As Decimal = {VipZk.ZK_Info_IfD1V, VipZk.ZK_Info_IfD2V, VipZk.ZK_Info_IfD3V}
+        Dim nMaxD As Decimal = -1
+        Dim nZkl As Decimal = 0
+        For i As Integer = 0 To 2
+            If dIf(i) AndAlso nHj >= nD(i) AndAlso nD(i) > nMaxD Then
+                nMaxD = nD(i)
+                nZkl = nV(i)
+            End If
+        Next
+        Return nZkl
     End Function
 
     Private Function Parts() As Object()
         Return {vipInfo, VipGm, VipHy, VipZk, VipCash}
     End Function
 
-    Friend Sub FromCard(d As Dictionary(Of String, String))
-        sState = If(d.ContainsKey("state"), d("state"), "正常")
-        For Each o In Parts()
-            For Each p In o.GetType.GetProperties
-                If d.ContainsKey(p.Name) Then p.SetValue(o, Convert.ChangeType(d(p.Name), p.PropertyType, CultureInfo.InvariantCulture))
+    Friend Sub FromCard(ByVal oValues As Dictionary(Of String, String))
+        If oValues.ContainsKey("state") Then
+            sState = oValues("state")
+        Else
+            sState = "正常"
+        End If
+        For Each oPart As Object In Parts()
+            For Each oProp As Reflection.PropertyInfo In oPart.GetType.GetProperties
+                If oValues.ContainsKey(oProp.Name) Then oProp.SetValue(oPart, Convert.ChangeType(oValues(oProp.Name), oProp.PropertyType, CultureInfo.InvariantCulture))
             Next
         Next
     End Sub
 
-    Friend Sub ToCard(d As Dictionary(Of String, String))
-        For Each o In Parts()
-            For Each p In o.GetType.GetProperties
-                d(p.Name) = Convert.ToString(p.GetValue(o), CultureInfo.InvariantCulture)
+    Friend Sub ToCard(ByVal oValues As Dictionary(Of String, String))
+        For Each oPart As Object In Parts()
+            For Each oProp As Reflection.PropertyInfo In oPart.GetType.GetProperties
+                oValues(oProp.Name) = Convert.ToString(oProp.GetValue(oPart), CultureInfo.InvariantCulture)
             Next
         Next
     End Sub
