@@ -144,7 +144,7 @@ Public Class M_SaleStateItem
         End If
         ' A matched property must hold a non-null InfoBase, or the cast or the assignment
         ' throws.
-        Dim mObject As seaPosTableInfo.InfoBase = CType(oP.GetValue(obj, Nothing), seaPosTableInfo.InfoBase)
+        Dim mObject As InfoBase = CType(oP.GetValue(obj, Nothing), InfoBase)
         mObject.value = sValue
 
     End Sub

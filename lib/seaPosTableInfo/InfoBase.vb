@@ -1,38 +1,51 @@
 ''' <summary>One column of a table-row object: name = column name, value = the data (Decimal for amounts and quantities, String otherwise).</summary>
 Public Class InfoBase
-    Implements Global.VipTableInfo.InfoBase
+    Implements Global.VipTableInfo.VipInfo.InfoBase
     Private _value As Object
-    Friend Old As Object, IsNum As Boolean, Owner As TableInfoBase
+    ''' <summary>Value when the row was created or last filled from a DataRow.</summary>
+    Friend oOld As Object
+    ''' <summary>True for the columns listed as numeric.</summary>
+    Friend bNum As Boolean
+    Friend oOwner As TableInfoBase
     Public Property name As String
 
     Public Sub New()
     End Sub
-    Friend Sub New(sName As String, bNum As Boolean)
-        name = sName : IsNum = bNum
-        _value = If(bNum, CObj(0D), "") : Old = _value
+    Friend Sub New(ByVal sName As String, ByVal bIsNum As Boolean)
+        name = sName
+        bNum = bIsNum
+        If bIsNum Then
+            _value = 0D
+        Else
+            _value = ""
+        End If
+        oOld = _value
     End Sub
 
-    Public Property value As Object Implements Global.VipTableInfo.InfoBase.value
+    Public Property value As Object Implements Global.VipTableInfo.VipInfo.InfoBase.value
         Get
             Return _value
         End Get
-        Set(v As Object)
-            _value = v
-            If Owner IsNot Nothing Then Owner.OnValueChanged(name, v)
+        Set(ByVal oValue As Object)
+            _value = oValue
+            If oOwner IsNot Nothing Then oOwner.OnValueChanged(name, oValue)
         End Set
     End Property
 
     Public Overrides Function ToString() As String
-        Return If(_value Is Nothing, "", _value.ToString())
+        If _value Is Nothing Then Return ""
+        Return _value.ToString()
     End Function
 End Class
 
 Namespace Global.VipTableInfo
-    ''' <summary>Column of a member-database row. The columns are seaPosTableInfo.InfoBase objects, so they can be
-    ''' read both as this type and as exactly seaPosTableInfo.InfoBase (the suspended-sale INI writer needs that).</summary>
-    Public Interface InfoBase
-        Property value As Object
-    End Interface
+    ''' <summary>XsSetInfo.2.vb reads the member card's columns as VipTableInfo.InfoBase. The type sits in a module
+    ''' so that a file importing both VipTableInfo and seaPosTableInfo still finds InfoBase as seaPosTableInfo.InfoBase.</summary>
+    Public Module VipInfo
+        Public Interface InfoBase
+            Property value As Object
+        End Interface
+    End Module
 End Namespace
 
 ''' <summary>Common work of the table-row classes. Each Public property of type InfoBase is a column of the table,
@@ -40,102 +53,146 @@ End Namespace
 Public MustInherit Class TableInfoBase
     Private ReadOnly _table As String
 
-    Protected Sub New(sTable As String, sNumCols As String)
+    Protected Sub New(ByVal sTable As String, ByVal sNumCols As String)
+        Dim aryNum() As String = sNumCols.ToLower.Split(","c)
+        Dim oPro As Reflection.PropertyInfo
+        Dim oInfo As InfoBase
         _table = sTable
-        Dim aNum = sNumCols.ToLower.Split(","c)
-        For Each p In Me.GetType.GetProperties()
-            If p.PropertyType IsNot GetType(InfoBase) Then Continue For
-            p.SetValue(Me, New InfoBase(p.Name, aNum.Contains(p.Name.ToLower)) With {.Owner = Me}, Nothing)
+        For Each oPro In Me.GetType.GetProperties()
+            If oPro.PropertyType Is GetType(InfoBase) Then
+                oInfo = New InfoBase(oPro.Name, Array.IndexOf(aryNum, oPro.Name.ToLower) >= 0)
+                oInfo.oOwner = Me
+                oPro.SetValue(Me, oInfo, Nothing)
+            End If
         Next
     End Sub
 
     Private Function Columns() As List(Of InfoBase)
-        Return (From p In Me.GetType.GetProperties() Where p.PropertyType Is GetType(InfoBase)
-                Select CType(p.GetValue(Me, Nothing), InfoBase)).ToList()
+        Dim oList As New List(Of InfoBase)
+        Dim oPro As Reflection.PropertyInfo
+        For Each oPro In Me.GetType.GetProperties()
+            If oPro.PropertyType Is GetType(InfoBase) Then oList.Add(CType(oPro.GetValue(Me, Nothing), InfoBase))
+        Next
+        Return oList
     End Function
-    Private Function Col(sField As String) As InfoBase
-        Return Columns().FirstOrDefault(Function(c) String.Equals(c.name, sField, StringComparison.OrdinalIgnoreCase))
+    Private Function Col(ByVal sField As String) As InfoBase
+        Dim oInfo As InfoBase
+        For Each oInfo In Columns()
+            If String.Equals(oInfo.name, sField, StringComparison.OrdinalIgnoreCase) Then Return oInfo
+        Next
+        Return Nothing
     End Function
 
-    Protected Friend Overridable Sub OnValueChanged(sName As String, value As Object)
+    Protected Friend Overridable Sub OnValueChanged(ByVal sName As String, ByVal oValue As Object)
     End Sub
 
     ''' <summary>Fills the columns from the same-named columns of dRow (case-insensitive); DBNull gives the empty value.</summary>
-    Public Sub Convert(dRow As DataRow)
-        For Each c In Columns()
-            If Not dRow.Table.Columns.Contains(c.name) Then Continue For
-            Dim v = dRow(c.name)
-            If c.IsNum Then
-                v = If(IsNumeric(v), CDec(v), 0D)
-            Else
-                v = If(IsDBNull(v), "", v.ToString())
+    Public Sub Convert(ByVal dRow As DataRow)
+        Dim oInfo As InfoBase
+        Dim oValue As Object
+        For Each oInfo In Columns()
+            If dRow.Table.Columns.Contains(oInfo.name) Then
+                oValue = dRow(oInfo.name)
+                If oInfo.bNum Then
+                    If IsNumeric(oValue) Then
+                        oValue = CDec(oValue)
+                    Else
+                        oValue = 0D
+                    End If
+                ElseIf IsDBNull(oValue) Then
+                    oValue = ""
+                Else
+                    oValue = oValue.ToString()
+                End If
+                oInfo.value = oValue
+                oInfo.oOld = oValue
             End If
-            c.value = v : c.Old = v
         Next
     End Sub
 
     ''' <summary>Writes the columns of oSource into the same-named columns of dRow (for report tables).</summary>
-    Public Sub Convert(oSource As TableInfoBase, ByRef dRow As DataRow)
-        For Each c In oSource.Columns()
-            If Not dRow.Table.Columns.Contains(c.name) Then Continue For
-            Dim bText = dRow.Table.Columns(c.name).DataType Is GetType(String)
-            dRow(c.name) = If(bText, c.ToString(), If(IsNumeric(c.value), c.value, DBNull.Value))
+    Public Sub Convert(ByVal oSource As TableInfoBase, ByRef dRow As DataRow)
+        Dim oInfo As InfoBase
+        For Each oInfo In oSource.Columns()
+            If dRow.Table.Columns.Contains(oInfo.name) Then
+                If dRow.Table.Columns(oInfo.name).DataType Is GetType(String) Then
+                    dRow(oInfo.name) = oInfo.ToString()
+                ElseIf IsNumeric(oInfo.value) Then
+                    dRow(oInfo.name) = oInfo.value
+                Else
+                    dRow(oInfo.name) = DBNull.Value
+                End If
+            End If
         Next
     End Sub
 
     ''' <summary>INSERT statement for this row, values written as SQL literals ('' doubled inside text), since the
     ''' callers run it as plain text (RunSqlIud / the "runsql" column of RunSqlMore). sKeyField is the key column: an
     ''' empty key gets a new GUID. sExclude: comma list of columns left out. The two flags are passed False by every caller.</summary>
-    Public Function InsertString(sKeyField As String, sExclude As String, bFlag1 As Boolean, bFlag2 As Boolean) As String
-        Dim aEx = sExclude.ToLower.Split(","c)
-        Dim sCols As New List(Of String), sVals As New List(Of String)
-        For Each c In Columns()
-            If aEx.Contains(c.name.ToLower) Then Continue For
-            If String.Equals(c.name, sKeyField, StringComparison.OrdinalIgnoreCase) AndAlso c.ToString() = "" Then c.value = Guid.NewGuid.ToString()
-            sCols.Add("[" & c.name & "]")
-            If c.IsNum Then
-                sVals.Add(If(IsNumeric(c.value), CDec(c.value), 0D).ToString(Globalization.CultureInfo.InvariantCulture))
-            Else
-                sVals.Add("'" & c.ToString().Replace("'", "''") & "'")
+    Public Function InsertString(ByVal sKeyField As String, ByVal sExclude As String, ByVal bFlag1 As Boolean, ByVal bFlag2 As Boolean) As String
+        Dim aryEx() As String = sExclude.ToLower.Split(","c)
+        Dim oCols As New List(Of String)
+        Dim oVals As New List(Of String)
+        Dim nValue As Decimal
+        Dim oInfo As InfoBase
+        For Each oInfo In Columns()
+            If Array.IndexOf(aryEx, oInfo.name.ToLower) < 0 Then
+                If String.Equals(oInfo.name, sKeyField, StringComparison.OrdinalIgnoreCase) AndAlso oInfo.ToString() = "" Then
+                    oInfo.value = Guid.NewGuid.ToString()
+                End If
+                oCols.Add("[" & oInfo.name & "]")
+                If oInfo.bNum Then
+                    nValue = 0D
+                    If IsNumeric(oInfo.value) Then nValue = CDec(oInfo.value)
+                    oVals.Add(nValue.ToString(Globalization.CultureInfo.InvariantCulture))
+                Else
+                    oVals.Add("'" & oInfo.ToString().Replace("'", "''") & "'")
+                End If
             End If
         Next
-        Return "insert into " & _table & "(" & String.Join(",", sCols) & ") values (" & String.Join(",", sVals) & ")"
+        Return "insert into " & _table & "(" & String.Join(",", oCols) & ") values (" & String.Join(",", oVals) & ")"
     End Function
 
     ''' <summary>Stamps chgdate / chgtime with the current date and time.</summary>
     Public Sub SetDateTime()
-        Dim dNow = Date.Now
+        Dim dNow As Date = Date.Now
         setvalue("chgdate", dNow.ToString("yyyy-MM-dd"))
         setvalue("chgtime", dNow.ToString("HH:mm:ss"))
     End Sub
 
     ''' <summary>Value of column sField (any case); Nothing when the row has no such column.</summary>
-    Public Function getValue(sField As String) As Object
-        Dim c = Col(sField)
-        Return If(c Is Nothing, Nothing, c.value)
+    Public Function getValue(ByVal sField As String) As Object
+        Dim oInfo As InfoBase = Col(sField)
+        If oInfo Is Nothing Then Return Nothing
+        Return oInfo.value
     End Function
-    Public Sub setvalue(sField As String, value As Object)
-        Dim c = Col(sField)
-        If c IsNot Nothing Then c.value = value
+    Public Sub setvalue(ByVal sField As String, ByVal oValue As Object)
+        Dim oInfo As InfoBase = Col(sField)
+        If oInfo IsNot Nothing Then oInfo.value = oValue
     End Sub
     ''' <summary>Value the column had when the row was created or last filled by Convert(DataRow).</summary>
-    Public Function getOldValue(sField As String) As Object
-        Dim c = Col(sField)
-        Return If(c Is Nothing, Nothing, c.Old)
+    Public Function getOldValue(ByVal sField As String) As Object
+        Dim oInfo As InfoBase = Col(sField)
+        If oInfo Is Nothing Then Return Nothing
+        Return oInfo.oOld
     End Function
     ''' <summary>Caption of a column: the tables carry no captions, so it is the column name.</summary>
-    Public Function getValueDescriptor(sField As String) As String
-        Dim c = Col(sField)
-        Return If(c Is Nothing, sField, c.name)
+    Public Function getValueDescriptor(ByVal sField As String) As String
+        Dim oInfo As InfoBase = Col(sField)
+        If oInfo Is Nothing Then Return sField
+        Return oInfo.name
     End Function
 
     ''' <summary>Copy of this row (values and loaded values) as a new object of type T.</summary>
     Protected Function CloneAs(Of T As {TableInfoBase, New})() As T
-        Dim o As New T
-        For Each c In Columns()
-            Dim n = o.Col(c.name)
-            n.value = c.value : n.Old = c.Old
+        Dim oNew As New T
+        Dim oInfo As InfoBase
+        Dim oNewInfo As InfoBase
+        For Each oInfo In Columns()
+            oNewInfo = oNew.Col(oInfo.name)
+            oNewInfo.value = oInfo.value
+            oNewInfo.oOld = oInfo.oOld
         Next
-        Return o
+        Return oNew
     End Function
 End Class

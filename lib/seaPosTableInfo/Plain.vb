@@ -18,7 +18,16 @@ End Class
 
 ''' <summary>Product-list row shown in a grid (bound by property name).</summary>
 Public Class SpxxShow
-    Public Property spno As String = "" : Public Property longmc As String = "" : Public Property spgg As String = "" : Public Property dw As String = ""
-    Public Property lsj As Decimal : Public Property jhj As Decimal : Public Property hyj As Decimal : Public Property pfj As Decimal : Public Property psj As Decimal
-    Public Property flno As String = "" : Public Property mrcs As String = "" : Public Property gz As String = ""
+    Public Property spno As String = ""
+    Public Property longmc As String = ""
+    Public Property spgg As String = ""
+    Public Property dw As String = ""
+    Public Property lsj As Decimal
+    Public Property jhj As Decimal
+    Public Property hyj As Decimal
+    Public Property pfj As Decimal
+    Public Property psj As Decimal
+    Public Property flno As String = ""
+    Public Property mrcs As String = ""
+    Public Property gz As String = ""
 End Class
