@@ -4,7 +4,7 @@ Public Class InfoBase
     Private _value As Object
     ''' <summary>Value when the row was created or last filled from a DataRow.</summary>
     Friend oOld As Object
-    ''' <summary>True for the columns listed as numeric.</summary>
+    ''' <summary>True for the columns listed as numeric: numeric text set into them is kept as a Decimal.</summary>
     Friend bNum As Boolean
     Friend oOwner As TableInfoBase
     Public Property name As String
@@ -27,6 +27,8 @@ Public Class InfoBase
             Return _value
         End Get
         Set(ByVal oValue As Object)
+            ' Numeric text (the callers set DataRow values with ToString) is kept as a number.
+            If bNum AndAlso TypeOf oValue Is String AndAlso IsNumeric(oValue) Then oValue = CDec(oValue)
             _value = oValue
             If oOwner IsNot Nothing Then oOwner.OnValueChanged(name, oValue)
         End Set

@@ -223,4 +223,13 @@ Public Class ScreenTests
         Raise(Find(q, "Item0"), "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
         Assert.Equal("XJJZ:10", String.Join(",", f.Sale.XsFkItems.Select(Function(x) x.Xsfk.fkid.value & ":" & CDec(x.Xsfk.fkje.value))))
     End Sub
+
+    ''' <summary>A sold line shows its unit price in the 单价 column.</summary>
+    <Fact>
+    Public Sub LineShowsItsUnitPrice()
+        Dim f As Pos.MainForm = NewForm()
+        Key(f, "XS", A)
+        Dim oDj As Control = Find(f.View, "textXsdj")
+        Assert.Equal("10.00", oDj.Text)
+    End Sub
 End Class
