@@ -25,7 +25,11 @@ Partial Public Class MainForm
 
     Public Sub New(ByVal sBase As String)
         Text = "Pos"
-        Size = New Size(1024, 768)
+        ' The window takes the screen: the screen's controls scale with the font (by 7/6 under Mono), so the
+        ' sale list needs about 810 wide, the right panel's tiles 280, and the touch keys (the right panel's
+        ' height less 70) about 780 high.
+        StartPosition = FormStartPosition.Manual
+        Bounds = Screen.PrimaryScreen.WorkingArea
         KeyPreview = True
         oTill = New Till(sBase)
         Sale = oTill.Sale
@@ -43,7 +47,7 @@ Partial Public Class MainForm
         TextInput.Font = New Font(Font.FontFamily, 14)
         LabDisplay.Dock = DockStyle.Fill
         pBottom.Controls.AddRange({LabDisplay, TextInput})
-        Dim pRight As New Panel With {.Dock = DockStyle.Right, .Width = Right.Width}
+        Dim pRight As New Panel With {.Dock = DockStyle.Right, .Width = 290}
         Right.Dock = DockStyle.Fill
         pRight.Controls.Add(Right)
         Cx.Dock = DockStyle.Bottom
