@@ -365,8 +365,8 @@ Partial Public Class XsSetInfo
 	Public Enum UiMode
 		SaleMode
 		JzMode
-		MIRAVAN
 		PEIJIAN
+		MIRAVAN = SaleMode 'SaleItemGroup offers the package swap in the sale mode
 	End Enum
 
 	Public Delegate Sub XsFkItemAddedEventHandler(ByVal oXsFkItem As XsfkItemInfo)

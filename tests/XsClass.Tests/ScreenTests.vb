@@ -229,7 +229,38 @@ Public Class ScreenTests
     Public Sub LineShowsItsUnitPrice()
         Dim f As Pos.MainForm = NewForm()
         Key(f, "XS", A)
-        Dim oDj As Control = Find(f.View, "textXsdj")
-        Assert.Equal("10.00", oDj.Text)
+        Assert.Equal("10.00", Find(f.View, "textXsdj").Text)
+    End Sub
+
+    ''' <summary>Presses the dialog's OK (pOk).</summary>
+    Private Shared Function ClickOk(ByVal d As Form) As Boolean
+        Raise(Find(d, "pOk"), "OnClick", EventArgs.Empty)
+        Return True
+    End Function
+
+    ''' <summary>A card's package puts a swappable 1套 line of A; a click on its index opens SelectTC, and the
+    ''' item chosen there (C at 3.00) takes the line on the screen and, after checkout, in sales.db.</summary>
+    <Fact>
+    Public Sub PackageLineIsSwappedByAClickOnItsIndex()
+        Dim f As Pos.MainForm = NewForm()
+        Dim sId As String = NewCard(f.oTill, "套餐", "", "")
+        Hq(f.oTill, "update card set sycs=1 where id=@p0; update yw_lists set valuemain=@p0 where pid=@p0;" &
+                    "insert into spgroupmx(id,parentid,spno,ishaveson,jg) values(@p0||'M',@p0,@p1,'Y',8);" &
+                    "insert into spgroupmx2(pid,spno,bz,longmc,jg) values(@p0||'M',@p2,'','丙',3)", sId, A, C)
+        Using Answering(Scan(sId))
+            Key(f, "HY_SK")
+        End Using
+        Dim oLine As MiraVan.SaleItemGroup = f.View.ISaleI.Items.OfType(Of MiraVan.SaleItemGroup).Single
+        Using Answering(Answer("SelectTC", AddressOf ClickOk))
+            Raise(Find(oLine, "labIndex"), "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+        End Using
+        Assert.Equal("丙", Find(oLine, "textMc").Text)
+        Assert.Equal("3.00", Find(oLine, "textXsje").Text)
+        Key(f, "XJ")
+        Key(f, "XJJZ", "10")
+        Key(f, "JZOK")
+        f.oTill.AccXs.SetMode(IAccSqliteInterFace.E_SetMode.Xs)
+        Dim oRow As DataRow = f.oTill.AccXs.GetDataTable("select spno,bz,xsje from xs", "xs").Rows(0)
+        Assert.Equal(C & ",套换,3", oRow("spno") & "," & oRow("bz") & "," & CDec(oRow("xsje")))
     End Sub
 End Class
