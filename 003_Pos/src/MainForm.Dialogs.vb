@@ -71,7 +71,11 @@ Partial Public Class MainForm
         Using f As New frmSeekICVip With {.oXsSet = oxsSet, .oIC = oIC, .sBz = sBz, .sShow = sShow, ._CancKey = XsUse._CancKey}
             f.ShowVipInfo()
             f.ShowDialog(Me)
-            If Not f.Canc AndAlso f._Id <> "" Then XsUse.DisplayText = Sale.VipICFill(f.sMode, oIC, f.sPass, f.sValue)
+            If Not f.Canc AndAlso f._Id <> "" Then
+                ' On success the engine shows 充值成功! itself; its reply is shown when it is not "OK:".
+                Dim sBack As String = Sale.VipICFill(f.sMode, oIC, f.sPass, f.sValue)
+                If Mid(sBack, 1, 3) <> "OK:" Then XsUse.DisplayText = sBack
+            End If
         End Using
     End Sub
 

@@ -201,6 +201,7 @@ Partial Public Class MainForm
 
     Private Sub Sale_JzError(ByVal dVip As Boolean, ByVal sVipOnlyid As String) Handles Sale.JzError
         Using f As New JzError With {.VipOnlyid = sVipOnlyid}
+            AddHandler f.PrintVipOnlyid, AddressOf Sale.PrintString
             f.ShowDialog(Me)
         End Using
     End Sub
@@ -209,8 +210,13 @@ Partial Public Class MainForm
         LabDisplay.Text = sText
     End Sub
 
+    ''' <summary>The IC card read onto the sale (Nothing when the sale lets it go).</summary>
+    Private Sub XsUse_E_Show_ICCardInfo(ByVal oIC As ICCard_APP.ICProperty) Handles XsUse.E_Show_ICCardInfo
+        If oIC IsNot Nothing Then XsUse.DisplayText = "IC卡:" & oIC.vipInfo.vipMid & " " & oIC.vipInfo.vipMc
+    End Sub
+
     Private Sub Sale_ShowVipFormFix(ByVal sTitle As String, ByVal sShow As String, ByVal sMode As String, ByVal dClose As Boolean) Handles Sale.ShowVipFormFix
-        View.ShowXx = If(dClose, "", sTitle & " " & sShow)
+        View.ShowXx = sTitle & " " & sShow
     End Sub
 
     Private Sub Sale_ShowMust(ByVal sShow As String) Handles Sale.ShowMust

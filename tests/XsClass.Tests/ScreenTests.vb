@@ -223,4 +223,92 @@ Public Class ScreenTests
         Raise(Find(q, "Item0"), "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
         Assert.Equal("XJJZ:10", String.Join(",", f.Sale.XsFkItems.Select(Function(x) x.Xsfk.fkid.value & ":" & CDec(x.Xsfk.fkje.value))))
     End Sub
+
+    ''' <summary>Turns IC cards on (a port of this test's own) and puts a card with these key=value lines in the reader.</summary>
+    Private Shared Function IcCard(f As Pos.MainForm, ParamArray sKv() As String) As String
+        Dim p = f.oTill.Para
+        Dim sId = "I" & Guid.NewGuid.ToString("N").Substring(0, 10)
+        p.ICCardType.Value = "M1"
+        p.ICCardPort.Value = "COM" & (1000 + (Guid.NewGuid.GetHashCode And &HFFFFF))
+        IO.File.WriteAllLines(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ICCard_" & p.ICCardPort.Value & ".txt"),
+                              {"type=M1", "company=" & p.ICCardQyId.Value, "vipId=" & sId, "vipMid=" & sId, "vipMc=王"}.Concat(sKv))
+        Return sId
+    End Function
+
+    ''' <summary>IC_XS reads the card onto the sale; the card it hands over is shown on the message line.</summary>
+    <Fact>
+    Public Sub IcCardOnTheSaleIsShown()
+        Dim f = NewForm()
+        Key(f, "XS", A)
+        Dim sId = IcCard(f, "vipIf_Hy=True")
+        Key(f, "IC_XS")
+        Assert.Equal("IC卡:" & sId & " 王", f.LabDisplay.Text)
+    End Sub
+
+    ''' <summary>A sale that cannot be written opens JzError; its button prints the id it shows.</summary>
+    <Fact>
+    Public Sub JzErrorButtonPrintsTheId()
+        Dim f = NewForm()
+        f.oTill.AccXs.SetMode(IAccSqliteInterFace.E_SetMode.Xs)
+        f.oTill.AccXs.RunSqlIud("drop table xs")
+        Key(f, "XS", A)
+        Key(f, "XJJZ", "10")
+        Dim sFile = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Printer.txt")
+        Dim sId = "", sPrinted = ""
+        Dim er = Answer("JzError", Function(d)
+                                      sId = Find(d, "textVipOnlyid").Text
+                                      Dim n = IO.File.ReadAllText(sFile).Length
+                                      CType(Find(d, "buttPrint"), Button).PerformClick()
+                                      sPrinted = IO.File.ReadAllText(sFile).Substring(n)
+                                      d.Close()
+                                      Return True
+                                  End Function)
+        Using Answering(er)
+            Key(f, "JZOK")
+        End Using
+        Assert.Equal(f.XsUse.Guidstring, sId)
+        Assert.Equal(sId & vbCrLf, sPrinted)
+    End Sub
+
+    ''' <summary>IC_CX, F1, the fill password and 20: a refused top-up shows why; a good one keeps the engine's message.</summary>
+    <Fact>
+    Public Sub IcTopUpKeepsTheEngineMessage()
+        Dim f = NewForm()
+        Dim sId = IcCard(f, "vipIf_Cash=True", "Cash_data_Syje=50")
+        Dim fill = {Answer("frmSeekICVip", Function(d)
+                                               Raise(d, "OnKeyDown", New KeyEventArgs(Keys.F1))
+                                               Return True
+                                           End Function),
+                    Answer("frmGetPassWord", Function(d)
+                                                 Find(d, "textPassword").Text = "123456"
+                                                 CType(Find(d, "buttYes"), Button).PerformClick()
+                                                 Return True
+                                             End Function),
+                    Answer("frmSr", Function(d)
+                                        Find(d, "textValue").Text = "20"
+                                        Raise(Find(d, "labOk"), "OnClick", EventArgs.Empty)
+                                        Return True
+                                    End Function)}
+        Using Answering(fill)
+            Key(f, "IC_CX")
+        End Using
+        Assert.Equal("【" & sId & "】 在服务器上没有注册!!", f.LabDisplay.Text)
+        Hq(f.oTill, "insert into card(id,mid,mc,syje) values(@p0,@p0,'王',50)", sId)
+        Using Answering(fill)
+            Key(f, "IC_CX")
+        End Using
+        Assert.Equal("充值成功!", f.LabDisplay.Text)
+    End Sub
+
+    ''' <summary>HY_DH with a card of 0 points: the refusal the engine raises with its box closed is shown.</summary>
+    <Fact>
+    Public Sub RedemptionRefusalIsShown()
+        Dim f = NewForm()
+        Dim sId = NewCard(f.oTill, "积分", "10", "1")
+        Hq(f.oTill, "update card set jfds=0 where id=@p0", sId)
+        Using Answering(Scan(sId))
+            Key(f, "HY_DH")
+        End Using
+        Assert.Equal("兑换 此会员的积分是0!!", f.View.ShowXx)
+    End Sub
 End Class
