@@ -42,6 +42,8 @@ Partial Public Class XsSetInfo
             Return False
         End If
         _HaveVipJz = True
+        ' The points rules get this sale's amount and points (je1, value1) for AddItemIntoVipSubTab.
+        GetVipJf()
         ' Cleared before the rows are built, because AddItemIntoVipSubTab adds to VipNowJf.
         XsUse.VipAllJf = 0
         XsUse.VipSyje = 0

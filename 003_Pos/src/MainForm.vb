@@ -128,11 +128,23 @@ Partial Public Class MainForm
 
     Private Sub Sale_XsModeChanged(ByVal oMode As XsSetInfo.UiMode, ByVal sJzMode As String) Handles Sale.XsModeChanged
         If oMode = XsSetInfo.UiMode.JzMode Then
-            View.Additem(New SaleXj With {.XsJe = Sale.Hjje(XsSetInfo.HjMode.XS), .Zkje = Sale.Hjje(XsSetInfo.HjMode.XJZK)})
+            View.Additem(NewXj())
         ElseIf View.IsJz Then
             View.ClearXj()
         End If
     End Sub
+
+    ''' <summary>The subtotal row; with a points card (VipUseJFTs) it shows the sale's points and what is left to the next ones.</summary>
+    Private Function NewXj() As SaleXj
+        Dim oXj As New SaleXj
+        Dim nJe As Decimal
+        Dim nJf As Decimal
+        If Sale.isVipJf(nJe, nJf) Then oXj.MakeJsJf(Sale.GetVipJf())
+        oXj.XsJe = Sale.Hjje(XsSetInfo.HjMode.XS)
+        oXj.Zkje = Sale.Hjje(XsSetInfo.HjMode.XJZK)
+        oXj.ShowJfTs("VIP", nJe, nJf)
+        Return oXj
+    End Function
 
     Private Sub Sale_EClearXj() Handles Sale.EClearXj
         If View.IsJz Then View.ClearXj()

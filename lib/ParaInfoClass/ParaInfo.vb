@@ -1,7 +1,8 @@
 ''' <summary>
 ''' The till's settings. Every setting is a public ParaItem property, so print templates can reach
-''' any of them by name ({Para.X}, @PARA.X). Loaded from the [Para] section of a settings file; a
-''' path setting (name ending in Path or File) given relative is taken from the program folder.
+''' any of them by name ({Para.X}, @PARA.X); VipUseJFTs, used as a Boolean, is a ParaBool. Loaded
+''' from the [Para] section of a settings file; a path setting (name ending in Path or File) given
+''' relative is taken from the program folder.
 ''' </summary>
 Public Class ParaInfo
     Public Property WcfParaSetupFile As String = ""
@@ -64,7 +65,7 @@ Public Class ParaInfo
     Public Property vipScanMode As New ParaItem
     Public Property VipScanStyle As New ParaItem
     Public Property VipThCanUse As New ParaItem
-    Public Property VipUseJFTs As New ParaItem
+    Public Property VipUseJFTs As New ParaBool
     Public Property XlMode As New ParaItem
     Public Property XsFileRepeatNum As New ParaItem
     Public Property XsStateMFiledList As New ParaItem
@@ -85,6 +86,8 @@ Public Class ParaInfo
             If p Is Nothing Then Continue For
             If p.PropertyType Is GetType(ParaItem) Then
                 CType(p.GetValue(Me, Nothing), ParaItem).Value = sValue
+            ElseIf p.PropertyType Is GetType(ParaBool) Then
+                CType(p.GetValue(Me, Nothing), ParaBool).Value = isTrue(sValue)
             ElseIf p.PropertyType Is GetType(Boolean) Then
                 p.SetValue(Me, isTrue(sValue), Nothing)
             Else
@@ -109,4 +112,9 @@ Public Class ParaItem
     Public Overrides Function ToString() As String
         Return Value
     End Function
+End Class
+
+''' <summary>A yes/no setting whose Value the code uses as a Boolean (Not VipUseJFTs.Value); True for the texts isTrue takes.</summary>
+Public Class ParaBool
+    Public Property Value As Boolean
 End Class

@@ -311,4 +311,32 @@ Public Class ScreenTests
         End Using
         Assert.Equal("兑换 此会员的积分是0!!", f.View.ShowXx)
     End Sub
+
+    ''' <summary>A card with 1 point per 10: F9's row shows the points and the hint; checkout adds the points
+    ''' to the card, also with the preview off and no F9.</summary>
+    <Fact>
+    Public Sub MemberPointsAtSubtotalAndCheckout()
+        Dim f = NewForm()
+        Dim sId = NewCard(f.oTill, "积分", "10", "1")
+        Key(f, "XS", A)
+        Key(f, "XS", B)
+        Using Answering(Scan(sId))
+            Key(f, "HY_SK")
+        End Using
+        Key(f, "XJ")
+        Dim oXj = f.View.ISaleI.Items.OfType(Of MiraVan.SaleXj).Single
+        Assert.Equal("小计: 16.0000 元[积分:1]", Find(oXj, "labXj").Text)
+        Assert.Equal("VIP 您再消费4.00元,就可以积2.00分了", Find(oXj, "labJfTs").Text)
+        Key(f, "XJJZ", "20")
+        Key(f, "JZOK")
+        Assert.Equal(101D, CDec(Hq(f.oTill, "select jfds from card where id=@p0", sId)))
+        f.oTill.Para.VipUseJFTs.Value = False
+        Key(f, "XS", A)
+        Using Answering(Scan(sId))
+            Key(f, "HY_SK")
+        End Using
+        Key(f, "XJJZ", "10")
+        Key(f, "JZOK")
+        Assert.Equal(102D, CDec(Hq(f.oTill, "select jfds from card where id=@p0", sId)))
+    End Sub
 End Class
