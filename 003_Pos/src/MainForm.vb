@@ -140,11 +140,23 @@ Partial Public Class MainForm
 
     Private Sub Sale_XsModeChanged(ByVal oMode As XsSetInfo.UiMode, ByVal sJzMode As String) Handles Sale.XsModeChanged
         If oMode = XsSetInfo.UiMode.JzMode Then
-            View.Additem(New SaleXj With {.XsJe = Sale.Hjje(XsSetInfo.HjMode.XS), .Zkje = Sale.Hjje(XsSetInfo.HjMode.XJZK)})
+            View.Additem(NewXj())
         ElseIf View.IsJz Then
             View.ClearXj()
         End If
     End Sub
+
+    ''' <summary>The subtotal row; with a points card (VipUseJFTs) it shows the sale's points and what is left to the next ones.</summary>
+    Private Function NewXj() As SaleXj
+        Dim oXj As New SaleXj
+        Dim nJe As Decimal
+        Dim nJf As Decimal
+        If Sale.isVipJf(nJe, nJf) Then oXj.MakeJsJf(Sale.GetVipJf())
+        oXj.XsJe = Sale.Hjje(XsSetInfo.HjMode.XS)
+        oXj.Zkje = Sale.Hjje(XsSetInfo.HjMode.XJZK)
+        oXj.ShowJfTs("VIP", nJe, nJf)
+        Return oXj
+    End Function
 
     Private Sub Sale_EClearXj() Handles Sale.EClearXj
         If View.IsJz Then View.ClearXj()
@@ -238,6 +250,7 @@ Partial Public Class MainForm
 
     Private Sub Sale_JzError(ByVal dVip As Boolean, ByVal sVipOnlyid As String) Handles Sale.JzError
         Using f As New JzError With {.VipOnlyid = sVipOnlyid}
+            AddHandler f.PrintVipOnlyid, AddressOf Sale.PrintString
             f.ShowDialog(Me)
         End Using
     End Sub
@@ -246,8 +259,13 @@ Partial Public Class MainForm
         LabDisplay.Text = sText
     End Sub
 
+    ''' <summary>The IC card read onto the sale (Nothing when the sale lets it go).</summary>
+    Private Sub XsUse_E_Show_ICCardInfo(ByVal oIC As ICCard_APP.ICProperty) Handles XsUse.E_Show_ICCardInfo
+        If oIC IsNot Nothing Then XsUse.DisplayText = "IC卡:" & oIC.vipInfo.vipMid & " " & oIC.vipInfo.vipMc
+    End Sub
+
     Private Sub Sale_ShowVipFormFix(ByVal sTitle As String, ByVal sShow As String, ByVal sMode As String, ByVal dClose As Boolean) Handles Sale.ShowVipFormFix
-        View.ShowXx = If(dClose, "", sTitle & " " & sShow)
+        View.ShowXx = sTitle & " " & sShow
     End Sub
 
     Private Sub Sale_ShowMust(ByVal sShow As String) Handles Sale.ShowMust
