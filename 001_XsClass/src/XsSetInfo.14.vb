@@ -9,10 +9,6 @@ Partial Public Class XsSetInfo
 
 
     ''' <summary>
-    ''' XsUse is left out of XML serialization.
-    ''' </summary>
-
-    ''' <summary>
     ''' 支付宝支付销售条码明细
     ''' </summary>
     ''' <returns></returns>

@@ -18,11 +18,6 @@ Partial Public Class XsSetInfo
 
 #Region "变量"
 
-    ''' <summary>
-    ''' 销售使用参数
-    ''' </summary>
-    ''' <remarks></remarks>
-
 #End Region
 
     ''' <summary>

@@ -19,9 +19,6 @@ Imports CxCriPortal
 Partial Public Class XsSetInfo
     Implements IDisposable
 
-    ''' <summary>
-    ''' Kept out of XML serialization.
-    ''' </summary>
 #Region "---事件声明"
 
 #End Region '---事件声明

@@ -13,11 +13,6 @@ Partial Public Class XsSetInfo
     Implements IDisposable
 
 
-    ''' <summary>
-    ''' This field is excluded from XML serialization of this object.
-    ''' </summary>
-
-
     Public Function VipICFillV2(ByVal sMode As String, ByVal oIC As ICCard_APP.ICProperty, ByVal sPassword As String, ByVal sJe As String) As String
         If oIC Is Nothing Then
             Return "没有检测到IC卡!!"
