@@ -43,8 +43,13 @@ Public Class Tools
         Return r
     End Function
 
-    Public Shared Function getGuidString(sPrefix As String, n As Integer, sSide As String) As String
-        Return sPrefix
+    ''' <summary>sText with nLen characters of a new GUID before it (sSide "Q") or after it (any other sSide).</summary>
+    Public Shared Function getGuidString(ByVal sText As String, ByVal nLen As Integer, ByVal sSide As String) As String
+        Dim sGuid As String = Guid.NewGuid.ToString("N").Substring(0, nLen)
+        If sSide = "Q" Then
+            Return sGuid & sText
+        End If
+        Return sText & sGuid
     End Function
 
     Public Shared Function MakeOrder(oGoods As List(Of Goods_Detail), sAuthCode As String, sSubject As String, nJe As Decimal, sOrderId As String, sStoreId As String, sTimeout As String, ByRef sTradeNo As String, ByRef sBuyerId As String) As AliPayReturn
