@@ -1,5 +1,6 @@
 ' Stand-in for the FastReport (.frx) printing wrapper: instead of rendering the report, InitPrint appends the
-' tables of dPrintData as text to "<program folder>\<PrinterName>.txt".
+' tables of dPrintData as text to "<program folder>\<PrinterName>.txt". A template only loaded (before any sale)
+' has rows in its fixed-parameter tables (FixPara_) alone: then nothing is printed.
 Imports System.IO
 
 Public Class FRX_Class
@@ -9,15 +10,31 @@ Public Class FRX_Class
 
     Public Sub InitPrint()
         If dPrintData Is Nothing Then Return
-        Dim sb As New System.Text.StringBuilder
+        Dim dHasSale As Boolean = False
+        For Each dTab As DataTable In dPrintData.Tables
+            If dTab.Rows.Count > 0 AndAlso UCase(dTab.TableName).StartsWith("FIXPARA_") = False Then dHasSale = True
+        Next
+        If dHasSale = False Then Return
+        Dim oSb As New System.Text.StringBuilder
+        Dim sLine As String
         For Each dTab As DataTable In dPrintData.Tables
             If dTab.Rows.Count = 0 Then Continue For
-            sb.AppendLine("[" & dTab.TableName & "]")
-            sb.AppendLine(String.Join(vbTab, dTab.Columns.Cast(Of DataColumn).Select(Function(c) c.Caption)))
+            oSb.AppendLine("[" & dTab.TableName & "]")
+            sLine = ""
+            For i As Integer = 0 To dTab.Columns.Count - 1
+                If i > 0 Then sLine &= vbTab
+                sLine &= dTab.Columns(i).Caption
+            Next
+            oSb.AppendLine(sLine)
             For Each dRow As DataRow In dTab.Rows
-                sb.AppendLine(String.Join(vbTab, dRow.ItemArray.Select(Function(o) o.ToString)))
+                sLine = ""
+                For i As Integer = 0 To dTab.Columns.Count - 1
+                    If i > 0 Then sLine &= vbTab
+                    sLine &= dRow.Item(i).ToString
+                Next
+                oSb.AppendLine(sLine)
             Next
         Next
-        If sb.Length > 0 Then File.AppendAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, PrinterName & ".txt"), sb.ToString & vbCrLf)
+        File.AppendAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, PrinterName & ".txt"), oSb.ToString & vbCrLf)
     End Sub
 End Class
