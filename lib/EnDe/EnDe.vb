@@ -6,29 +6,35 @@
 Public Class EnDe
 
     Public Shared Function EnAes(ByVal sText As String, ByVal sKey As String) As String
-        Using a = MakeAes(sKey), t = a.CreateEncryptor
-            Dim b = Encoding.UTF8.GetBytes(sText)
-            Return Convert.ToBase64String(t.TransformFinalBlock(b, 0, b.Length))
+        Dim bText As Byte()
+        Using oAes As Aes = MakeAes(sKey)
+            Using oTransform As ICryptoTransform = oAes.CreateEncryptor
+                bText = Encoding.UTF8.GetBytes(sText)
+                Return Convert.ToBase64String(oTransform.TransformFinalBlock(bText, 0, bText.Length))
+            End Using
         End Using
     End Function
 
     Public Shared Function DeAes(ByVal sCipher As String, ByVal sKey As String) As String
         If sCipher.Trim = "" Then Return ""  ' an empty setting stays empty
-        Using a = MakeAes(sKey), t = a.CreateDecryptor
-            Dim b = Convert.FromBase64String(sCipher.Trim)
-            Return Encoding.UTF8.GetString(t.TransformFinalBlock(b, 0, b.Length))
+        Dim bCipher As Byte()
+        Using oAes As Aes = MakeAes(sKey)
+            Using oTransform As ICryptoTransform = oAes.CreateDecryptor
+                bCipher = Convert.FromBase64String(sCipher.Trim)
+                Return Encoding.UTF8.GetString(oTransform.TransformFinalBlock(bCipher, 0, bCipher.Length))
+            End Using
         End Using
     End Function
 
     Private Shared Function MakeAes(ByVal sKey As String) As Aes
-        Dim k = Encoding.UTF8.GetBytes(sKey)
-        Dim a = Aes.Create
-        Using h = SHA256.Create
-            a.Key = h.ComputeHash(k)
+        Dim bKey As Byte() = Encoding.UTF8.GetBytes(sKey)
+        Dim oAes As Aes = Aes.Create
+        Using oSha As SHA256 = SHA256.Create
+            oAes.Key = oSha.ComputeHash(bKey)
         End Using
-        Using h = MD5.Create
-            a.IV = h.ComputeHash(k)
+        Using oMd5 As MD5 = MD5.Create
+            oAes.IV = oMd5.ComputeHash(bKey)
         End Using
-        Return a
+        Return oAes
     End Function
 End Class

@@ -6,24 +6,34 @@ Public Class IniGale
     Public Sub Load(ByVal sFile As String, ByVal dAppend As Boolean)
         If Not dAppend Then Sections.Clear()
         Dim oSec As IniSection = Nothing
-        For Each sLine In File.ReadAllLines(sFile, Text.Encoding.UTF8)
-            Dim t = sLine.Trim
-            If t.StartsWith("[") AndAlso t.IndexOf("]"c) > 0 Then
-                Dim sName = t.Substring(1, t.IndexOf("]"c) - 1).Trim
+        Dim sTrim As String
+        Dim sName As String
+        Dim oKey As IniSection.IniKey
+        For Each sLine As String In File.ReadAllLines(sFile, Text.Encoding.UTF8)
+            sTrim = sLine.Trim
+            If sTrim.StartsWith("[") AndAlso sTrim.IndexOf("]"c) > 0 Then
+                sName = sTrim.Substring(1, sTrim.IndexOf("]"c) - 1).Trim
                 oSec = GetSection(sName)
                 If oSec Is Nothing Then
-                    oSec = New IniSection With {.Name = sName}
+                    oSec = New IniSection
+                    oSec.Name = sName
                     Sections.Add(oSec)
                 End If
-            ElseIf oSec IsNot Nothing AndAlso Not t.StartsWith(";") AndAlso t.IndexOf("="c) > 0 Then
-                oSec.Keys.Add(New IniSection.IniKey With {.Name = t.Substring(0, t.IndexOf("="c)).Trim, .Value = t.Substring(t.IndexOf("="c) + 1).Trim})
+            ElseIf oSec IsNot Nothing AndAlso Not sTrim.StartsWith(";") AndAlso sTrim.IndexOf("="c) > 0 Then
+                oKey = New IniSection.IniKey
+                oKey.Name = sTrim.Substring(0, sTrim.IndexOf("="c)).Trim
+                oKey.Value = sTrim.Substring(sTrim.IndexOf("="c) + 1).Trim
+                oSec.Keys.Add(oKey)
             End If
         Next
     End Sub
 
     ''' <summary>The section named sName (any case), Nothing when absent.</summary>
     Public Function GetSection(ByVal sName As String) As IniSection
-        Return Sections.Find(Function(s) String.Equals(s.Name, sName, StringComparison.OrdinalIgnoreCase))
+        For Each oSec As IniSection In Sections
+            If String.Equals(oSec.Name, sName, StringComparison.OrdinalIgnoreCase) Then Return oSec
+        Next
+        Return Nothing
     End Function
 
     Public Class IniSection

@@ -11,35 +11,37 @@ Public Class MicrocodeStrIoClass
 
         ''' <summary>Value of sKey in [sSection] of sFile, or sDefault when the file, section or key is missing.</summary>
         Public Shared Function RIni(ByVal sFile As String, ByVal sSection As String, ByVal sKey As String, ByVal sDefault As String) As String
-            Dim lines = Ini.ReadLines(sFile)
-            Dim i = Ini.FindKey(lines, sSection, sKey)
-            If i < 0 Then Return sDefault
-            Return lines(i).Substring(lines(i).IndexOf("="c) + 1).Trim
+            Dim oLines As List(Of String) = Ini.ReadLines(sFile)
+            Dim nLine As Integer = Ini.FindKey(oLines, sSection, sKey)
+            If nLine < 0 Then Return sDefault
+            Return oLines(nLine).Substring(oLines(nLine).IndexOf("="c) + 1).Trim
         End Function
 
         ''' <summary>Sets sKey=sValue in [sSection] of sFile; the key, section and file are made when missing.</summary>
         Public Shared Sub WIni(ByVal sFile As String, ByVal sSection As String, ByVal sKey As String, ByVal sValue As String)
             SyncLock Ini.FileLock
-            Dim lines = Ini.ReadLines(sFile)
+            Dim oLines As List(Of String) = Ini.ReadLines(sFile)
             Dim sLine As String = sKey & "=" & sValue
-            Dim i = Ini.FindKey(lines, sSection, sKey)
-            If i >= 0 Then
-                lines(i) = sLine
+            Dim nLine As Integer = Ini.FindKey(oLines, sSection, sKey)
+            Dim nSection As Integer
+            Dim nEnd As Integer
+            If nLine >= 0 Then
+                oLines(nLine) = sLine
             Else
-                Dim s = Ini.FindSection(lines, sSection)
-                If s < 0 Then
-                    lines.Add("[" & sSection & "]")
-                    lines.Add(sLine)
+                nSection = Ini.FindSection(oLines, sSection)
+                If nSection < 0 Then
+                    oLines.Add("[" & sSection & "]")
+                    oLines.Add(sLine)
                 Else
                     ' After the section's last non-blank line.
-                    Dim e = Ini.SectionEnd(lines, s)
-                    Do While e - 1 > s AndAlso lines(e - 1).Trim = ""
-                        e -= 1
+                    nEnd = Ini.SectionEnd(oLines, nSection)
+                    Do While nEnd - 1 > nSection AndAlso oLines(nEnd - 1).Trim = ""
+                        nEnd -= 1
                     Loop
-                    lines.Insert(e, sLine)
+                    oLines.Insert(nEnd, sLine)
                 End If
             End If
-            File.WriteAllLines(sFile, lines.ToArray, New UTF8Encoding(False))
+            File.WriteAllLines(sFile, oLines.ToArray, New UTF8Encoding(False))
             End SyncLock
         End Sub
 
@@ -54,10 +56,11 @@ Public Class MicrocodeStrIoClass
         ''' </summary>
         Public Shared Function BcString(ByVal sText As String, ByVal nLen As Integer, ByVal sChar As String, ByVal sSide As String) As String
             If sText Is Nothing Then sText = ""
-            Dim n = nLen - RegularExpressions.Regex.Replace(sText, "[\u4e00-\uf900]", "aa").Length
-            If n <= 0 OrElse sChar = "" Then Return sText
-            Dim sFill As New String(sChar(0), n)
-            Return If(UCase(sSide) = "Q", sFill & sText, sText & sFill)
+            Dim nFill As Integer = nLen - RegularExpressions.Regex.Replace(sText, "[\u4e00-\uf900]", "aa").Length
+            If nFill <= 0 OrElse sChar = "" Then Return sText
+            Dim sFill As New String(sChar(0), nFill)
+            If UCase(sSide) = "Q" Then Return sFill & sText
+            Return sText & sFill
         End Function
 
         ''' <summary>Number of pieces of sText split by sSep; 0 for blank text.</summary>
@@ -69,9 +72,9 @@ Public Class MicrocodeStrIoClass
         ''' <summary>The i-th (1-based) piece of sText split by sSep, trimmed; "" past the end. sMode "V" asks for the value.</summary>
         Public Shared Function Getstring(ByVal sText As String, ByVal i As Integer, ByVal sSep As String, ByVal sMode As String) As String
             If sText Is Nothing Then Return ""
-            Dim ss = Split(sText, sSep)
-            If i < 1 OrElse i > ss.Length Then Return ""
-            Return ss(i - 1).Trim
+            Dim sParts As String() = Split(sText, sSep)
+            If i < 1 OrElse i > sParts.Length Then Return ""
+            Return sParts(i - 1).Trim
         End Function
 
         ''' <summary>DB value as text; Nothing and DBNull give "".</summary>
@@ -95,8 +98,14 @@ Public Class MicrocodeStrIoClass
     Public Class GetMsg
         ''' <summary>Yes/No box; sDefault starting with "N" makes No the default button. Returns "Y" or "N".</summary>
         Public Shared Function YesNo(ByVal sText As String, ByVal sDefault As String, ByVal sTitle As String) As String
-            Dim nStyle = MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or If(UCase(sDefault).StartsWith("N"), MsgBoxStyle.DefaultButton2, MsgBoxStyle.DefaultButton1)
-            Return If(MsgBox(sText, nStyle, sTitle) = MsgBoxResult.Yes, "Y", "N")
+            Dim nStyle As MsgBoxStyle = MsgBoxStyle.YesNo Or MsgBoxStyle.Question
+            If UCase(sDefault).StartsWith("N") Then
+                nStyle = nStyle Or MsgBoxStyle.DefaultButton2
+            Else
+                nStyle = nStyle Or MsgBoxStyle.DefaultButton1
+            End If
+            If MsgBox(sText, nStyle, sTitle) = MsgBoxResult.Yes Then Return "Y"
+            Return "N"
         End Function
     End Class
 
@@ -109,18 +118,20 @@ Public Class MicrocodeStrIoClass
 
         ''' <summary>Name of the i-th (0-based) key of [sSection], "" when there is none.</summary>
         Public Shared Function GetKey(ByVal sFile As String, ByVal sSection As String, ByVal i As Integer) As String
-            Dim k = Keys(sFile, sSection)
-            Return If(i >= 0 AndAlso i < k.Count, k(i), "")
+            Dim oKeys As List(Of String) = Keys(sFile, sSection)
+            If i >= 0 AndAlso i < oKeys.Count Then Return oKeys(i)
+            Return ""
         End Function
 
         Private Shared Function Keys(ByVal sFile As String, ByVal sSection As String) As List(Of String)
-            Dim lines = ReadLines(sFile), r As New List(Of String)
-            Dim s = FindSection(lines, sSection)
-            If s < 0 Then Return r
-            For i = s + 1 To SectionEnd(lines, s) - 1
-                If KeyOf(lines(i)) <> "" Then r.Add(KeyOf(lines(i)))
+            Dim oLines As List(Of String) = ReadLines(sFile)
+            Dim oKeys As New List(Of String)
+            Dim nSection As Integer = FindSection(oLines, sSection)
+            If nSection < 0 Then Return oKeys
+            For i As Integer = nSection + 1 To SectionEnd(oLines, nSection) - 1
+                If KeyOf(oLines(i)) <> "" Then oKeys.Add(KeyOf(oLines(i)))
             Next
-            Return r
+            Return oKeys
         End Function
 
         ''' <summary>One reader or writer at a time: the sale's INI files are shared by every sale object.</summary>
@@ -134,32 +145,33 @@ Public Class MicrocodeStrIoClass
 
         ''' <summary>Key name of a "key=value" line; "" for blank, comment (;) and section lines.</summary>
         Private Shared Function KeyOf(ByVal sLine As String) As String
-            Dim t = sLine.Trim
-            If t.StartsWith(";") OrElse t.StartsWith("[") OrElse t.IndexOf("="c) <= 0 Then Return ""
-            Return t.Substring(0, t.IndexOf("="c)).Trim
+            Dim sTrim As String = sLine.Trim
+            If sTrim.StartsWith(";") OrElse sTrim.StartsWith("[") OrElse sTrim.IndexOf("="c) <= 0 Then Return ""
+            Return sTrim.Substring(0, sTrim.IndexOf("="c)).Trim
         End Function
 
-        Friend Shared Function FindSection(ByVal lines As List(Of String), ByVal sSection As String) As Integer
-            For i = 0 To lines.Count - 1
-                Dim t = lines(i).Trim
-                If t.StartsWith("[") AndAlso t.IndexOf("]"c) > 0 AndAlso String.Equals(t.Substring(1, t.IndexOf("]"c) - 1).Trim, sSection.Trim, StringComparison.OrdinalIgnoreCase) Then Return i
+        Friend Shared Function FindSection(ByVal oLines As List(Of String), ByVal sSection As String) As Integer
+            Dim sTrim As String
+            For i As Integer = 0 To oLines.Count - 1
+                sTrim = oLines(i).Trim
+                If sTrim.StartsWith("[") AndAlso sTrim.IndexOf("]"c) > 0 AndAlso String.Equals(sTrim.Substring(1, sTrim.IndexOf("]"c) - 1).Trim, sSection.Trim, StringComparison.OrdinalIgnoreCase) Then Return i
             Next
             Return -1
         End Function
 
-        ''' <summary>Index of the line after section s (the next section header, or the end).</summary>
-        Friend Shared Function SectionEnd(ByVal lines As List(Of String), ByVal s As Integer) As Integer
-            For i = s + 1 To lines.Count - 1
-                If lines(i).Trim.StartsWith("[") Then Return i
+        ''' <summary>Index of the line after section nSection (the next section header, or the end).</summary>
+        Friend Shared Function SectionEnd(ByVal oLines As List(Of String), ByVal nSection As Integer) As Integer
+            For i As Integer = nSection + 1 To oLines.Count - 1
+                If oLines(i).Trim.StartsWith("[") Then Return i
             Next
-            Return lines.Count
+            Return oLines.Count
         End Function
 
-        Friend Shared Function FindKey(ByVal lines As List(Of String), ByVal sSection As String, ByVal sKey As String) As Integer
-            Dim s = FindSection(lines, sSection)
-            If s < 0 Then Return -1
-            For i = s + 1 To SectionEnd(lines, s) - 1
-                If String.Equals(KeyOf(lines(i)), sKey.Trim, StringComparison.OrdinalIgnoreCase) Then Return i
+        Friend Shared Function FindKey(ByVal oLines As List(Of String), ByVal sSection As String, ByVal sKey As String) As Integer
+            Dim nSection As Integer = FindSection(oLines, sSection)
+            If nSection < 0 Then Return -1
+            For i As Integer = nSection + 1 To SectionEnd(oLines, nSection) - 1
+                If String.Equals(KeyOf(oLines(i)), sKey.Trim, StringComparison.OrdinalIgnoreCase) Then Return i
             Next
             Return -1
         End Function

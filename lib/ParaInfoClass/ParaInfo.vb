@@ -78,20 +78,23 @@ Public Class ParaInfo
 
     ''' <summary>Loads each key of [Para] in sFile into the property of that name (any case); unknown keys are skipped.</summary>
     Public Sub New(ByVal sFile As String)
-        For i = 0 To Ini.NumKeys(sFile, "Para") - 1
-            Dim sKey = Ini.GetKey(sFile, "Para", i)
-            Dim sValue = GetS.RIni(sFile, "Para", sKey, "")
-            Dim p = Me.GetType.GetProperty(sKey, Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.IgnoreCase)
-            If p Is Nothing Then Continue For
-            If p.PropertyType Is GetType(ParaItem) Then
-                CType(p.GetValue(Me, Nothing), ParaItem).Value = sValue
-            ElseIf p.PropertyType Is GetType(Boolean) Then
-                p.SetValue(Me, isTrue(sValue), Nothing)
+        Dim sKey As String
+        Dim sValue As String
+        Dim oProp As Reflection.PropertyInfo
+        For i As Integer = 0 To Ini.NumKeys(sFile, "Para") - 1
+            sKey = Ini.GetKey(sFile, "Para", i)
+            sValue = GetS.RIni(sFile, "Para", sKey, "")
+            oProp = Me.GetType.GetProperty(sKey, Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.IgnoreCase)
+            If oProp Is Nothing Then Continue For
+            If oProp.PropertyType Is GetType(ParaItem) Then
+                CType(oProp.GetValue(Me, Nothing), ParaItem).Value = sValue
+            ElseIf oProp.PropertyType Is GetType(Boolean) Then
+                oProp.SetValue(Me, isTrue(sValue), Nothing)
             Else
-                If (p.Name.EndsWith("Path") OrElse p.Name.EndsWith("File")) AndAlso sValue <> "" Then
+                If (oProp.Name.EndsWith("Path") OrElse oProp.Name.EndsWith("File")) AndAlso sValue <> "" Then
                     sValue = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, sValue.Replace("\"c, Path.DirectorySeparatorChar)))
                 End If
-                p.SetValue(Me, sValue, Nothing)
+                oProp.SetValue(Me, sValue, Nothing)
             End If
         Next
     End Sub

@@ -4,11 +4,11 @@
 ''' </summary>
 Public Class Scale
     Public Shared Function GetPlatBySpxx(ByVal dSpDataRow As DataRow) As XsClass.DZCdata
-        Dim sFile = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Scale.txt")
+        Dim sFile As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Scale.txt")
         If Not IO.File.Exists(sFile) Then Return Nothing
-        Dim o As New XsClass.DZCdata
-        o.nSl = Val(IO.File.ReadAllText(sFile))
-        o.nJe = Math.Round(o.nSl * Val(dSpDataRow("lsj").ToString), 2, MidpointRounding.AwayFromZero)
-        Return o
+        Dim oData As New XsClass.DZCdata
+        oData.nSl = Val(IO.File.ReadAllText(sFile))
+        oData.nJe = Math.Round(oData.nSl * Val(dSpDataRow("lsj").ToString), 2, MidpointRounding.AwayFromZero)
+        Return oData
     End Function
 End Class
