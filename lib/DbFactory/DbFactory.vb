@@ -28,31 +28,32 @@ Public Class DbFactory
     End Property
 
     ''' <summary>A store file that is missing is created from the schema file (statements separated by ';').</summary>
-    Public Sub New(sPath As String, sGoods As String, sSales As String, sOutbox As String, sSchemaFile As String)
+    Public Sub New(ByVal sPath As String, ByVal sGoods As String, ByVal sSales As String, ByVal sOutbox As String, ByVal sSchemaFile As String)
+        Dim sSchema As String
         Path = sPath
         _Files = {sGoods, sSales, sOutbox}
         IO.Directory.CreateDirectory(sPath)
         For _Store = 2 To 0 Step -1
             If Not CheckDbisExists() Then
-                Dim sSchema = IO.File.ReadAllText(sSchemaFile)
+                sSchema = IO.File.ReadAllText(sSchemaFile)
                 RunSqlIud(sSchema)
             End If
         Next
         _Store = 0
     End Sub
 
-    Public Sub SetMode(eMode As E_SetMode)
-        Dim n As Integer
+    Public Sub SetMode(ByVal eMode As E_SetMode)
+        Dim nStore As Integer
         Select Case eMode
             Case E_SetMode.Xs, E_SetMode.NY, E_SetMode.IDENTITY_INSERT, E_SetMode._SetInsert, E_SetMode.Sync
-                n = 1
+                nStore = 1
             Case E_SetMode.Shared, E_SetMode._UpLoadInsert, E_SetMode.Unsync
-                n = 2
+                nStore = 2
             Case Else
-                n = 0
+                nStore = 0
         End Select
-        If n <> _Store Then Close()
-        _Store = n
+        If nStore <> _Store Then Close()
+        _Store = nStore
     End Sub
 
     Public Sub Open()
@@ -71,82 +72,98 @@ Public Class DbFactory
         Return IO.File.Exists(IO.Path.Combine(Path, DbName))
     End Function
 
-    Public Function CheckTableExist(sTable As String) As Boolean
-        Return Use(Function(c)
-                       Using cmd As New SqliteCommand("select count(*) from sqlite_master where type='table' and name=@n collate nocase", c)
-                           cmd.Parameters.AddWithValue("@n", sTable)
-                           Return CLng(cmd.ExecuteScalar()) > 0
-                       End Using
-                   End Function)
+    Public Function CheckTableExist(ByVal sTable As String) As Boolean
+        Dim dOwn As Boolean = OpenOwn()
+        Try
+            Using oCmd As New SqliteCommand("select count(*) from sqlite_master where type='table' and name=@n collate nocase", _Conn)
+                oCmd.Parameters.AddWithValue("@n", sTable)
+                Return CLng(oCmd.ExecuteScalar()) > 0
+            End Using
+        Finally
+            If dOwn Then Close()
+        End Try
     End Function
 
-    Public Function GetDataTable(sSql As String, sTableName As String) As DataTable
+    Public Function GetDataTable(ByVal sSql As String, ByVal sTableName As String) As DataTable
         Return getDataSet(sSql, {sTableName}).Tables(0)
     End Function
 
     ''' <summary>Runs the ';'-separated statements; result i is named sTableNames(i).</summary>
-    Public Function getDataSet(sSql As String, sTableNames As String()) As DataSet
-        Return Use(Function(c)
-                       Dim ds As New DataSet
-                       Using a As New SqliteDataAdapter(sSql, c)
-                           a.Fill(ds)
-                       End Using
-                       For i = 0 To ds.Tables.Count - 1
-                           ds.Tables(i).TableName = sTableNames(i)
-                       Next
-                       Return ds
-                   End Function)
+    Public Function getDataSet(ByVal sSql As String, ByVal sTableNames As String()) As DataSet
+        Dim dOwn As Boolean = OpenOwn()
+        Dim dSet As New DataSet
+        Try
+            Using oAdapter As New SqliteDataAdapter(sSql, _Conn)
+                oAdapter.Fill(dSet)
+            End Using
+            For i As Integer = 0 To dSet.Tables.Count - 1
+                dSet.Tables(i).TableName = sTableNames(i)
+            Next
+            Return dSet
+        Finally
+            If dOwn Then Close()
+        End Try
     End Function
 
     ''' <summary>First column of the first row as text; "" when there is no row. sMode "V" = value.</summary>
-    Public Function RunOneOne(sSql As String, sMode As String) As String
-        Return Use(Function(c)
-                       Using cmd As New SqliteCommand(sSql, c)
-                           Dim o = cmd.ExecuteScalar()
-                           Return If(o Is Nothing, "", o.ToString)
-                       End Using
-                   End Function)
+    Public Function RunOneOne(ByVal sSql As String, ByVal sMode As String) As String
+        Dim dOwn As Boolean = OpenOwn()
+        Dim oValue As Object
+        Try
+            Using oCmd As New SqliteCommand(sSql, _Conn)
+                oValue = oCmd.ExecuteScalar()
+                If oValue Is Nothing Then Return ""
+                Return oValue.ToString
+            End Using
+        Finally
+            If dOwn Then Close()
+        End Try
     End Function
 
     Public Function CreateRunSqlTable() As DataTable
-        Dim t As New DataTable("RunSql")
-        t.Columns.Add("runsql", GetType(String))
-        Return t
+        Dim dTable As New DataTable("RunSql")
+        dTable.Columns.Add("runsql", GetType(String))
+        Return dTable
     End Function
 
-    Public Sub RunSqlIud(sSql As String)
-        Use(Function(c) Exec(sSql, c, Nothing))
+    Public Sub RunSqlIud(ByVal sSql As String)
+        Dim dOwn As Boolean = OpenOwn()
+        Try
+            Exec(sSql, _Conn, Nothing)
+        Finally
+            If dOwn Then Close()
+        End Try
     End Sub
 
     ''' <summary>Runs every row's runsql in one transaction: all or nothing.</summary>
-    Public Function RunSqlMore(dTable As DataTable) As Boolean
-        Return Use(Function(c)
-                       Using tr = c.BeginTransaction()
-                           For Each r As DataRow In dTable.Rows
-                               Exec(r("runsql").ToString, c, tr)
-                           Next
-                           tr.Commit()
-                       End Using
-                       Return True
-                   End Function)
+    Public Function RunSqlMore(ByVal dTable As DataTable) As Boolean
+        Dim dOwn As Boolean = OpenOwn()
+        Try
+            Using oTrans As SqliteTransaction = _Conn.BeginTransaction()
+                For Each dRow As DataRow In dTable.Rows
+                    Exec(dRow("runsql").ToString, _Conn, oTrans)
+                Next
+                oTrans.Commit()
+            End Using
+            Return True
+        Finally
+            If dOwn Then Close()
+        End Try
     End Function
 
     ''' <summary>The code writes the tokens 'CHGDATE' and 'CHGTIME' for the moment of writing; they are bound here.</summary>
-    Private Function Exec(sSql As String, c As SqliteConnection, tr As SqliteTransaction) As Integer
-        Using cmd As New SqliteCommand(sSql.Replace("'CHGDATE'", "@chgdate").Replace("'CHGTIME'", "@chgtime"), c, tr)
-            cmd.Parameters.AddWithValue("@chgdate", Format(Now, "yyyy-MM-dd"))
-            cmd.Parameters.AddWithValue("@chgtime", Format(Now, "HH:mm:ss"))
-            Return cmd.ExecuteNonQuery()
+    Private Function Exec(ByVal sSql As String, ByVal oConn As SqliteConnection, ByVal oTrans As SqliteTransaction) As Integer
+        Using oCmd As New SqliteCommand(sSql.Replace("'CHGDATE'", "@chgdate").Replace("'CHGTIME'", "@chgtime"), oConn, oTrans)
+            oCmd.Parameters.AddWithValue("@chgdate", Format(Now, "yyyy-MM-dd"))
+            oCmd.Parameters.AddWithValue("@chgtime", Format(Now, "HH:mm:ss"))
+            Return oCmd.ExecuteNonQuery()
         End Using
     End Function
 
-    Private Function Use(Of T)(f As Func(Of SqliteConnection, T)) As T
-        Dim bOwn = _Conn Is Nothing
+    ''' <summary>Opens the store when it is not open yet; True when it was opened here, and the caller then closes it.</summary>
+    Private Function OpenOwn() As Boolean
+        Dim dOwn As Boolean = _Conn Is Nothing
         Open()
-        Try
-            Return f(_Conn)
-        Finally
-            If bOwn Then Close()
-        End Try
+        Return dOwn
     End Function
 End Class
