@@ -47,10 +47,10 @@ Public Class IGroupI
         [Sub]
     End Enum
 
-    Public Event ItemAfterSelected(oldSender As Object, sender As Object)
-    Public Event ItemBeforeSelected(oldSender As Object, sender As Object, ByRef dCancel As Boolean)
-    Public Event AutoHeightRemove(iHeight As Integer)
-    Public Event AutoReHeight(iHeight As Integer, iAddHeight As Integer)
+    Public Event ItemAfterSelected(ByVal oldSender As Object, ByVal sender As Object)
+    Public Event ItemBeforeSelected(ByVal oldSender As Object, ByVal sender As Object, ByRef dCancel As Boolean)
+    Public Event AutoHeightRemove(ByVal iHeight As Integer)
+    Public Event AutoReHeight(ByVal iHeight As Integer, ByVal iAddHeight As Integer)
 
     Public Property AllowPaging As Boolean
     Public Property AllowSelected As Boolean = True
@@ -88,7 +88,7 @@ Public Class IGroupI
         Get
             Return _SelectColor
         End Get
-        Set(value As Color)
+        Set(ByVal value As Color)
             _SelectColor = value
             If _Sel IsNot Nothing Then _Sel.BackColor = value
         End Set
@@ -98,7 +98,7 @@ Public Class IGroupI
         Get
             Return CShort(_Items.IndexOf(_Sel))
         End Get
-        Set(value As Short)
+        Set(ByVal value As Short)
             If value >= 0 AndAlso value < _Items.Count Then SelectItem = _Items(value)
         End Set
     End Property
@@ -111,119 +111,122 @@ Public Class IGroupI
         Get
             Return _Sel
         End Get
-        Set(value As iGroupItem)
-            Dim old = _Sel
-            If old Is Nothing AndAlso value Is Nothing Then Exit Property
-            Dim cancel As Boolean = False
-            RaiseEvent ItemBeforeSelected(old, value, cancel)
-            If cancel Then Exit Property
-            If old IsNot Nothing AndAlso old IsNot value Then Unmark(old)
+        Set(ByVal value As iGroupItem)
+            Dim oOld As iGroupItem = _Sel
+            If oOld Is Nothing AndAlso value Is Nothing Then Exit Property
+            Dim dCancel As Boolean = False
+            RaiseEvent ItemBeforeSelected(oOld, value, dCancel)
+            If dCancel Then Exit Property
+            If oOld IsNot Nothing AndAlso oOld IsNot value Then Unmark(oOld)
             _Sel = value
             If value IsNot Nothing Then Mark(value)
-            RaiseEvent ItemAfterSelected(old, value)
+            RaiseEvent ItemAfterSelected(oOld, value)
         End Set
     End Property
 
-    Private Sub Mark(it As iGroupItem)
-        If Not it.Selected Then it.UnselectedColor = it.BackColor
-        it.Selected = True
-        it.BackColor = _SelectColor
-        it.Invalidate()
+    Private Sub Mark(ByVal oItem As iGroupItem)
+        If Not oItem.Selected Then oItem.UnselectedColor = oItem.BackColor
+        oItem.Selected = True
+        oItem.BackColor = _SelectColor
+        oItem.Invalidate()
     End Sub
-    Private Sub Unmark(it As iGroupItem)
-        If Not it.Selected Then Exit Sub
-        it.Selected = False
-        it.BackColor = it.UnselectedColor
-        it.Invalidate()
+    Private Sub Unmark(ByVal oItem As iGroupItem)
+        If Not oItem.Selected Then Exit Sub
+        oItem.Selected = False
+        oItem.BackColor = oItem.UnselectedColor
+        oItem.Invalidate()
     End Sub
 
-    Public Sub Additem(item As iGroupItem)
-        _Items.Add(item)
+    Public Sub Additem(ByVal oItem As iGroupItem)
+        _Items.Add(oItem)
     End Sub
     ''' <summary>Removes the current row; the row that takes its place (or the new last row) becomes current.</summary>
     Public Sub RemoveItem()
         If _Sel IsNot Nothing Then RemoveItem(_Sel)
     End Sub
-    Public Sub RemoveItem(item As iGroupItem)
-        _Items.Remove(item)
+    Public Sub RemoveItem(ByVal oItem As iGroupItem)
+        _Items.Remove(oItem)
     End Sub
     Public Sub Clear()
         _Items.Clear()
     End Sub
-    Public Sub ReBuildHeight(item As iGroupItem)
+    Public Sub ReBuildHeight(ByVal oItem As iGroupItem)
         ReLayout()
     End Sub
     Public Sub AccountPages()
         ReLayout()
     End Sub
-    Public Sub AccountShowPage(page As Short)
-        Me.Page = CShort(Math.Max(1, Math.Min(page, _Pages)))
+    Public Sub AccountShowPage(ByVal nPage As Short)
+        Me.Page = CShort(Math.Max(1, Math.Min(nPage, _Pages)))
         ReLayout()
     End Sub
-    Public Sub ScrollTo(item As iGroupItem)
-        If item Is Nothing OrElse Not _Items.Contains(item) Then Exit Sub
+    Public Sub ScrollTo(ByVal oItem As iGroupItem)
+        If oItem Is Nothing OrElse Not _Items.Contains(oItem) Then Exit Sub
         If AllowPaging Then
-            If Page <> item.PageNo Then AccountShowPage(CShort(item.PageNo))
+            If Page <> oItem.PageNo Then AccountShowPage(CShort(oItem.PageNo))
         Else
-            ScrollControlIntoView(item)
+            ScrollControlIntoView(oItem)
         End If
     End Sub
     Public Sub SelectUp()
         If _Items.Count = 0 Then Exit Sub
-        Dim i = _Items.IndexOf(_Sel)
-        SelectItem = _Items(If(i < 0, _Items.Count - 1, Math.Max(0, i - 1)))
+        Dim nIndex As Integer = _Items.IndexOf(_Sel)
+        SelectItem = _Items(If(nIndex < 0, _Items.Count - 1, Math.Max(0, nIndex - 1)))
         ScrollTo(_Sel)
     End Sub
     Public Sub SelectDown()
         If _Items.Count = 0 Then Exit Sub
-        Dim i = _Items.IndexOf(_Sel)
-        SelectItem = _Items(Math.Min(_Items.Count - 1, i + 1))
+        Dim nIndex As Integer = _Items.IndexOf(_Sel)
+        SelectItem = _Items(Math.Min(_Items.Count - 1, nIndex + 1))
         ScrollTo(_Sel)
     End Sub
     Public Sub SelectLastItem()
-        If _Items.Count > 0 Then SelectItem = _Items(_Items.Count - 1) : ScrollTo(_Sel)
+        If _Items.Count > 0 Then
+            SelectItem = _Items(_Items.Count - 1)
+            ScrollTo(_Sel)
+        End If
     End Sub
 
-    Private Sub Attach(item As iGroupItem)
-        item.MeParent = Me
-        item.NaturalWidth = item.Width
-        AddHandler item.ItemClick, AddressOf RowClick
-        AddHandler item.SizeChanged, AddressOf RowSizeChanged
-        Controls.Add(item)
-        item.SetIndex(_Items.IndexOf(item))
+    Private Sub Attach(ByVal oItem As iGroupItem)
+        oItem.MeParent = Me
+        oItem.NaturalWidth = oItem.Width
+        AddHandler oItem.ItemClick, AddressOf RowClick
+        AddHandler oItem.SizeChanged, AddressOf RowSizeChanged
+        Controls.Add(oItem)
+        oItem.SetIndex(_Items.IndexOf(oItem))
         ReLayout()
     End Sub
-    Private Sub Detach(item As iGroupItem, index As Integer)
-        RemoveHandler item.ItemClick, AddressOf RowClick
-        RemoveHandler item.SizeChanged, AddressOf RowSizeChanged
-        If item Is _Sel Then
+    Private Sub Detach(ByVal oItem As iGroupItem, ByVal nIndex As Integer)
+        RemoveHandler oItem.ItemClick, AddressOf RowClick
+        RemoveHandler oItem.SizeChanged, AddressOf RowSizeChanged
+        If oItem Is _Sel Then
             If _Items.Count = 0 Then
                 SelectItem = Nothing
             Else
-                SelectItem = _Items(Math.Min(index, _Items.Count - 1))
+                SelectItem = _Items(Math.Min(nIndex, _Items.Count - 1))
             End If
-            If item Is _Sel Then _Sel = Nothing
+            If oItem Is _Sel Then _Sel = Nothing
         End If
-        Unmark(item)
-        item.MeParent = Nothing
-        Controls.Remove(item)
+        Unmark(oItem)
+        oItem.MeParent = Nothing
+        Controls.Remove(oItem)
         ReLayout()
     End Sub
-    Private Sub RowClick(sender As Object, index As Integer, e As MouseEventArgs)
-        Dim row As Control = TryCast(sender, Control)
-        While row IsNot Nothing AndAlso Not (TypeOf row Is iGroupItem AndAlso row.Parent Is Me)
-            row = row.Parent
+    Private Sub RowClick(ByVal sender As Object, ByVal index As Integer, ByVal e As MouseEventArgs)
+        Dim oRow As Control = TryCast(sender, Control)
+        While oRow IsNot Nothing AndAlso Not (TypeOf oRow Is iGroupItem AndAlso oRow.Parent Is Me)
+            oRow = oRow.Parent
         End While
-        If AllowSelected AndAlso row IsNot Nothing AndAlso row IsNot _Sel Then SelectItem = CType(row, iGroupItem)
+        If AllowSelected AndAlso oRow IsNot Nothing AndAlso oRow IsNot _Sel Then SelectItem = CType(oRow, iGroupItem)
     End Sub
-    Private Sub RowSizeChanged(sender As Object, e As EventArgs)
+    Private Sub RowSizeChanged(ByVal sender As Object, ByVal e As EventArgs)
         ReLayout()
     End Sub
-    Protected Overrides Sub OnResize(e As EventArgs)
+    Protected Overrides Sub OnResize(ByVal e As EventArgs)
         MyBase.OnResize(e)
         ReLayout()
     End Sub
-    Protected Overrides Sub OnClientSizeChanged(e As EventArgs)
+    Protected Overrides Sub OnClientSizeChanged(ByVal e As EventArgs)
         MyBase.OnClientSizeChanged(e)
         ReLayout()
     End Sub
@@ -234,17 +237,18 @@ Public Class IGroupI
         _InLayout = True
         Try
             ' Rows fill the width left beside a vertical scrollbar when they overflow the view.
-            Dim w = Width - If(BorderStyle = BorderStyle.None, 0, If(BorderStyle = BorderStyle.FixedSingle, 2, 4))
-            If AutoScroll AndAlso Not AllowPaging AndAlso Not AutoHeight AndAlso Arrange(w, False) > ClientSize.Height Then w -= SystemInformation.VerticalScrollBarWidth
-            Dim h = Arrange(w, True)
-            If AutoHeight AndAlso h <> _ContentHeight Then
-                Dim before = _ContentHeight
-                _ContentHeight = h
-                Height = h
-                If h = 0 Then
-                    RaiseEvent AutoHeightRemove(before)
+            Dim nWidth As Integer = Width - If(BorderStyle = BorderStyle.None, 0, If(BorderStyle = BorderStyle.FixedSingle, 2, 4))
+            If AutoScroll AndAlso Not AllowPaging AndAlso Not AutoHeight AndAlso Arrange(nWidth, False) > ClientSize.Height Then nWidth -= SystemInformation.VerticalScrollBarWidth
+            Dim nHeight As Integer = Arrange(nWidth, True)
+            Dim nBefore As Integer
+            If AutoHeight AndAlso nHeight <> _ContentHeight Then
+                nBefore = _ContentHeight
+                _ContentHeight = nHeight
+                Height = nHeight
+                If nHeight = 0 Then
+                    RaiseEvent AutoHeightRemove(nBefore)
                 Else
-                    RaiseEvent AutoReHeight(h, h - before)
+                    RaiseEvent AutoReHeight(nHeight, nHeight - nBefore)
                 End If
             End If
         Finally
@@ -253,48 +257,62 @@ Public Class IGroupI
     End Sub
 
     ''' <summary>Works out (and with apply, sets) place, width, number and page of every row; returns the rows' height.</summary>
-    Private Function Arrange(w As Integer, apply As Boolean) As Integer
-        Dim org = If(AllowPaging, Point.Empty, AutoScrollPosition)
-        Dim x = 0, y = 0, rowH = 0, pageTop = 0, pg = 1
-        For i = 0 To _Items.Count - 1
-            Dim it = _Items(i)
-            Dim iw = If(it.NaturalWidth * 2 + Mig > w, w, it.NaturalWidth)
-            If x > 0 AndAlso x + iw > w Then x = 0 : y += rowH + Mig : rowH = 0
-            If AllowPaging AndAlso x = 0 AndAlso y > pageTop AndAlso y + it.Height > pageTop + ClientSize.Height Then pageTop = y : pg += 1
-            If apply Then
-                If it.Index <> i Then it.SetIndex(i)
-                it.PageNo = pg
-                it.Bounds = New Rectangle(x + org.X, y - pageTop + org.Y, iw, it.Height)
-                If AllowPaging Then it.Visible = (pg = Page)
+    Private Function Arrange(ByVal nWidth As Integer, ByVal dApply As Boolean) As Integer
+        Dim oOrg As Point = If(AllowPaging, Point.Empty, AutoScrollPosition)
+        Dim nX As Integer = 0
+        Dim nY As Integer = 0
+        Dim nRowH As Integer = 0
+        Dim nPageTop As Integer = 0
+        Dim nPage As Integer = 1
+        Dim oItem As iGroupItem
+        Dim nItemW As Integer
+        For i As Integer = 0 To _Items.Count - 1
+            oItem = _Items(i)
+            nItemW = If(oItem.NaturalWidth * 2 + Mig > nWidth, nWidth, oItem.NaturalWidth)
+            If nX > 0 AndAlso nX + nItemW > nWidth Then
+                nX = 0
+                nY += nRowH + Mig
+                nRowH = 0
             End If
-            x += iw + Mig : rowH = Math.Max(rowH, it.Height)
+            If AllowPaging AndAlso nX = 0 AndAlso nY > nPageTop AndAlso nY + oItem.Height > nPageTop + ClientSize.Height Then
+                nPageTop = nY
+                nPage += 1
+            End If
+            If dApply Then
+                If oItem.Index <> i Then oItem.SetIndex(i)
+                oItem.PageNo = nPage
+                oItem.Bounds = New Rectangle(nX + oOrg.X, nY - nPageTop + oOrg.Y, nItemW, oItem.Height)
+                If AllowPaging Then oItem.Visible = (nPage = Page)
+            End If
+            nX += nItemW + Mig
+            nRowH = Math.Max(nRowH, oItem.Height)
         Next
-        If apply Then _Pages = pg
-        Return If(_Items.Count = 0, 0, y + rowH)
+        If dApply Then _Pages = nPage
+        Return If(_Items.Count = 0, 0, nY + nRowH)
     End Function
 
     ''' <summary>The row collection: changes to it add and remove the row controls.</summary>
     Private Class ItemList
         Inherits Collection(Of iGroupItem)
         Private ReadOnly _Owner As IGroupI
-        Sub New(owner As IGroupI)
-            _Owner = owner
+        Sub New(ByVal oOwner As IGroupI)
+            _Owner = oOwner
         End Sub
-        Protected Overrides Sub InsertItem(index As Integer, item As iGroupItem)
+        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As iGroupItem)
             MyBase.InsertItem(index, item)
             _Owner.Attach(item)
         End Sub
-        Protected Overrides Sub RemoveItem(index As Integer)
-            Dim item = Me(index)
+        Protected Overrides Sub RemoveItem(ByVal index As Integer)
+            Dim oItem As iGroupItem = Me(index)
             MyBase.RemoveItem(index)
-            _Owner.Detach(item, index)
+            _Owner.Detach(oItem, index)
         End Sub
         Protected Overrides Sub ClearItems()
-            Dim all = New List(Of iGroupItem)(Me)
+            Dim oAll As New List(Of iGroupItem)(Me)
             _Owner._Sel = Nothing
             MyBase.ClearItems()
-            For Each it In all
-                _Owner.Detach(it, 0)
+            For Each oItem As iGroupItem In oAll
+                _Owner.Detach(oItem, 0)
             Next
         End Sub
     End Class

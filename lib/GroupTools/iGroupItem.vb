@@ -18,54 +18,54 @@ Public Class iGroupItem
     ''' <summary>Page the row falls on when the list pages.</summary>
     Friend PageNo As Integer = 1
 
-    Public Event IndexChanged(index As Integer)
-    Public Event ItemClick(sender As Object, index As Integer, e As MouseEventArgs)
-    Public Event ItemDoubleClick(sender As Object, index As Integer, e As MouseEventArgs)
+    Public Event IndexChanged(ByVal index As Integer)
+    Public Event ItemClick(ByVal sender As Object, ByVal index As Integer, ByVal e As MouseEventArgs)
+    Public Event ItemDoubleClick(ByVal sender As Object, ByVal index As Integer, ByVal e As MouseEventArgs)
 
-    Friend Sub SetIndex(i As Integer)
-        Index = i
-        RaiseEvent IndexChanged(i)
+    Friend Sub SetIndex(ByVal nIndex As Integer)
+        Index = nIndex
+        RaiseEvent IndexChanged(nIndex)
     End Sub
 
-    Protected Overrides Sub OnControlAdded(e As ControlEventArgs)
+    Protected Overrides Sub OnControlAdded(ByVal e As ControlEventArgs)
         MyBase.OnControlAdded(e)
         Hook(e.Control)
     End Sub
-    Private Sub Hook(c As Control)
-        AddHandler c.MouseClick, AddressOf ChildClick
-        AddHandler c.MouseDoubleClick, AddressOf ChildDoubleClick
-        AddHandler c.ControlAdded, AddressOf ChildAdded
-        For Each cc As Control In c.Controls
-            Hook(cc)
+    Private Sub Hook(ByVal oControl As Control)
+        AddHandler oControl.MouseClick, AddressOf ChildClick
+        AddHandler oControl.MouseDoubleClick, AddressOf ChildDoubleClick
+        AddHandler oControl.ControlAdded, AddressOf ChildAdded
+        For Each oChild As Control In oControl.Controls
+            Hook(oChild)
         Next
     End Sub
-    Private Sub ChildAdded(sender As Object, e As ControlEventArgs)
+    Private Sub ChildAdded(ByVal sender As Object, ByVal e As ControlEventArgs)
         Hook(e.Control)
     End Sub
-    Private Sub ChildClick(sender As Object, e As MouseEventArgs)
+    Private Sub ChildClick(ByVal sender As Object, ByVal e As MouseEventArgs)
         RaiseEvent ItemClick(sender, CInt(Index), e)
     End Sub
-    Private Sub ChildDoubleClick(sender As Object, e As MouseEventArgs)
+    Private Sub ChildDoubleClick(ByVal sender As Object, ByVal e As MouseEventArgs)
         RaiseEvent ItemDoubleClick(sender, CInt(Index), e)
     End Sub
-    Protected Overrides Sub OnMouseClick(e As MouseEventArgs)
+    Protected Overrides Sub OnMouseClick(ByVal e As MouseEventArgs)
         MyBase.OnMouseClick(e)
         RaiseEvent ItemClick(Me, CInt(Index), e)
     End Sub
-    Protected Overrides Sub OnMouseDoubleClick(e As MouseEventArgs)
+    Protected Overrides Sub OnMouseDoubleClick(ByVal e As MouseEventArgs)
         MyBase.OnMouseDoubleClick(e)
         RaiseEvent ItemDoubleClick(Me, CInt(Index), e)
     End Sub
 
     ''' <summary>The selected row gets the list's selection border where its children leave room.</summary>
-    Protected Overrides Sub OnPaint(e As PaintEventArgs)
+    Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
         MyBase.OnPaint(e)
-        Dim g = MeParent
-        If Not Selected OrElse g Is Nothing OrElse Not g.SelectShowBorderStyle OrElse g.SelectBorderWidth <= 0 Then Exit Sub
-        Using p As New Pen(g.SelectBorderColor, g.SelectBorderWidth)
-            p.DashStyle = g.SelectBorderstyle
-            p.Alignment = Drawing2D.PenAlignment.Inset
-            e.Graphics.DrawRectangle(p, 0, 0, Width - 1, Height - 1)
+        Dim oGroup As IGroupI = MeParent
+        If Not Selected OrElse oGroup Is Nothing OrElse Not oGroup.SelectShowBorderStyle OrElse oGroup.SelectBorderWidth <= 0 Then Exit Sub
+        Using oPen As New Pen(oGroup.SelectBorderColor, oGroup.SelectBorderWidth)
+            oPen.DashStyle = oGroup.SelectBorderstyle
+            oPen.Alignment = Drawing2D.PenAlignment.Inset
+            e.Graphics.DrawRectangle(oPen, 0, 0, Width - 1, Height - 1)
         End Using
     End Sub
 End Class
