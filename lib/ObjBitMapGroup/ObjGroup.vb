@@ -14,62 +14,69 @@ Public Class ObjGroup
     Public Property Page As Page
     Public ReadOnly Property Items As New List(Of ObjItem)
 
-    Public Event ERowDrawme(e As Graphics, ByRef dDrawme As Boolean)
-    Public Event EPageDrawme(e As Graphics, ByRef dDrawme As Boolean)
-    Public Event EDrawSelectRow(e As Graphics, ByRef dDrawme As Boolean, ByRef Bm As Bitmap, oSender As RowClass)
-    Public Event ERowIfAdd(sender As Object, ByRef dAdd As Boolean)
-    Public Event ELastDrawMe(e As Graphics)
+    Public Event ERowDrawme(ByVal e As Graphics, ByRef dDrawme As Boolean)
+    Public Event EPageDrawme(ByVal e As Graphics, ByRef dDrawme As Boolean)
+    Public Event EDrawSelectRow(ByVal e As Graphics, ByRef dDrawme As Boolean, ByRef Bm As Bitmap, ByVal oSender As RowClass)
+    Public Event ERowIfAdd(ByVal sender As Object, ByRef dAdd As Boolean)
+    Public Event ELastDrawMe(ByVal e As Graphics)
 
-    Public Sub New(owner As Control)
-        Me.Owner = owner
+    Public Sub New(ByVal oOwner As Control)
+        Me.Owner = oOwner
     End Sub
 
-    Friend Sub RaiseRowDrawme(e As Graphics, ByRef d As Boolean)
-        RaiseEvent ERowDrawme(e, d)
+    Friend Sub RaiseRowDrawme(ByVal e As Graphics, ByRef dDrawme As Boolean)
+        RaiseEvent ERowDrawme(e, dDrawme)
     End Sub
 
     Public Function GetCount() As Integer
         Return Items.Count
     End Function
 
-    Public Sub AddItem(item As ObjItem)
-        Items.Add(item)
-        Place(item)
+    Public Sub AddItem(ByVal oItem As ObjItem)
+        Items.Add(oItem)
+        Place(oItem)
     End Sub
-    Private Sub Place(item As ObjItem)
-        If ItemAutoWidth Then item.Width = Page.Width - item.x
-        Dim last = If(_Rows.Count = 0, Nothing, _Rows(_Rows.Count - 1))
-        Dim newRow = True
-        If last IsNot Nothing Then
-            Dim right = last.Items(last.Items.Count - 1).x + last.Items(last.Items.Count - 1).Width + Page.RowColSpace
-            If right + item.Width <= Page.Width Then
-                newRow = False
-                item.x = right
+    Private Sub Place(ByVal oItem As ObjItem)
+        If ItemAutoWidth Then oItem.Width = Page.Width - oItem.x
+        Dim oLast As RowClass = Nothing
+        If _Rows.Count > 0 Then oLast = _Rows(_Rows.Count - 1)
+        Dim bNewRow As Boolean = True
+        Dim nRight As Integer
+        Dim nTop As Integer
+        If oLast IsNot Nothing Then
+            nRight = oLast.Items(oLast.Items.Count - 1).x + oLast.Items(oLast.Items.Count - 1).Width + Page.RowColSpace
+            If nRight + oItem.Width <= Page.Width Then
+                bNewRow = False
+                oItem.x = nRight
             Else
-                RaiseEvent ERowIfAdd(item, newRow)
+                RaiseEvent ERowIfAdd(oItem, bNewRow)
             End If
         End If
-        If newRow Then
-            Dim top = If(last Is Nothing, 0, last.y + last.Height + Page.RowTopSpace)
-            last = New RowClass With {.Group = Me, .y = top}
-            _Rows.Add(last)
+        If bNewRow Then
+            nTop = 0
+            If oLast IsNot Nothing Then nTop = oLast.y + oLast.Height + Page.RowTopSpace
+            oLast = New RowClass
+            oLast.Group = Me
+            oLast.y = nTop
+            _Rows.Add(oLast)
         End If
-        item.y = last.y
-        item.Parent = last
-        last.Items.Add(item)
-        last.Height = Math.Max(last.Height, item.Height)
+        oItem.y = oLast.y
+        oItem.Parent = oLast
+        oLast.Items.Add(oItem)
+        oLast.Height = Math.Max(oLast.Height, oItem.Height)
     End Sub
 
     ''' <summary>Lays all items out into rows again.</summary>
     Public Sub LoadData()
-        Dim sel = Page.SelectRow
-        Dim selItem = If(sel Is Nothing OrElse sel.Items.Count = 0, Nothing, sel.Items(0))
+        Dim oSel As RowClass = Page.SelectRow
+        Dim oSelItem As ObjItem = Nothing
+        If oSel IsNot Nothing AndAlso oSel.Items.Count > 0 Then oSelItem = oSel.Items(0)
         _Rows.Clear()
         Page.SelectRow = Nothing
-        For Each it In Items
-            Place(it)
+        For Each oItem As ObjItem In Items
+            Place(oItem)
         Next
-        If selItem IsNot Nothing AndAlso Items.Contains(selItem) Then Choose(CType(selItem.Parent, RowClass))
+        If oSelItem IsNot Nothing AndAlso Items.Contains(oSelItem) Then Choose(CType(oSelItem.Parent, RowClass))
     End Sub
     Public Sub ClearAll()
         Items.Clear()
@@ -78,13 +85,19 @@ Public Class ObjGroup
         _Scroll = 0
     End Sub
 
-    Private Function CanSelect(r As RowClass) As Boolean
-        Return r.Items.Exists(Function(i) i.AllowSelect)
+    Private Function CanSelect(ByVal oRow As RowClass) As Boolean
+        For Each oItem As ObjItem In oRow.Items
+            If oItem.AllowSelect Then Return True
+        Next
+        Return False
     End Function
     ''' <summary>"The list opens with the last row selected": the last row that can be selected.</summary>
     Public Sub SelectLastRow()
-        For i = _Rows.Count - 1 To 0 Step -1
-            If CanSelect(_Rows(i)) Then Choose(_Rows(i)) : Exit Sub
+        For i As Integer = _Rows.Count - 1 To 0 Step -1
+            If CanSelect(_Rows(i)) Then
+                Choose(_Rows(i))
+                Exit Sub
+            End If
         Next
     End Sub
     Public Sub SelectUpRow()
@@ -93,29 +106,32 @@ Public Class ObjGroup
     Public Sub SelectDownRow()
         MoveSelection(1)
     End Sub
-    Private Sub MoveSelection(dir As Integer)
-        Dim i = _Rows.IndexOf(Page.SelectRow) + dir
-        If Page.SelectRow Is Nothing AndAlso dir < 0 Then i = _Rows.Count - 1
-        While i >= 0 AndAlso i < _Rows.Count
-            If CanSelect(_Rows(i)) Then Choose(_Rows(i)) : Exit Sub
-            i += dir
+    Private Sub MoveSelection(ByVal nDir As Integer)
+        Dim nIndex As Integer = _Rows.IndexOf(Page.SelectRow) + nDir
+        If Page.SelectRow Is Nothing AndAlso nDir < 0 Then nIndex = _Rows.Count - 1
+        While nIndex >= 0 AndAlso nIndex < _Rows.Count
+            If CanSelect(_Rows(nIndex)) Then
+                Choose(_Rows(nIndex))
+                Exit Sub
+            End If
+            nIndex += nDir
         End While
     End Sub
-    Private Sub Choose(r As RowClass)
-        Dim old = Page.SelectRow
-        If old IsNot Nothing Then old.IsSelected = False
-        r.IsSelected = True
-        Page.SelectRow = r
-        Dim scroll = _Scroll
-        If r.y < _Scroll Then _Scroll = r.y
-        If r.y + r.Height > _Scroll + Page.Height Then _Scroll = r.y + r.Height - Page.Height
+    Private Sub Choose(ByVal oRow As RowClass)
+        Dim oOld As RowClass = Page.SelectRow
+        If oOld IsNot Nothing Then oOld.IsSelected = False
+        oRow.IsSelected = True
+        Page.SelectRow = oRow
+        Dim nScroll As Integer = _Scroll
+        If oRow.y < _Scroll Then _Scroll = oRow.y
+        If oRow.y + oRow.Height > _Scroll + Page.Height Then _Scroll = oRow.y + oRow.Height - Page.Height
         If Not Owner.IsHandleCreated Then Exit Sub
-        If scroll <> _Scroll Then
+        If nScroll <> _Scroll Then
             DrawMe()
         Else
-            Using g = GetGraphics()
-                If old IsNot Nothing Then old.DrawMe(g, True)
-                r.DrawMe(g, True)
+            Using oGraphics As Graphics = GetGraphics()
+                If oOld IsNot Nothing Then oOld.DrawMe(oGraphics, True)
+                oRow.DrawMe(oGraphics, True)
             End Using
             DrawSelectRow()
         End If
@@ -123,26 +139,28 @@ Public Class ObjGroup
 
     ''' <summary>Graphics of the owner, moved to the page origin and the scroll position.</summary>
     Public Function GetGraphics() As Graphics
-        Dim g = Owner.CreateGraphics()
-        g.SetClip(New Rectangle(Page.x, Page.y, Page.Width + 1, Page.Height + 1))
-        g.TranslateTransform(Page.x, Page.y - _Scroll)
-        Return g
+        Dim oGraphics As Graphics = Owner.CreateGraphics()
+        oGraphics.SetClip(New Rectangle(Page.x, Page.y, Page.Width + 1, Page.Height + 1))
+        oGraphics.TranslateTransform(Page.x, Page.y - _Scroll)
+        Return oGraphics
     End Function
 
     ''' <summary>Draws the selection highlight over the selected row (EDrawSelectRow may take it over).</summary>
     Public Sub DrawSelectRow()
-        Dim r = Page.SelectRow
-        If r Is Nothing OrElse Not Owner.IsHandleCreated Then Exit Sub
-        Using g = GetGraphics()
-            Dim bm As New Bitmap(Math.Max(1, Page.Width), Math.Max(1, r.Height))
-            Using gb = Graphics.FromImage(bm), b As New SolidBrush(Color.FromArgb(60, Color.Yellow))
-                gb.FillRectangle(b, 0, 0, bm.Width, bm.Height)
+        Dim oRow As RowClass = Page.SelectRow
+        If oRow Is Nothing OrElse Not Owner.IsHandleCreated Then Exit Sub
+        Using oGraphics As Graphics = GetGraphics()
+            Dim oBm As New Bitmap(Math.Max(1, Page.Width), Math.Max(1, oRow.Height))
+            Using oBmGraphics As Graphics = Graphics.FromImage(oBm)
+                Using oBrush As New SolidBrush(Color.FromArgb(60, Color.Yellow))
+                    oBmGraphics.FillRectangle(oBrush, 0, 0, oBm.Width, oBm.Height)
+                End Using
             End Using
-            Dim d As Boolean = True
-            RaiseEvent EDrawSelectRow(g, d, bm, r)
-            If bm IsNot Nothing Then
-                If d Then g.DrawImage(bm, 0, r.y)
-                bm.Dispose()
+            Dim dDraw As Boolean = True
+            RaiseEvent EDrawSelectRow(oGraphics, dDraw, oBm, oRow)
+            If oBm IsNot Nothing Then
+                If dDraw Then oGraphics.DrawImage(oBm, 0, oRow.y)
+                oBm.Dispose()
             End If
         End Using
     End Sub
@@ -150,14 +168,14 @@ Public Class ObjGroup
     ''' <summary>Redraws the page, every row and the selection.</summary>
     Public Sub DrawMe()
         If Page Is Nothing OrElse Not Owner.IsHandleCreated Then Exit Sub
-        Using g = GetGraphics()
-            Dim d As Boolean = True
-            RaiseEvent EPageDrawme(g, d)
-            If d Then g.Clear(Owner.BackColor)
-            For Each r In _Rows
-                If r.y + r.Height >= _Scroll AndAlso r.y <= _Scroll + Page.Height Then r.DrawMe(g, Not d)
+        Using oGraphics As Graphics = GetGraphics()
+            Dim dDraw As Boolean = True
+            RaiseEvent EPageDrawme(oGraphics, dDraw)
+            If dDraw Then oGraphics.Clear(Owner.BackColor)
+            For Each oRow As RowClass In _Rows
+                If oRow.y + oRow.Height >= _Scroll AndAlso oRow.y <= _Scroll + Page.Height Then oRow.DrawMe(oGraphics, Not dDraw)
             Next
-            RaiseEvent ELastDrawMe(g)
+            RaiseEvent ELastDrawMe(oGraphics)
         End Using
         DrawSelectRow()
     End Sub

@@ -12,12 +12,13 @@ Public Class ObjItem
         Get
             Return New Size(Width, Height)
         End Get
-        Set(value As Size)
-            Width = value.Width : Height = value.Height
+        Set(ByVal value As Size)
+            Width = value.Width
+            Height = value.Height
         End Set
     End Property
 
     ''' <summary>Draws the item at (x, y) of the group's graphics; subclasses draw themselves.</summary>
-    Public Overridable Sub DrawMe(e As Graphics, colorFore As Color)
+    Public Overridable Sub DrawMe(ByVal e As Graphics, ByVal colorFore As Color)
     End Sub
 End Class

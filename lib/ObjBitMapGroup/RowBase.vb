@@ -8,17 +8,17 @@ Public Class RowBase
 
     ''' <summary>Redraws the row; with bClear its area is first cleared to the owner's colour. Unless an
     ''' ERowDrawme handler says no, a line is drawn under the row.</summary>
-    Public Sub DrawMe(e As Graphics, bClear As Boolean)
-        Dim drawRow As Boolean = True
-        Group.RaiseRowDrawme(e, drawRow)
+    Public Sub DrawMe(ByVal e As Graphics, ByVal bClear As Boolean)
+        Dim dDrawRow As Boolean = True
+        Group.RaiseRowDrawme(e, dDrawRow)
         If bClear Then
-            Using b As New SolidBrush(Group.Owner.BackColor)
-                e.FillRectangle(b, 0, y, Group.Page.Width + 1, Height)
+            Using oBrush As New SolidBrush(Group.Owner.BackColor)
+                e.FillRectangle(oBrush, 0, y, Group.Page.Width + 1, Height)
             End Using
         End If
-        If drawRow Then e.DrawLine(Pens.Gray, 0, y + Height - 1, Group.Page.Width, y + Height - 1)
-        For Each it In Items
-            it.DrawMe(e, If(IsSelected, Color.Yellow, Group.Owner.ForeColor))
+        If dDrawRow Then e.DrawLine(Pens.Gray, 0, y + Height - 1, Group.Page.Width, y + Height - 1)
+        For Each oItem As ObjItem In Items
+            oItem.DrawMe(e, If(IsSelected, Color.Yellow, Group.Owner.ForeColor))
         Next
     End Sub
 End Class
