@@ -1,28 +1,40 @@
 ''' <summary>Builds keypads of MicroLabel keys and types their keys into controls.</summary>
 Friend Module KeyPad
     ''' <summary>One string per row, keys split by spaces; a key written twice in a row spans two columns.</summary>
-    Friend Function Build(owner As Control, rows As String(), top As Integer, keyColor As Color) As List(Of MicroLabel)
-        Dim keys As New List(Of MicroLabel)
-        Dim cols = rows(0).Split(" "c).Length
-        Dim w = (owner.ClientSize.Width - 2) \ cols, h = (owner.ClientSize.Height - top - 2) \ rows.Length
-        For r = 0 To rows.Length - 1
-            Dim caps = rows(r).Split(" "c)
-            Dim c = 0
-            While c < caps.Length
-                Dim span = 1
-                While c + span < caps.Length AndAlso caps(c + span) = caps(c)
-                    span += 1
+    Friend Function Build(ByVal oOwner As Control, ByVal sRows As String(), ByVal nTop As Integer, ByVal oKeyColor As Color) As List(Of MicroLabel)
+        Dim oKeys As New List(Of MicroLabel)
+        Dim nCols As Integer = sRows(0).Split(" "c).Length
+        Dim nW As Integer = (oOwner.ClientSize.Width - 2) \ nCols
+        Dim nH As Integer = (oOwner.ClientSize.Height - nTop - 2) \ sRows.Length
+        Dim sCaps As String()
+        Dim nCol As Integer
+        Dim nSpan As Integer
+        Dim oKey As MicroLabel
+        For nRow As Integer = 0 To sRows.Length - 1
+            sCaps = sRows(nRow).Split(" "c)
+            nCol = 0
+            While nCol < sCaps.Length
+                nSpan = 1
+                While nCol + nSpan < sCaps.Length AndAlso sCaps(nCol + nSpan) = sCaps(nCol)
+                    nSpan += 1
                 End While
-                Dim k As New MicroLabel With {.Text = caps(c), .BackColor = keyColor, .oldColor = keyColor,
-                    .clickColor = Color.Red, .ForeColor = Color.White, .Cursor = Cursors.Hand,
-                    .TextAlign = ContentAlignment.MiddleCenter, .Font = New Font("Arial", 18, FontStyle.Bold),
-                    .Location = New Point(2 + c * w, top + 2 + r * h), .Size = New Size(span * w - 3, h - 3)}
-                keys.Add(k)
-                c += span
+                oKey = New MicroLabel
+                oKey.Text = sCaps(nCol)
+                oKey.BackColor = oKeyColor
+                oKey.oldColor = oKeyColor
+                oKey.clickColor = Color.Red
+                oKey.ForeColor = Color.White
+                oKey.Cursor = Cursors.Hand
+                oKey.TextAlign = ContentAlignment.MiddleCenter
+                oKey.Font = New Font("Arial", 18, FontStyle.Bold)
+                oKey.Location = New Point(2 + nCol * nW, nTop + 2 + nRow * nH)
+                oKey.Size = New Size(nSpan * nW - 3, nH - 3)
+                oKeys.Add(oKey)
+                nCol += nSpan
             End While
         Next
-        owner.Controls.AddRange(keys.ToArray())
-        Return keys
+        oOwner.Controls.AddRange(oKeys.ToArray())
+        Return oKeys
     End Function
 
     Private ReadOnly WndProc As Reflection.MethodInfo = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
@@ -31,33 +43,48 @@ Friend Module KeyPad
     ''' Hands a key press to a control the way the message loop does: key-down through
     ''' PreProcessMessage (ProcessCmdKey, dialog keys, the form's KeyPreview), then the character.
     ''' </summary>
-    Friend Sub PressKey(target As Control, key As Keys, ch As Char)
-        For Each m In {Message.Create(target.Handle, &H100, New IntPtr(key), IntPtr.Zero),
-                       Message.Create(target.Handle, &H102, New IntPtr(AscW(ch)), IntPtr.Zero)}
-            If Not target.PreProcessMessage(m) Then WndProc.Invoke(target, New Object() {m})
+    Friend Sub PressKey(ByVal oTarget As Control, ByVal oKey As Keys, ByVal sChar As Char)
+        Dim oMessages As Message() = {Message.Create(oTarget.Handle, &H100, New IntPtr(oKey), IntPtr.Zero),
+                                      Message.Create(oTarget.Handle, &H102, New IntPtr(AscW(sChar)), IntPtr.Zero)}
+        For Each oMessage As Message In oMessages
+            If Not oTarget.PreProcessMessage(oMessage) Then WndProc.Invoke(oTarget, New Object() {oMessage})
         Next
     End Sub
 
     ''' <summary>Types a key caption into a control: Enter/回车, Esc, Cr (backspace), 清 (clear) or the characters.</summary>
-    Friend Sub SendCaption(target As Control, caption As String)
-        Select Case caption.ToUpperInvariant()
-            Case "ENTER", "回车" : PressKey(target, Keys.Enter, ChrW(13))
-            Case "ESC" : PressKey(target, Keys.Escape, ChrW(27))
-            Case "CR" : PressKey(target, Keys.Back, ChrW(8))
-            Case "清" : target.Text = ""
+    Friend Sub SendCaption(ByVal oTarget As Control, ByVal sCaption As String)
+        Dim oKey As Keys
+        Select Case sCaption.ToUpperInvariant()
+            Case "ENTER", "回车"
+                PressKey(oTarget, Keys.Enter, ChrW(13))
+            Case "ESC"
+                PressKey(oTarget, Keys.Escape, ChrW(27))
+            Case "CR"
+                PressKey(oTarget, Keys.Back, ChrW(8))
+            Case "清"
+                oTarget.Text = ""
             Case Else
-                For Each ch In caption
-                    PressKey(target, If(Char.IsDigit(ch), Keys.D0 + AscW(ch) - 48, If(ch = "."c, Keys.OemPeriod, If(ch = "+"c, Keys.Add, Keys.Subtract))), ch)
+                For Each sChar As Char In sCaption
+                    If Char.IsDigit(sChar) Then
+                        oKey = Keys.D0 + AscW(sChar) - 48
+                    ElseIf sChar = "."c Then
+                        oKey = Keys.OemPeriod
+                    ElseIf sChar = "+"c Then
+                        oKey = Keys.Add
+                    Else
+                        oKey = Keys.Subtract
+                    End If
+                    PressKey(oTarget, oKey, sChar)
                 Next
         End Select
     End Sub
 
     ''' <summary>The control that has the focus in the window holding c.</summary>
-    Friend Function Focused(c As Control) As Control
-        Dim f As Control = c.TopLevelControl
-        While TypeOf f Is ContainerControl AndAlso CType(f, ContainerControl).ActiveControl IsNot Nothing
-            f = CType(f, ContainerControl).ActiveControl
+    Friend Function Focused(ByVal oControl As Control) As Control
+        Dim oFocus As Control = oControl.TopLevelControl
+        While TypeOf oFocus Is ContainerControl AndAlso CType(oFocus, ContainerControl).ActiveControl IsNot Nothing
+            oFocus = CType(oFocus, ContainerControl).ActiveControl
         End While
-        Return f
+        Return oFocus
     End Function
 End Module

@@ -9,8 +9,8 @@ Public Class MicroLabel
 
     Public Sub New()
     End Sub
-    Public Sub New(container As IContainer)
-        container.Add(Me)
+    Public Sub New(ByVal oContainer As IContainer)
+        oContainer.Add(Me)
     End Sub
 
     ''' <summary>Target object of the key.</summary>
@@ -20,13 +20,13 @@ Public Class MicroLabel
     ''' <summary>When True a tap also sends the label's Text as keystrokes.</summary>
     Public Property touchSendText As Boolean
 
-    Public Event MouseUpOver(oItem As MicroLabel)
+    Public Event MouseUpOver(ByVal oItem As MicroLabel)
 
-    Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
+    Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
         If Not clickColor.IsEmpty Then BackColor = clickColor
         MyBase.OnMouseDown(e)
     End Sub
-    Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
+    Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
         If Not clickColor.IsEmpty Then BackColor = oldColor
         MyBase.OnMouseUp(e)
         If ClientRectangle.Contains(e.Location) Then

@@ -6,18 +6,18 @@ Public Class MicroPic
 
     Public Sub New()
     End Sub
-    Public Sub New(container As IContainer)
-        container.Add(Me)
+    Public Sub New(ByVal oContainer As IContainer)
+        oContainer.Add(Me)
     End Sub
 
     Public Property clickColor As Color
     Public Property oldColor As Color
 
-    Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
+    Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
         If Not clickColor.IsEmpty Then BackColor = clickColor
         MyBase.OnMouseDown(e)
     End Sub
-    Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
+    Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
         If Not clickColor.IsEmpty Then BackColor = oldColor
         MyBase.OnMouseUp(e)
     End Sub

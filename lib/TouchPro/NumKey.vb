@@ -16,34 +16,42 @@ Public Class NumKey
     Public Property ObjMe As Object
     Public Property theme As E_theme
 
-    Protected Overrides Sub OnControlAdded(e As ControlEventArgs)
+    Protected Overrides Sub OnControlAdded(ByVal e As ControlEventArgs)
         MyBase.OnControlAdded(e)
         If TypeOf e.Control Is MicroLabel Then AddHandler e.Control.Click, AddressOf KeyClick
     End Sub
 
-    Protected Overrides Sub OnLoad(e As EventArgs)
+    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
         MyBase.OnLoad(e)
         If Controls.Count > 0 Then Exit Sub
-        Dim keyColor = If(theme = E_theme.star, Color.Black, If(theme = E_theme.Cont, Color.DimGray, Color.DarkSlateGray))
-        KeyPad.Build(Me, {"7 8 9 +", "4 5 6 -", "1 2 3 清", "0 00 . Cr", "Esc Esc 回车 回车"}, 0, keyColor)
+        Dim oKeyColor As Color = If(theme = E_theme.star, Color.Black, If(theme = E_theme.Cont, Color.DimGray, Color.DarkSlateGray))
+        KeyPad.Build(Me, {"7 8 9 +", "4 5 6 -", "1 2 3 清", "0 00 . Cr", "Esc Esc 回车 回车"}, 0, oKeyColor)
     End Sub
 
-    Private Sub KeyClick(sender As Object, e As EventArgs)
-        Dim key As String = CType(sender, Control).Text
-        Dim target = TryCast(ObjMe, Control)
-        If target Is Nothing Then Exit Sub
-        Dim tb = TryCast(target, TextBoxBase)
-        Select Case key.ToUpperInvariant()
+    Private Sub KeyClick(ByVal sender As Object, ByVal e As EventArgs)
+        Dim sKey As String = CType(sender, Control).Text
+        Dim oTarget As Control = TryCast(ObjMe, Control)
+        If oTarget Is Nothing Then Exit Sub
+        Dim oTextBox As TextBoxBase = TryCast(oTarget, TextBoxBase)
+        Select Case sKey.ToUpperInvariant()
             Case "清"
-                target.Text = ""
+                oTarget.Text = ""
             Case "CR"
-                If tb IsNot Nothing AndAlso tb.SelectionLength = 0 AndAlso tb.SelectionStart > 0 Then tb.Select(tb.SelectionStart - 1, 1)
-                If tb IsNot Nothing Then tb.SelectedText = "" Else If target.Text.Length > 0 Then target.Text = target.Text.Substring(0, target.Text.Length - 1)
+                If oTextBox IsNot Nothing AndAlso oTextBox.SelectionLength = 0 AndAlso oTextBox.SelectionStart > 0 Then oTextBox.Select(oTextBox.SelectionStart - 1, 1)
+                If oTextBox IsNot Nothing Then
+                    oTextBox.SelectedText = ""
+                ElseIf oTarget.Text.Length > 0 Then
+                    oTarget.Text = oTarget.Text.Substring(0, oTarget.Text.Length - 1)
+                End If
             Case "ESC", "回车", "ENTER"
-                target.Focus()
-                KeyPad.SendCaption(target, key)
+                oTarget.Focus()
+                KeyPad.SendCaption(oTarget, sKey)
             Case Else
-                If tb IsNot Nothing Then tb.SelectedText = key Else target.Text &= key
+                If oTextBox IsNot Nothing Then
+                    oTextBox.SelectedText = sKey
+                Else
+                    oTarget.Text &= sKey
+                End If
         End Select
     End Sub
 End Class

@@ -17,38 +17,39 @@ Public Class NumKey_S
     Public Property theme As E_theme
     Public Property IsSendKey As Boolean
 
-    Public Event CrEnter(sKeyString As String)
-    Public Event AfterPress(sKeyString As String)
+    Public Event CrEnter(ByVal sKeyString As String)
+    Public Event AfterPress(ByVal sKeyString As String)
 
     ''' <summary>Display/target; a control that has no parent yet is placed at the top of the pad.</summary>
     Public Property ObjMe As Object
         Get
             Return _ObjMe
         End Get
-        Set(value As Object)
+        Set(ByVal value As Object)
             _ObjMe = value
-            Dim c = TryCast(value, Control)
-            If c IsNot Nothing AndAlso c.Parent Is Nothing Then Controls.Add(c)
+            Dim oControl As Control = TryCast(value, Control)
+            If oControl IsNot Nothing AndAlso oControl.Parent Is Nothing Then Controls.Add(oControl)
         End Set
     End Property
 
-    Protected Overrides Sub OnLoad(e As EventArgs)
+    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
         MyBase.OnLoad(e)
         If _Keys IsNot Nothing Then Exit Sub
-        Dim disp = TryCast(_ObjMe, Control)
-        Dim top = If(disp IsNot Nothing AndAlso disp.Parent Is Me, disp.Bottom, 0)
-        _Keys = KeyPad.Build(Me, {"7 8 9 清", "4 5 6 Esc", "1 2 3 Cr", "0 . Enter Enter"}, top,
+        Dim oDisp As Control = TryCast(_ObjMe, Control)
+        Dim nTop As Integer = If(oDisp IsNot Nothing AndAlso oDisp.Parent Is Me, oDisp.Bottom, 0)
+        _Keys = KeyPad.Build(Me, {"7 8 9 清", "4 5 6 Esc", "1 2 3 Cr", "0 . Enter Enter"}, nTop,
                              If(theme = E_theme.theme1, Color.DarkGreen, Color.Black))
-        For Each k In _Keys
-            AddHandler k.MouseUpOver, AddressOf KeyPress_
+        For Each oKey As MicroLabel In _Keys
+            AddHandler oKey.MouseUpOver, AddressOf KeyPress_
         Next
     End Sub
 
-    Private Sub KeyPress_(oItem As MicroLabel)
+    Private Sub KeyPress_(ByVal oItem As MicroLabel)
+        Dim oTarget As Control
         RaiseEvent CrEnter(oItem.Text)
         If IsSendKey Then
-            Dim target = KeyPad.Focused(Me)
-            If target IsNot Nothing Then KeyPad.SendCaption(target, oItem.Text)
+            oTarget = KeyPad.Focused(Me)
+            If oTarget IsNot Nothing Then KeyPad.SendCaption(oTarget, oItem.Text)
         End If
         RaiseEvent AfterPress(oItem.Text)
     End Sub

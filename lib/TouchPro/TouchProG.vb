@@ -17,7 +17,7 @@ Public Class TouchProG
     Public Property FirstItemNumOfPage As Integer
     Public Property ItemCountOfPage As Integer = 1
 
-    Public Event ItemShow(oRow As DataRow, Showmode As ItemShowMode, DataIndex As Integer, ItemIndex As Integer)
+    Public Event ItemShow(ByVal oRow As DataRow, ByVal Showmode As ItemShowMode, ByVal DataIndex As Integer, ByVal ItemIndex As Integer)
 
     ''' <summary>Current page, 1-based.</summary>
     Public ReadOnly Property NowPage As Integer
@@ -31,24 +31,25 @@ Public Class TouchProG
         End Get
     End Property
 
-    Public Sub ShowData(dTab As DataTable)
-        Dim rows(dTab.Rows.Count - 1) As DataRow
-        dTab.Rows.CopyTo(rows, 0)
-        ShowData(rows)
+    Public Sub ShowData(ByVal dTab As DataTable)
+        Dim dRows(dTab.Rows.Count - 1) As DataRow
+        dTab.Rows.CopyTo(dRows, 0)
+        ShowData(dRows)
     End Sub
-    Public Sub ShowData(dRows As DataRow())
+    Public Sub ShowData(ByVal dRows As DataRow())
+        Dim nIndex As Integer
         SetNowPage(_NowPage, dRows.Length)
-        For i = 0 To ItemCountOfPage - 1
-            Dim d = (_NowPage - 1) * ItemCountOfPage + i
-            If d < dRows.Length Then
-                RaiseEvent ItemShow(dRows(d), ItemShowMode.SHOW, d, FirstItemNumOfPage + i)
+        For i As Integer = 0 To ItemCountOfPage - 1
+            nIndex = (_NowPage - 1) * ItemCountOfPage + i
+            If nIndex < dRows.Length Then
+                RaiseEvent ItemShow(dRows(nIndex), ItemShowMode.SHOW, nIndex, FirstItemNumOfPage + i)
             Else
                 RaiseEvent ItemShow(Nothing, ItemShowMode.NoData, -1, FirstItemNumOfPage + i)
             End If
         Next
     End Sub
     ''' <summary>Goes to page nPage, kept within 1 .. the page count of nRowCount rows.</summary>
-    Public Sub SetNowPage(nPage As Integer, nRowCount As Integer)
+    Public Sub SetNowPage(ByVal nPage As Integer, ByVal nRowCount As Integer)
         _AllPage = Math.Max(1, (nRowCount + ItemCountOfPage - 1) \ ItemCountOfPage)
         _NowPage = Math.Max(1, Math.Min(nPage, _AllPage))
     End Sub
