@@ -5,11 +5,11 @@
 Imports System.IO
 Imports System.Xml.Serialization
 
-Public Delegate Function D_Make_FRX_Data(oFrx As FRX_Class, sSend As String) As Boolean
-Public Delegate Function D_CheckAidSendHave(sSend As String) As Boolean
-Public Delegate Function D_CheckAidSendHave_ForOne(nIndex As Integer, sSend As String) As Boolean
-Public Delegate Function D_ReplFieldValue(nForNum As Integer, RowAttach As _RowAttach, sField As String, dIsFormat As Boolean, sFormat As String, sDefalutValue As String, ParentBz As String, ParentForNum As Integer, sSend As String) As String
-Public Delegate Function D_GetForNum(RowAttach As _RowAttach, nForBz As String, ParentBz As String, ParentForNum As Integer) As Integer
+Public Delegate Function D_Make_FRX_Data(ByVal oFrx As FRX_Class, ByVal sSend As String) As Boolean
+Public Delegate Function D_CheckAidSendHave(ByVal sSend As String) As Boolean
+Public Delegate Function D_CheckAidSendHave_ForOne(ByVal nIndex As Integer, ByVal sSend As String) As Boolean
+Public Delegate Function D_ReplFieldValue(ByVal nForNum As Integer, ByVal RowAttach As _RowAttach, ByVal sField As String, ByVal dIsFormat As Boolean, ByVal sFormat As String, ByVal sDefalutValue As String, ByVal ParentBz As String, ByVal ParentForNum As Integer, ByVal sSend As String) As String
+Public Delegate Function D_GetForNum(ByVal RowAttach As _RowAttach, ByVal nForBz As String, ByVal ParentBz As String, ByVal ParentForNum As Integer) As Integer
 
 ''' <summary>Template section: Print is the receipt, the others are display/drawer events.</summary>
 Public Enum _RowAttach
@@ -31,7 +31,7 @@ Public Class PrintClass
         Get
             Return _PrintData
         End Get
-        Set(value As EscPrintData)
+        Set(ByVal value As EscPrintData)
             _PrintData = value
             value.oOwner = Me
         End Set
@@ -63,7 +63,7 @@ Public Class PrintClass
     End Sub
 
     ''' <summary>sPrinterName names the device file; sTemplateFile is the text template (relative to the program folder).</summary>
-    Public Sub LoadPrintAidFile(eDevice As E_device, sPrinterName As String, sTemplateFile As String, sLogoFile As String, sImageFile As String, oPara As Object)
+    Public Sub LoadPrintAidFile(ByVal eDevice As E_device, ByVal sPrinterName As String, ByVal sTemplateFile As String, ByVal sLogoFile As String, ByVal sImageFile As String, ByVal oPara As Object)
         sDevice = sPrinterName
         Me.sTemplateFile = If(Path.IsPathRooted(sTemplateFile), sTemplateFile, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, sTemplateFile))
         InitPrint()
@@ -71,7 +71,7 @@ Public Class PrintClass
 
     ' One writer at a time: the display timer and other sales write the same device files.
     Private Shared ReadOnly oOutputLock As New Object
-    Friend Sub Output(sText As String)
+    Friend Sub Output(ByVal sText As String)
         SyncLock oOutputLock
             File.AppendAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, sDevice & ".txt"), sText & vbCrLf)
         End SyncLock
