@@ -53,39 +53,54 @@ Public Class WeiXin_Order_Pay
     End Sub
 
     ''' <summary>"OK" when paid; otherwise the gateway's refusal text.</summary>
-    Public Function PostWeiXin_Pay(sAuthCode As String) As String
+    Public Function PostWeiXin_Pay(ByVal sAuthCode As String) As String
         orderInfo.auth_code = sAuthCode
         If Not TestPaid Then Return "支付失败:用户未支付(USERPAYING_FAIL)"
-        oReturn_Pay = New WeiXin_ReturnCode_Pay With {.out_trade_no = orderInfo.out_trade_no, .transaction_id = "42" & Format(Date.Now, "yyyyMMddHHmmssfff"), .openid = "o" & sAuthCode, .total_fee = orderInfo.total_fee, .is_RefundSuccess = "OK"}
+        oReturn_Pay = New WeiXin_ReturnCode_Pay
+        oReturn_Pay.out_trade_no = orderInfo.out_trade_no
+        oReturn_Pay.transaction_id = "42" & Format(Date.Now, "yyyyMMddHHmmssfff")
+        oReturn_Pay.openid = "o" & sAuthCode
+        oReturn_Pay.total_fee = orderInfo.total_fee
+        oReturn_Pay.is_RefundSuccess = "OK"
         Return "OK"
     End Function
 
     Public Function PostWeiXin_refund() As String
         If Not TestPaid Then Return "退款失败:订单不存在(ORDERNOTEXIST)"
-        oReturn_Pay = New WeiXin_ReturnCode_Pay With {.out_trade_no = refundInfo.out_trade_no, .transaction_id = refundInfo.out_refund_no, .openid = "", .total_fee = refundInfo.total_fee, .is_RefundSuccess = "OK"}
+        oReturn_Pay = New WeiXin_ReturnCode_Pay
+        oReturn_Pay.out_trade_no = refundInfo.out_trade_no
+        oReturn_Pay.transaction_id = refundInfo.out_refund_no
+        oReturn_Pay.openid = ""
+        oReturn_Pay.total_fee = refundInfo.total_fee
+        oReturn_Pay.is_RefundSuccess = "OK"
         Return "OK"
     End Function
 
     ''' <summary>Query of orderInfo.out_trade_no; Nothing when the gateway knows no paid order.</summary>
     Public Function Get_WeiXinOrder_Info() As WeiXin_ReturnCode_Pay
         If Not TestPaid Then Return Nothing
-        Return New WeiXin_ReturnCode_Pay With {.out_trade_no = orderInfo.out_trade_no, .transaction_id = "42" & orderInfo.out_trade_no, .total_fee = refundInfo.refund_fee, .is_RefundSuccess = "OK"}
+        Dim oReturn As New WeiXin_ReturnCode_Pay
+        oReturn.out_trade_no = orderInfo.out_trade_no
+        oReturn.transaction_id = "42" & orderInfo.out_trade_no
+        oReturn.total_fee = refundInfo.refund_fee
+        oReturn.is_RefundSuccess = "OK"
+        Return oReturn
     End Function
 End Class
 
 Public Class WeiXin_Tools
     ''' <summary>True if sIndex lies in the range "min-max".</summary>
-    Public Shared Function CheckNumIn(sMinMax As String, sIndex As String) As Boolean
-        Dim a = sMinMax.Split("-"c)
-        If Not IsNumeric(sIndex) OrElse a.Length < 2 Then Return False
-        Return Val(sIndex) >= Val(a(0)) AndAlso Val(sIndex) <= Val(a(1))
+    Public Shared Function CheckNumIn(ByVal sMinMax As String, ByVal sIndex As String) As Boolean
+        Dim sRange As String() = sMinMax.Split("-"c)
+        If Not IsNumeric(sIndex) OrElse sRange.Length < 2 Then Return False
+        Return Val(sIndex) >= Val(sRange(0)) AndAlso Val(sIndex) <= Val(sRange(1))
     End Function
 End Class
 
 Public Class WeiXinTools
-    Public Shared Sub showMessage(sText As String, eIcon As frm_Message.Message_Icon, sTitle As String, eAlign As ContentAlignment)
-        Dim icons = {MessageBoxIcon.Information, MessageBoxIcon.Warning, MessageBoxIcon.Error, MessageBoxIcon.Stop}
-        MessageBox.Show(sText, sTitle, MessageBoxButtons.OK, icons(eIcon))
+    Public Shared Sub showMessage(ByVal sText As String, ByVal eIcon As frm_Message.Message_Icon, ByVal sTitle As String, ByVal eAlign As ContentAlignment)
+        Dim oIcons As MessageBoxIcon() = {MessageBoxIcon.Information, MessageBoxIcon.Warning, MessageBoxIcon.Error, MessageBoxIcon.Stop}
+        MessageBox.Show(sText, sTitle, MessageBoxButtons.OK, oIcons(eIcon))
     End Sub
 End Class
 
@@ -108,20 +123,32 @@ Public Class frm_Get_Dynamic_Id
     Private WithEvents txt As New TextBox With {.Dock = DockStyle.Bottom}
 
     Public Sub New()
-        Text = "微信支付" : Width = 360 : Height = 130 : KeyPreview = True
+        Dim oLabel As New Label
+        Text = "微信支付"
+        Width = 360
+        Height = 130
+        KeyPreview = True
         StartPosition = FormStartPosition.CenterScreen
         Controls.Add(txt)
-        Controls.Add(New Label With {.Dock = DockStyle.Top, .Name = "lab"})
+        oLabel.Dock = DockStyle.Top
+        oLabel.Name = "lab"
+        Controls.Add(oLabel)
     End Sub
 
-    Protected Overrides Sub OnLoad(e As EventArgs)
+    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
         Controls("lab").Text = If(ShowMode = 3, "请扫描原订单号(退货)", "请扫描付款码") & "  金额:" & Je.ToString
         MyBase.OnLoad(e)
     End Sub
 
-    Private Sub txt_KeyDown(sender As Object, e As KeyEventArgs) Handles txt.KeyDown
-        If e.KeyCode = Keys.Enter Then sDynamic_Id = txt.Text.Trim : Close()
-        If e.KeyCode = Keys.Escape Then sDynamic_Id = "" : Close()
+    Private Sub txt_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles txt.KeyDown
+        If e.KeyCode = Keys.Enter Then
+            sDynamic_Id = txt.Text.Trim
+            Close()
+        End If
+        If e.KeyCode = Keys.Escape Then
+            sDynamic_Id = ""
+            Close()
+        End If
     End Sub
 End Class
 
@@ -131,7 +158,7 @@ Public Class frm_wait_Pay
     Public Property WOP As WeiXin_Order_Pay
     Public Property sReturn As String = ""
 
-    Protected Overrides Sub OnShown(e As EventArgs)
+    Protected Overrides Sub OnShown(ByVal e As EventArgs)
         MyBase.OnShown(e)
         sReturn = If(WOP IsNot Nothing AndAlso WOP.Get_WeiXinOrder_Info() IsNot Nothing, "OK", "支付失败:用户未支付")
         Close()
