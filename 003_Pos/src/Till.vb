@@ -17,19 +17,21 @@ Public Class Till
 
     ''' <summary>sBase: the folder with Setup\ (the settings) and the store files.</summary>
     Public Sub New(ByVal sBase As String)
-        Dim sSetup = IO.Path.Combine(sBase, "Setup") & "\"
-        Dim sSaleIni = IO.Path.GetFullPath(AppDomain.CurrentDomain.BaseDirectory & "..\Sale.Ini")
+        Dim sSetup As String = IO.Path.Combine(sBase, "Setup") & "\"
+        Dim sSaleIni As String = IO.Path.GetFullPath(AppDomain.CurrentDomain.BaseDirectory & "..\Sale.Ini")
         If Not IO.File.Exists(sSaleIni) Then IO.File.Copy(sSetup & "Sale.Ini", sSaleIni)
         Para = New ParaInfo(sSetup & "Para.Ini")
         Kpro = New ProcInfo(sSetup & "ProcInfo.Ini")
-        Dim sGoods = GetS.RIni(sSetup & "Para.Ini", "Store", "Goods", "goods.db")
-        Dim sSales = GetS.RIni(sSetup & "Para.Ini", "Store", "Sales", "sales.db")
-        Dim sOutbox = GetS.RIni(sSetup & "Para.Ini", "Store", "Outbox", "outbox.db")
+        Dim sGoods As String = GetS.RIni(sSetup & "Para.Ini", "Store", "Goods", "goods.db")
+        Dim sSales As String = GetS.RIni(sSetup & "Para.Ini", "Store", "Sales", "sales.db")
+        Dim sOutbox As String = GetS.RIni(sSetup & "Para.Ini", "Store", "Outbox", "outbox.db")
         Acc = New DbFactory.DbFactory(sBase, sGoods, sSales, sOutbox, sSetup & "Schema.sql")
         AccXs = New DbFactory.DbFactory(sBase, sGoods, sSales, sOutbox, sSetup & "Schema.sql")
         Sale.XsUse = New XsUseInfo
         Sale.XsUse.Para = Para
-        Sale.XsUse.NowKey = New SkyCodeInfo With {.SkyId = GetS.RIni(sSetup & "Para.Ini", "Store", "Sky", "01"), .Skymc = GetS.RIni(sSetup & "Para.Ini", "Store", "SkyMc", "")}
+        Sale.XsUse.NowKey = New SkyCodeInfo
+        Sale.XsUse.NowKey.SkyId = GetS.RIni(sSetup & "Para.Ini", "Store", "Sky", "01")
+        Sale.XsUse.NowKey.Skymc = GetS.RIni(sSetup & "Para.Ini", "Store", "SkyMc", "")
         Sale.XsUse.LoadSale()
         Sale.SetAcc(Acc, AccXs)
         Sale.P_spnoLen = Val(GetS.RIni(sSetup & "Para.Ini", "Store", "SpnoLen", "8"))
@@ -46,13 +48,10 @@ Public Class Till
         Sale.getPlatBySpxx = AddressOf Scale.Scale.GetPlatBySpxx
         ' The line or payment just added is the one the next job works on; lines keep their
         ' place in the list as their index, as the screen numbers them.
-        AddHandler Sale.XsItemAdded, Sub(o)
-                                         Sale.NowXs = o
-                                         o.Index = Sale.XsItems.IndexOf(o)
-                                     End Sub
-        AddHandler Sale.XsFkItemAdded, Sub(o) Sale.NowXsfk = o
-        AddHandler Sale.XsItemDeleted, Sub(s) FollowDelete()
-        AddHandler Sale.XsOtherItemDeleted, Sub(o, s) FollowDelete()
+        AddHandler Sale.XsItemAdded, AddressOf FollowAdd
+        AddHandler Sale.XsFkItemAdded, AddressOf FollowFkAdd
+        AddHandler Sale.XsItemDeleted, AddressOf FollowDelete
+        AddHandler Sale.XsOtherItemDeleted, AddressOf FollowDelete
         AddHandler Sale.EJzOk, AddressOf CountSale
     End Sub
 
@@ -61,8 +60,19 @@ Public Class Till
         Sale.WriteCount(1)
     End Sub
 
+    Private Sub FollowAdd(ByVal oXsItem As XsItemInfo)
+        Sale.NowXs = oXsItem
+        oXsItem.Index = Sale.XsItems.IndexOf(oXsItem)
+    End Sub
+
+    Private Sub FollowFkAdd(ByVal oXsFkItem As XsfkItemInfo)
+        Sale.NowXsfk = oXsFkItem
+    End Sub
+
     Private Sub FollowDelete()
-        Sale.XsItems.ForEach(Sub(x) x.Index = Sale.XsItems.IndexOf(x))
+        For Each oXsItem As XsItemInfo In Sale.XsItems
+            oXsItem.Index = Sale.XsItems.IndexOf(oXsItem)
+        Next
         If Not Sale.XsItems.Contains(Sale.NowXs) Then Sale.NowXs = Sale.XsItems.LastOrDefault
     End Sub
 
@@ -71,73 +81,111 @@ Public Class Till
     ''' in Sale.XsUse.Text. Returns False for an id that is not the engine's (the screen's own).
     ''' </summary>
     Public Function Run(ByVal sId As String) As Boolean
-        Dim X = Sale
+        Dim sDir As String = Sale.XsUse.Para.XsDataPath
         Select Case UCase(sId)
-            Case "XSBZ" : X.XsUse.SetXssl()
-            Case "QXXS" : X.DeleteSp("")
-            Case "XSTH" : X.SpTh()
-            Case "ZKDP_DJE" : X.DpJeZk()
-            Case "ZKDP_BFB" : X.DpBfbZk(0)
-            Case "ZKQT_ZDJG" : X.ZdJg()
-            Case "ZKQT_ZDJE" : X.DpZdJe()
-            Case "ZKQT_ZDJESL" : X.DpZdJeChgXssl()
-            Case "ZKQT_PFJ" : X.ZdPfJg()
-            Case "ZKQT_ZS" : X.ZsSp()
+            Case "XSBZ"
+                Sale.XsUse.SetXssl()
+            Case "QXXS"
+                Sale.DeleteSp("")
+            Case "XSTH"
+                Sale.SpTh()
+            Case "ZKDP_DJE"
+                Sale.DpJeZk()
+            Case "ZKDP_BFB"
+                Sale.DpBfbZk(0)
+            Case "ZKQT_ZDJG"
+                Sale.ZdJg()
+            Case "ZKQT_ZDJE"
+                Sale.DpZdJe()
+            Case "ZKQT_ZDJESL"
+                Sale.DpZdJeChgXssl()
+            Case "ZKQT_PFJ"
+                Sale.ZdPfJg()
+            Case "ZKQT_ZS"
+                Sale.ZsSp()
             Case "XJ"
-                X.JZMore()
+                Sale.JZMore()
                 ' The whole-order promotions are worked out when checkout begins.
-                If X.XsMode = XsSetInfo.UiMode.JzMode Then X.GlobalSale.GlobalJz()
-            Case "ZKXJ_JE" : X.XJJEZK()
-            Case "ZKXJ_BFB" : X.XjBfbZk()
-            Case "ZKXJ_XJ0" : X.XjQl()
-            Case "ZKXJ_CANCXJ" : X.RemoveXjZk()
-            Case "XJJZ", "ZPJZ" : X.JzFs(UCase(sId))
-            Case "XYKJZ" : X.JzFs("XYK")
-            Case "JZOWN1", "JZOWN2", "JZOWN3" : X.JzFs("USER" & Right(sId, 1))
-            Case "VOUJZ" : X.JzFs("VOU")
-            Case "SFJZ" : X.JzFs("3PAY")
-            Case "SCFK" : X.DeleteXsfk("")
-            Case "SCQBFK" : X.DeleteAllXsfk("")
-            Case "JZOK" : X.JzOk()
-            Case "HY_SK", "HYKJZ" : X.ScanVip(If(X.XsMode = XsSetInfo.UiMode.JzMode, "JZ", "XS"))
-            Case "HY_CX" : X.SeekVip()
-            Case "HY_JH" : X.active_KarGo()
-            Case "IC_XS" : X.ICCard_Sale()
-            Case "IC_JZ" : X.ICCard_Sale_Jz()
-            Case "IC_CX" : X.SeekICVip()
-            Case "IC_SJ" : X.OtherM1_Update()
-            Case "IC_SJ4442" : X.Old4442_Update()
-            Case "QT_OPENBOX" : X.OpenBox(True)
-            Case "QT_LSH" : X.SeekLsh()
+                If Sale.XsMode = XsSetInfo.UiMode.JzMode Then Sale.GlobalSale.GlobalJz()
+            Case "ZKXJ_JE"
+                Sale.XJJEZK()
+            Case "ZKXJ_BFB"
+                Sale.XjBfbZk()
+            Case "ZKXJ_XJ0"
+                Sale.XjQl()
+            Case "ZKXJ_CANCXJ"
+                Sale.RemoveXjZk()
+            Case "XJJZ", "ZPJZ"
+                Sale.JzFs(UCase(sId))
+            Case "XYKJZ"
+                Sale.JzFs("XYK")
+            Case "JZOWN1", "JZOWN2", "JZOWN3"
+                Sale.JzFs("USER" & Right(sId, 1))
+            Case "VOUJZ"
+                Sale.JzFs("VOU")
+            Case "SFJZ"
+                Sale.JzFs("3PAY")
+            Case "SCFK"
+                Sale.DeleteXsfk("")
+            Case "SCQBFK"
+                Sale.DeleteAllXsfk("")
+            Case "JZOK"
+                Sale.JzOk()
+            Case "HY_SK", "HYKJZ"
+                Sale.ScanVip(If(Sale.XsMode = XsSetInfo.UiMode.JzMode, "JZ", "XS"))
+            Case "HY_CX"
+                Sale.SeekVip()
+            Case "HY_JH"
+                Sale.active_KarGo()
+            Case "IC_XS"
+                Sale.ICCard_Sale()
+            Case "IC_JZ"
+                Sale.ICCard_Sale_Jz()
+            Case "IC_CX"
+                Sale.SeekICVip()
+            Case "IC_SJ"
+                Sale.OtherM1_Update()
+            Case "IC_SJ4442"
+                Sale.Old4442_Update()
+            Case "QT_OPENBOX"
+                Sale.OpenBox(True)
+            Case "QT_LSH"
+                Sale.SeekLsh()
             Case "QT_GD"
                 ' No more than getGzCount() sales are held at once.
-                Dim sDir As String = X.XsUse.Para.XsDataPath
                 Dim nHeld As Integer = 0
                 If IO.Directory.Exists(sDir) Then nHeld = IO.Directory.GetFiles(sDir, "*.Ini", IO.SearchOption.AllDirectories).Length
-                If X.XsItems.Count > 0 AndAlso nHeld >= X.getGzCount() Then
-                    X.XsUse.DisplayText = "挂单已经有【" & nHeld & "】单,不能再挂单!!请先取单"
-                ElseIf X.XsItems.Count > 0 AndAlso X.SaveToFile(X.XsUse.GetXsFile()(0)) Then
-                    X.ClearMe(True, True)
+                If Sale.XsItems.Count > 0 AndAlso nHeld >= Sale.getGzCount() Then
+                    Sale.XsUse.DisplayText = "挂单已经有【" & nHeld & "】单,不能再挂单!!请先取单"
+                ElseIf Sale.XsItems.Count > 0 AndAlso Sale.SaveToFile(Sale.XsUse.GetXsFile()(0)) Then
+                    Sale.ClearMe(True, True)
                 End If
             Case "QT_QD"
-                Dim sDir = X.XsUse.Para.XsDataPath
-                Dim sFiles = If(IO.Directory.Exists(sDir), IO.Directory.GetFiles(sDir, "*.Ini", IO.SearchOption.AllDirectories), New String() {})
-                If sFiles.Length = 0 Then
-                    X.XsUse.DisplayText = "没有挂单!"
+                ' The sale held last comes back first.
+                Dim sFile As String = ""
+                If IO.Directory.Exists(sDir) Then
+                    For Each sHeld As String In IO.Directory.GetFiles(sDir, "*.Ini", IO.SearchOption.AllDirectories)
+                        If sFile = "" OrElse IO.File.GetLastWriteTime(sHeld) >= IO.File.GetLastWriteTime(sFile) Then sFile = sHeld
+                    Next
+                End If
+                If sFile = "" Then
+                    Sale.XsUse.DisplayText = "没有挂单!"
                 Else
-                    Dim sFile = sFiles.OrderBy(Function(f) IO.File.GetLastWriteTime(f)).Last
-                    X.LoadFromFile(sFile, "QD")
+                    Sale.LoadFromFile(sFile, "QD")
                     ' The recalled lines take the serial of the sale they now belong to.
-                    X.SyncHfSj()
+                    Sale.SyncHfSj()
                     IO.File.Delete(sFile)
                 End If
             Case "QT_RJ"
-                X.XsUse.JzOk(If(X.XsUse.Text = "", Format(Date.Now, "yyyy-MM-dd"), X.XsUse.Text))
+                Sale.XsUse.JzOk(If(Sale.XsUse.Text = "", Format(Date.Now, "yyyy-MM-dd"), Sale.XsUse.Text))
                 ' The session takes the new date and serial from Sale.Ini.
-                X.XsUse.LoadSale()
-            Case "QT_BB" : X.DoReports()
-            Case "QT_DC" : X.WriteCx(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, X.oId & ".xml"))
-            Case Else : Return False
+                Sale.XsUse.LoadSale()
+            Case "QT_BB"
+                Sale.DoReports()
+            Case "QT_DC"
+                Sale.WriteCx(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, Sale.oId & ".xml"))
+            Case Else
+                Return False
         End Select
         Return True
     End Function

@@ -108,7 +108,7 @@ Public Class ScreenTests
     End Function
 
     Private Shared Function Lines(f As Pos.MainForm) As String
-        Return String.Join(",", f.Sale.XsItems.Select(Function(x) x.Xs.spno.value & ":" & CDec(x.Xs.xsje.value)))
+        Return String.Join(",", f.oSale.XsItems.Select(Function(x) x.Xs.spno.value & ":" & CDec(x.Xs.xsje.value)))
     End Function
 
     ''' <summary>Enter sells the typed barcode onto the screen; subtotal, cash and JZOK show the finished
@@ -118,8 +118,8 @@ Public Class ScreenTests
         Dim f = NewForm()
         Key(f, "XS", "6900000000011")
         Key(f, "XS", "6900000000028")
-        Assert.Equal(2, f.View.ISaleI.Items.OfType(Of MiraVan.SaleItemGroup).Count)
-        Assert.Equal(16D, f.View.oSaleTotal.Xsje)
+        Assert.Equal(2, f.oView.ISaleI.Items.OfType(Of MiraVan.SaleItemGroup).Count)
+        Assert.Equal(16D, f.oView.oSaleTotal.Xsje)
         Key(f, "XJ")
         Key(f, "XJJZ", "20")
         Key(f, "JZOK")
@@ -129,7 +129,7 @@ Public Class ScreenTests
         Key(f, "XS", "6900000000035")
         Assert.False(f.oJzOk.Visible)
         Assert.Equal(C & ":4", Lines(f))
-        Assert.Equal(1, f.View.ISaleI.Items.Count)
+        Assert.Equal(1, f.oView.ISaleI.Items.Count)
     End Sub
 
     ''' <summary>HY_SK opens frmScanVip; the card typed there gives the line its member price.</summary>
@@ -142,7 +142,7 @@ Public Class ScreenTests
         Using Answering(Scan(sId))
             Key(f, "HY_SK")
         End Using
-        Assert.Equal("刷卡成功!", f.XsUse.DisplayText)
+        Assert.Equal("刷卡成功!", f.oXsUse.DisplayText)
         Assert.Equal(A & ":8", Lines(f))
     End Sub
 
@@ -181,7 +181,7 @@ Public Class ScreenTests
         For Each r In {"'1*" & A & "',0", "'1*" & B & "',1"}
             t.Acc.RunSqlIud("insert into csta1 (id,typename,idsp,lw,spz,isonce,ifmustselect,other1,je,selectnum) values ('G1','赠送:赠送','ALL',''," & r.Split(","c)(0) & ",'N','N',''," & r.Split(","c)(1) & ",1)")
         Next
-        f.Sale.GlobalSale.SetDataTableV2(t.Acc.GetDataTable("select * from csta0", "csta0"), t.Acc.GetDataTable("select * from csta1", "csta1"))
+        f.oSale.GlobalSale.SetDataTableV2(t.Acc.GetDataTable("select * from csta0", "csta0"), t.Acc.GetDataTable("select * from csta1", "csta1"))
         Key(f, "XS", A)
         Key(f, "XS", A)
         Using Answering(Pick("SelectGlobalZs", Keys.Add))
@@ -221,7 +221,7 @@ Public Class ScreenTests
         Application.DoEvents()
         f.TextInput.Text = "10"
         Raise(Find(q, "Item0"), "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
-        Assert.Equal("XJJZ:10", String.Join(",", f.Sale.XsFkItems.Select(Function(x) x.Xsfk.fkid.value & ":" & CDec(x.Xsfk.fkje.value))))
+        Assert.Equal("XJJZ:10", String.Join(",", f.oSale.XsFkItems.Select(Function(x) x.Xsfk.fkid.value & ":" & CDec(x.Xsfk.fkje.value))))
     End Sub
 
     ''' <summary>The key after a finished sale clears it: the subtotal shows 0.00.</summary>
@@ -233,7 +233,7 @@ Public Class ScreenTests
         Key(f, "XJJZ", "10")
         Key(f, "JZOK")
         Key(f, "XJ")
-        Assert.Equal(0D, f.View.oSaleTotal.Xsje)
+        Assert.Equal(0D, f.oView.oSaleTotal.Xsje)
     End Sub
 
     ''' <summary>A replaced subtotal discount keeps one tile; the subtotal bar follows it; cancelling it hides the strip.</summary>
@@ -244,12 +244,12 @@ Public Class ScreenTests
         Key(f, "XJ")
         Key(f, "ZKXJ_JE", "1.2")
         Key(f, "ZKXJ_JE", "1.5")
-        Dim oXj = f.View.ISaleI.Items.OfType(Of MiraVan.SaleXj).Single
-        Assert.Equal(1, f.View.oXjzk.GetCount)
+        Dim oXj = f.oView.ISaleI.Items.OfType(Of MiraVan.SaleXj).Single
+        Assert.Equal(1, f.oView.oXjzk.GetCount)
         Assert.Equal({8.5D, -1.5D}, {oXj.XsJe, oXj.Zkje})
         Key(f, "ZKXJ_CANCXJ")
-        Assert.Equal(0, f.View.oXjzk.GetCount)
-        Assert.False(Find(f.View, "pXj").Visible)
+        Assert.Equal(0, f.oView.oXjzk.GetCount)
+        Assert.False(Find(f.oView, "pXj").Visible)
         Assert.Equal({10D, 0D}, {oXj.XsJe, oXj.Zkje})
     End Sub
 
@@ -261,7 +261,7 @@ Public Class ScreenTests
         Key(f, "XJ")
         Key(f, "ZKXJ_JE", "1.5")
         Key(f, "XJJZ", "8")
-        Assert.Equal(-0.5D, f.View.oJzZq.Zqje)
+        Assert.Equal(-0.5D, f.oView.oJzZq.Zqje)
     End Sub
 
     ''' <summary>A click on line 1, then Delete: the sale and the screen both drop line 1.</summary>
@@ -270,10 +270,10 @@ Public Class ScreenTests
         Dim f = NewForm()
         Key(f, "XS", A)
         Key(f, "XS", B)
-        Raise(f.View.ISaleI.Items(0), "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+        Raise(f.oView.ISaleI.Items(0), "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
         Key(f, "QXXS")
         Assert.Equal(B & ":6", Lines(f))
-        Assert.Same(f.Sale.XsItems(0), CType(f.View.ISaleI.Items.Single, MiraVan.SaleItemGroup).oXsItem)
+        Assert.Same(f.oSale.XsItems(0), CType(f.oView.ISaleI.Items.Single, MiraVan.SaleItemGroup).oXsItem)
     End Sub
 
     ''' <summary>A sale held at checkout with a payment, another sale finished, then Ctrl+R: the lines and the
@@ -292,11 +292,11 @@ Public Class ScreenTests
         Key(f, "XJJZ", "4")
         Key(f, "JZOK")
         Key(f, "QT_QD")
-        Assert.Equal(3, f.View.ISaleI.Items.Count)
-        Assert.Equal(1, f.View.JzList.Count)
-        Assert.Equal(16D, f.View.oSaleTotal.Xsje)
-        Assert.Same(f.Sale.XsItems(1), f.Sale.NowXs)
-        Assert.All(f.Sale.XsItems, Sub(x) Assert.Equal(f.XsUse.Lsh, x.Xs.lsh.value))
+        Assert.Equal(3, f.oView.ISaleI.Items.Count)
+        Assert.Equal(1, f.oView.JzList.Count)
+        Assert.Equal(16D, f.oView.oSaleTotal.Xsje)
+        Assert.Same(f.oSale.XsItems(1), f.oSale.NowXs)
+        Assert.All(f.oSale.XsItems, Sub(x) Assert.Equal(f.oXsUse.Lsh, x.Xs.lsh.value))
     End Sub
 
     ''' <summary>A sold line shows its unit price in the 单价 column.</summary>
@@ -304,7 +304,7 @@ Public Class ScreenTests
     Public Sub LineShowsItsUnitPrice()
         Dim f As Pos.MainForm = NewForm()
         Key(f, "XS", A)
-        Assert.Equal("10.00", Find(f.View, "textXsdj").Text)
+        Assert.Equal("10.00", Find(f.oView, "textXsdj").Text)
     End Sub
 
     ''' <summary>Presses the dialog's OK (pOk).</summary>
@@ -325,7 +325,7 @@ Public Class ScreenTests
         Using Answering(Scan(sId))
             Key(f, "HY_SK")
         End Using
-        Dim oLine As MiraVan.SaleItemGroup = f.View.ISaleI.Items.OfType(Of MiraVan.SaleItemGroup).Single
+        Dim oLine As MiraVan.SaleItemGroup = f.oView.ISaleI.Items.OfType(Of MiraVan.SaleItemGroup).Single
         Using Answering(Answer("SelectTC", AddressOf ClickOk))
             Raise(Find(oLine, "labIndex"), "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
         End Using
@@ -381,7 +381,7 @@ Public Class ScreenTests
         Using Answering(er)
             Key(f, "JZOK")
         End Using
-        Assert.Equal(f.XsUse.Guidstring, sId)
+        Assert.Equal(f.oXsUse.Guidstring, sId)
         Assert.Equal(sId & vbCrLf, sPrinted)
     End Sub
 
@@ -424,7 +424,7 @@ Public Class ScreenTests
         Using Answering(Scan(sId))
             Key(f, "HY_DH")
         End Using
-        Assert.Equal("兑换 此会员的积分是0!!", f.View.ShowXx)
+        Assert.Equal("兑换 此会员的积分是0!!", f.oView.ShowXx)
     End Sub
 
     ''' <summary>A card with 1 point per 10: F9's row shows the points and the hint; checkout adds the points
@@ -439,7 +439,7 @@ Public Class ScreenTests
             Key(f, "HY_SK")
         End Using
         Key(f, "XJ")
-        Dim oXj = f.View.ISaleI.Items.OfType(Of MiraVan.SaleXj).Single
+        Dim oXj = f.oView.ISaleI.Items.OfType(Of MiraVan.SaleXj).Single
         Assert.Equal("小计: 16.0000 元[积分:1]", Find(oXj, "labXj").Text)
         Assert.Equal("VIP 您再消费4.00元,就可以积2.00分了", Find(oXj, "labJfTs").Text)
         Key(f, "XJJZ", "20")

@@ -67,11 +67,11 @@ Public Class SessionTests
     Public Sub DayCloseStartsTheNextSaleOnTheNewDate()
         KeepSaleIni(Sub()
                         Using f As New Pos.MainForm(Goods().Acc.Path)
-                            f.XsUse.Lsh = "2"
+                            f.oXsUse.Lsh = "2"
                             f.TextInput.Text = "2026-12-20"
                             f.RunKey("QT_RJ")
-                            Assert.StartsWith("结帐日期:2026-12-20", f.Right.Controls.Find("labNy", True)(0).Text)
-                            Assert.Equal("当前流水号:000001", f.Right.Controls.Find("labLsh", True)(0).Text)
+                            Assert.StartsWith("结帐日期:2026-12-20", f.oRight.Controls.Find("labNy", True)(0).Text)
+                            Assert.Equal("当前流水号:000001", f.oRight.Controls.Find("labLsh", True)(0).Text)
                             f.TextInput.Text = "00000001"
                             f.RunKey("XS")
                             f.RunKey("XJJZ")
