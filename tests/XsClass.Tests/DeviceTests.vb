@@ -210,7 +210,7 @@ Public Class DeviceTests
     <Fact>
     Public Sub IcCheckoutCreditsThePointsOfTheCardsRule()
         Dim t = NewTill()
-        AddGoods(t, "00000001", "6901234567892", "面包", 8.5D, ",ifdel", ",'N'")
+        AddGoods(t, "00000001", "6901234567892", "面包", 8.5D, ",ifdel", "N")
         Sell(t, "00000001")
         Dim f = Card(t, NewId, "vipIf_Hy=True", "Hy_info_ifJf=True", "Hy_Info_nJfSale=2", "Hy_Info_nJfDs=3", "Hy_data_TotalJf=50")
         t.Run("IC_XS")
@@ -274,7 +274,7 @@ Public Class DeviceTests
     <Fact>
     Public Sub IcPointsCountWholeBlocksOfSpend()
         Dim t = NewTill()
-        AddGoods(t, "00000001", "6901234567892", "矿泉水", 12.5D, ",ifdel", ",'N'")
+        AddGoods(t, "00000001", "6901234567892", "矿泉水", 12.5D, ",ifdel", "N")
         Sell(t, "00000001") : Sell(t, "00000001")
         Card(t, NewId, "vipIf_Hy=True", "Hy_info_ifJf=True", "Hy_Info_nJfSale=10", "Hy_Info_nJfDs=2")
         t.Run("IC_XS")
@@ -286,8 +286,8 @@ Public Class DeviceTests
     <Fact>
     Public Sub AidPrintersGetOnlyTheirDepartmentsLines()
         Dim t = NewTill()
-        AddGoods(t, "00000001", "6901234567892", "可乐", 3D, ",flno2", ",'A'")
-        AddGoods(t, "00000002", "6901234567893", "雪碧", 4D, ",flno2", ",'B'")
+        AddGoods(t, "00000001", "6901234567892", "可乐", 3D, ",flno2", "A")
+        AddGoods(t, "00000002", "6901234567893", "雪碧", 4D, ",flno2", "B")
         Sell(t, "00000001") : Sell(t, "00000002")
         Dim sId = NewId(), sFrx = IO.Path.Combine(IO.Path.GetTempPath(), sId & ".frx")
         IO.File.WriteAllLines(IO.Path.ChangeExtension(sFrx, ".config"), {"[tables]", "XS_Fields=spno=编号,longmc=品名,xsje=金额"})

@@ -12,10 +12,11 @@ Public Module TestTill
         Return New Pos.Till(sBase)
     End Function
 
-    ''' <summary>Puts one item into the goods store of this till's store (no1 = the till's store).</summary>
-    Public Sub AddGoods(ByVal oTill As Pos.Till, ByVal sSpno As String, ByVal sBz As String, ByVal sMc As String, ByVal nLsj As Decimal, Optional ByVal sMore As String = "", Optional ByVal sMoreValues As String = "")
-        oTill.Acc.SetMode(IAccSqliteInterFace.E_SetMode.销售)
-        oTill.Acc.RunSqlIud("insert into sc0 (no1,spno,bz,mc,longmc,lsj,jhj,hyj,pfj,ifxs" & sMore & ") values ('" & oTill.Para.Scno.Value & "','" & sSpno & "','" & sBz & "','" & sMc & "','" & sMc & "'," & nLsj & ",1," & nLsj & "," & nLsj & ",'Y'" & sMoreValues & ")")
+    ''' <summary>Puts one item into the goods store of this till's store (no1 = the till's store); sMore: one more
+    ''' column (",ifzs"), sMoreValue its value.</summary>
+    Public Sub AddGoods(ByVal oTill As Pos.Till, ByVal sSpno As String, ByVal sBz As String, ByVal sMc As String, ByVal nLsj As Decimal, Optional ByVal sMore As String = "", Optional ByVal sMoreValue As String = "")
+        Dim sSql As String = "insert into sc0 (no1,spno,bz,mc,longmc,lsj,jhj,hyj,pfj,ifxs" & sMore & ") values (@p0,@p1,@p2,@p3,@p3,@p4,1,@p4,@p4,'Y'" & If(sMore = "", "", ",@p5") & ")"
+        Hq(oTill.Acc, sSql, oTill.Para.Scno.Value, sSpno, sBz, sMc, nLsj, sMoreValue)
     End Sub
 
     ''' <summary>Sells by code or barcode as the Enter key does.</summary>
@@ -24,17 +25,27 @@ Public Module TestTill
         Return oTill.Sale.AddSp()
     End Function
 
-    ''' <summary>Runs SQL on the head-office stand-in's own file (Wcf.Ini DbFile); returns the first value.</summary>
-    Public Function Hq(ByVal t As Pos.Till, ByVal sSql As String, ParamArray a() As Object) As Object
-        Call New GetWcfDataSet.AccWcfData(t.Para.WcfSetupFile).RunOneOnev2("select 1", "") ' creates the file when missing
-        Using cn = CType(Activator.CreateInstance(Type.GetType("Mono.Data.Sqlite.SqliteConnection, Mono.Data.Sqlite, Version=4.0.0.0, Culture=neutral, PublicKeyToken=0738eb9f132ed756")), IDbConnection)
-            cn.ConnectionString = "Data Source=" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, MicrocodeShared.MicrocodeStrIoClass.GetS.RIni(t.Para.WcfSetupFile, "Wcf", "DbFile", "Wcf.db"))
+    ''' <summary>Runs SQL with @p0.. parameters; returns the first value. oDb: a till for its head-office stand-in's own
+    ''' file (Wcf.Ini DbFile), or the till's Acc (goods) or AccXs (the store its mode picks) for that store.</summary>
+    Public Function Hq(ByVal oDb As Object, ByVal sSql As String, ByVal ParamArray a() As Object) As Object
+        Dim sFile As String
+        If TypeOf oDb Is Pos.Till Then
+            Dim t As Pos.Till = oDb
+            Call New GetWcfDataSet.AccWcfData(t.Para.WcfSetupFile).RunOneOnev2("select 1", "") ' creates the file when missing
+            sFile = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, MicrocodeShared.MicrocodeStrIoClass.GetS.RIni(t.Para.WcfSetupFile, "Wcf", "DbFile", "Wcf.db"))
+        Else
+            Dim oAcc As DbFactory.DbFactory = oDb
+            sFile = IO.Path.Combine(oAcc.Path, oAcc.DbName)
+        End If
+        Using cn As IDbConnection = Activator.CreateInstance(Type.GetType("Mono.Data.Sqlite.SqliteConnection, Mono.Data.Sqlite, Version=4.0.0.0, Culture=neutral, PublicKeyToken=0738eb9f132ed756"))
+            cn.ConnectionString = "Data Source=" & sFile
             cn.Open()
-            Using c = cn.CreateCommand
+            Using c As IDbCommand = cn.CreateCommand
                 c.CommandText = sSql
-                For i = 0 To a.Length - 1
-                    Dim p = c.CreateParameter
-                    p.ParameterName = "@p" & i : p.Value = a(i)
+                For i As Integer = 0 To a.Length - 1
+                    Dim p As IDbDataParameter = c.CreateParameter
+                    p.ParameterName = "@p" & i
+                    p.Value = a(i)
                     c.Parameters.Add(p)
                 Next
                 Return c.ExecuteScalar
