@@ -28,13 +28,6 @@ Public Class DeviceTests
         Return IO.File.ReadAllLines(f).First(Function(s) s.StartsWith(sKey & "=")).Substring(sKey.Length + 1)
     End Function
 
-    ' Runs SQL on the head-office stand-in's store.
-    Private Shared Sub Wcf(t As Pos.Till, sSql As String)
-        Using o As New GetWcfDataSet.AccWcfData(t.Para.WcfSetupFile)
-            o.RunOneOnev2(sSql, "")
-        End Using
-    End Sub
-
     Private Shared Function NewId() As String
         Return "C" & Guid.NewGuid.ToString("N").Substring(0, 8)
     End Function
@@ -42,14 +35,9 @@ Public Class DeviceTests
     Private Shared Function SaleOf(nLsj As Decimal, Optional nHyj As Decimal = -1) As Pos.Till
         Dim t = NewTill()
         AddGoods(t, "00000001", "6901234567892", "矿泉水", nLsj)
-        If nHyj >= 0 Then t.Acc.RunSqlIud("update sc0 set hyj=" & nHyj)
+        If nHyj >= 0 Then Hq(t.Acc, "update sc0 set hyj=@p0", nHyj)
         Assert.Equal("OK", Sell(t, "00000001"))
         Return t
-    End Function
-
-    Private Shared Function Rows(t As Pos.Till, sSql As String, Optional eMode As IAccSqliteInterFace.E_SetMode = IAccSqliteInterFace.E_SetMode.Xs) As DataTable
-        t.AccXs.SetMode(eMode)
-        Return t.AccXs.GetDataTable(sSql, "t")
     End Function
 
     <Fact>
@@ -98,8 +86,7 @@ Public Class DeviceTests
         Dim t = SaleOf(10D, 8D)
         Dim sId = NewId()
         Card(t, sId, "vipIf_Hy=True", "Hy_Info_ifHyj=True")
-        t.Acc.SetMode(IAccSqliteInterFace.E_SetMode.销售)
-        t.Acc.RunSqlIud("insert into card (id,mc,zf,sr) values ('" & sId & "','王','N','')")
+        Hq(t.Acc, "insert into card (id,mc,zf,sr) values (@p0,'王','N','')", sId)
         t.Run("IC_XS")
         Assert.Null(t.Sale.Xs_IC_Card)
         Assert.Equal("没有正确的识别IC卡", t.Sale.XsUse.DisplayText)
@@ -120,8 +107,8 @@ Public Class DeviceTests
         Assert.Equal("IC", t.Sale.XsFkItems(0).Xsfk.fkid.value)
         t.Run("JZOK")
         Assert.Equal("15", CardValue(f, "Cash_data_Syje"))
-        Dim d = Rows(t, "select je from XsVipSub_u where vipid='" & sId & "' and mode='JZ' and tag='C' and viptype='支付.IC'")
-        Assert.Equal(10D, CDec(d.Rows(0)("je")))
+        t.AccXs.SetMode(IAccSqliteInterFace.E_SetMode.Xs)
+        Assert.Equal(10D, CDec(Hq(t.AccXs, "select je from XsVipSub_u where vipid=@p0 and mode='JZ' and tag='C' and viptype='支付.IC'", sId)))
     End Sub
 
     <Fact>
@@ -155,7 +142,7 @@ Public Class DeviceTests
         Dim oIc As New ICProperty
         oIc.vipInfo.vipId = sId : oIc.vipInfo.vipMid = sId : oIc.VipCash.Cash_data_Syje = 50
         Assert.Equal("【" & sId & "】 在服务器上没有注册!!", t.Sale.VipICFill("JE", oIc, "", "30"))
-        Wcf(t, "insert into card (id,mid,mc,syje) values ('" & sId & "','" & sId & "','王',50)")
+        Hq(t, "insert into card (id,mid,mc,syje) values (@p0,@p0,'王',50)", sId)
         Dim s = Output("Printer", Sub() Assert.StartsWith("OK:50,30,80,", t.Sale.VipICFill("JE", oIc, "", "30")))
         Assert.Equal("80", CardValue(f, "Cash_data_Syje"))
         Assert.Contains("充值后金额:80.00", s)
@@ -171,9 +158,11 @@ Public Class DeviceTests
         oIc.vipInfo.vipId = sId
         Assert.Equal("OK:", t.Sale.VipICFillV2("JE", oIc, "", "20"))
         Assert.Equal("25", CardValue(f, "Cash_data_Syje"))
-        Dim sSql = "select xsje,dssl from xs where bz='FILL' and spno='BCCARD' and cd='" & sId & "'"
-        Assert.Equal(20D, CDec(Rows(t, sSql, IAccSqliteInterFace.E_SetMode.Sync).Rows(0)("xsje")))
-        Assert.Equal(1, Rows(t, sSql, IAccSqliteInterFace.E_SetMode.Unsync).Rows.Count)
+        Dim sWhere As String = " from xs where bz='FILL' and spno='BCCARD' and cd=@p0"
+        t.AccXs.SetMode(IAccSqliteInterFace.E_SetMode.Sync)
+        Assert.Equal(20D, CDec(Hq(t.AccXs, "select xsje" & sWhere, sId)))
+        t.AccXs.SetMode(IAccSqliteInterFace.E_SetMode.Unsync)
+        Assert.Equal(1, CInt(Hq(t.AccXs, "select count(*)" & sWhere, sId)))
         Assert.Equal("本卡本次已经充值成功!!已经重复操作!!", t.Sale.VipICFillV2("JE", oIc, "", "20"))
         IO.File.Delete(f)
         Assert.Equal("Error!!读卡器上没有发现IC卡!!", t.Sale.VipICFillV2("JE", New ICProperty, "", "20"))
@@ -189,8 +178,7 @@ Public Class DeviceTests
         Assert.Null(t.Sale.VipJfdh_IC("", oIc))
         Assert.Equal("没有积分功能不允许兑换", sShown)
         Dim f = Card(t, sId, "Hy_info_ifJf=True", "Hy_data_TotalJf=100")
-        Wcf(t, "insert into card (id,mid,jfds) values ('" & sId & "','" & sId & "',10)")
-        Wcf(t, "insert into jfdh (onlyid,parentid,spno,longmc,dssl) values ('" & sId & "','P','" & sId & "','杯子',5)")
+        Hq(t, "insert into card (id,mid,jfds) values (@p0,@p0,10); insert into jfdh (onlyid,parentid,spno,longmc,dssl) values (@p0,'P',@p0,'杯子',5)", sId)
         Dim ds = t.Sale.VipJfdh_IC("", oIc)
         Assert.Equal(sId, oIc.vipInfo.vipId)
         Dim dTab As New DataTable(sId)
@@ -199,12 +187,10 @@ Public Class DeviceTests
         ' The head office has only 10 points: refused, and the card gets its 30 points back.
         Assert.Equal("对不起积分不足!不能兑换!!", t.Sale.VipSubJfdh_IC(oIc, 100, 30, 70, dTab))
         Assert.Equal("100", CardValue(f, "Hy_data_TotalJf"))
-        Wcf(t, "update card set jfds=100 where id='" & sId & "'")
+        Hq(t, "update card set jfds=100 where id=@p0", sId)
         Assert.Equal("OK", t.Sale.VipSubJfdh_IC(oIc, 100, 30, 70, dTab))
         Assert.Equal("70", CardValue(f, "Hy_data_TotalJf"))
-        Using o As New GetWcfDataSet.AccWcfData(t.Para.WcfSetupFile)
-            Assert.Equal("4", o.RunOneOnev2("select dssl from jfdh where onlyid='" & sId & "'", ""))
-        End Using
+        Assert.Equal(4D, CDec(Hq(t, "select dssl from jfdh where onlyid=@p0", sId)))
     End Sub
 
     <Fact>
@@ -217,7 +203,8 @@ Public Class DeviceTests
         t.Run("XJJZ")
         t.Run("JZOK")
         Assert.Equal("62", CardValue(f, "Hy_data_TotalJf"))
-        Dim d = Rows(t, "select je, je1 from XsVipSub_u")
+        t.AccXs.SetMode(IAccSqliteInterFace.E_SetMode.Xs)
+        Dim d As DataTable = t.AccXs.GetDataTable("select je, je1 from XsVipSub_u", "t")
         Assert.Equal({8.5D, 12D}, {CDec(d.Rows(0)("je")), CDec(d.Rows(0)("je1"))})
     End Sub
 
@@ -253,11 +240,12 @@ Public Class DeviceTests
         Assert.Equal("M1", CardValue(f, "type"))
         IO.File.WriteAllText(f, IO.File.ReadAllText(f).Replace("type=M1", "type=SLE4442"))
         t.Run("IC_SJ4442")
-        Dim sSql = "select viptype,je from XsVipSub_u where mode='UP' and vipid='" & sId & "' order by viptype"
-        Dim d = Rows(t, sSql, IAccSqliteInterFace.E_SetMode._SetInsert)
-        Assert.Equal({"升级M1", "升级V1"}, d.Rows.Cast(Of DataRow).Select(Function(r) r("viptype").ToString))
-        Assert.Equal(12D, CDec(d.Rows(0)("je")))
-        Assert.Equal(2, Rows(t, sSql, IAccSqliteInterFace.E_SetMode._UpLoadInsert).Rows.Count)
+        Dim sSql As String = "select group_concat(viptype) from (select viptype from XsVipSub_u where mode='UP' and vipid=@p0 order by viptype)"
+        t.AccXs.SetMode(IAccSqliteInterFace.E_SetMode._SetInsert)
+        Assert.Equal("升级M1,升级V1", Hq(t.AccXs, sSql, sId))
+        Assert.Equal(12D, CDec(Hq(t.AccXs, "select je from XsVipSub_u where mode='UP' and vipid=@p0 order by viptype", sId)))
+        t.AccXs.SetMode(IAccSqliteInterFace.E_SetMode._UpLoadInsert)
+        Assert.Equal("升级M1,升级V1", Hq(t.AccXs, sSql, sId))
     End Sub
 
     <Fact>
@@ -265,7 +253,7 @@ Public Class DeviceTests
         Dim t = NewTill()
         Dim sNy = NewId()
         For Each sCzy In {"01", "02"}
-            Wcf(t, "insert into bccard (No1,ny,id,xz,blr,czy,bcje) values ('" & t.Para.Scno.Value & "','" & sNy & "','X','JE','" & t.Sale.XsUse.Skj & "','" & sCzy & "',5)")
+            Hq(t, "insert into bccard (No1,ny,id,xz,blr,czy,bcje) values (@p0,@p1,'X','JE',@p2,@p3,5)", t.Para.Scno.Value, sNy, t.Sale.XsUse.Skj, sCzy)
         Next
         Assert.Equal(1, t.Sale.getFilldataTable(sNy, "SKY", "JE", t.Sale.XsUse.Skj, "01").Rows.Count)
         Assert.Equal(2, t.Sale.getFilldataTable(sNy, "SKJ", "JE", t.Sale.XsUse.Skj, "01").Rows.Count)
