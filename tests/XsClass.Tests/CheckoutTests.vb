@@ -155,10 +155,11 @@ Public Class CheckoutTests
         Dim sLsh = t.Sale.XsUse.Lsh
         Key(t, "XJJZ")
         Key(t, "JZOK")
-        Dim d = Xs(t, "select bz,spno,xsje from xs where lsh='" & sLsh & "' order by spno")
-        Assert.Equal("销售:00000001:10|销售:00000002:11.37|XJZK:XJJEZK:-2", String.Join("|", d.Rows.Cast(Of DataRow).Select(Function(r) r(0) & ":" & r(1) & ":" & CDec(r(2)))))
-        Assert.Equal(19.37D, CDec(Xs(t, "select sum(fkje) from xsfk where lsh='" & sLsh & "'").Rows(0)(0)))
-        Assert.Equal(1, Xs(t, "select * from xsstate where lsh='" & sLsh & "'").Rows.Count)
+        t.AccXs.SetMode(IAccSqliteInterFace.E_SetMode.Xs)
+        Dim sRows As String = "select group_concat(bz||':'||spno||':'||xsje,'|') from (select bz,spno,xsje from xs where lsh=@p0 order by spno)"
+        Assert.Equal("销售:00000001:10|销售:00000002:11.37|XJZK:XJJEZK:-2", Hq(t.AccXs, sRows, sLsh))
+        Assert.Equal(19.37D, CDec(Hq(t.AccXs, "select sum(fkje) from xsfk where lsh=@p0", sLsh)))
+        Assert.Equal(1, CInt(Hq(t.AccXs, "select count(*) from xsstate where lsh=@p0", sLsh)))
     End Sub
 
     <Fact>

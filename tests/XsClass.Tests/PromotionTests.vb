@@ -19,13 +19,6 @@ Public Class PromotionTests
         Return t
     End Function
 
-    Private Sub Rule(t As Pos.Till, sMode As String, sSpz0 As String, nJe As Decimal, nDj As Decimal, sSpz1 As String, nJe1 As Decimal)
-        t.Acc.SetMode(IAccSqliteInterFace.E_SetMode.销售)
-        t.Acc.RunSqlIud("insert into cst0 (id,subject,cxmode,no1,ny1,ny2,time1,time2,spz,isonce,cxsl,je,dj,selectrow,selectspz) values " &
-                        "('C1','t','" & sMode & "','ALL','2000-01-01','2099-12-31','00:00:00','23:59:59','" & sSpz0 & "','N',0," & nJe & "," & nDj & ",1,1)")
-        t.Acc.RunSqlIud("insert into cst1 (id,typename,spz,isonce,ifmustselect,other1,cxsl,je,selectnum) values ('C1','','" & sSpz1 & "','N','N','',0," & nJe1 & ",1)")
-    End Sub
-
     Private Function Total(t As Pos.Till) As Decimal
         Return t.Sale.XsItems.Sum(Function(o) CDec(o.Xs.xsje.value))
     End Function
@@ -45,7 +38,7 @@ Public Class PromotionTests
     <InlineData("未知", A, 0, 8, "", 0, "1", 1, 10)>
     Public Sub ItemPromotionByMode(sMode As String, sSpz0 As String, nJe As Decimal, nDj As Decimal, sSpz1 As String, nJe1 As Decimal, sSells As String, nLines As Integer, nTotal As Decimal)
         Dim t = CxTill()
-        Rule(t, sMode, sSpz0, nJe, nDj, sSpz1, nJe1)
+        Rule(t, "C1", sMode, sSpz0, nJe, nDj, sSpz1, nJe1)
         For Each c In sSells
             Assert.Equal("OK", Sell(t, If(c = "1"c, A, B)))
         Next
@@ -58,7 +51,7 @@ Public Class PromotionTests
     <Fact>
     Public Sub GiftWaitsForTheSetAndGoesWithItsLine()
         Dim t = CxTill()
-        Rule(t, "赠送", "2*" & A, 0, 0, B, 0)
+        Rule(t, "C1", "赠送", "2*" & A, 0, 0, B, 0)
         Sell(t, A)
         Assert.Equal(1, t.Sale.XsItems.Count)
         Sell(t, A)
@@ -80,10 +73,9 @@ Public Class PromotionTests
     <Fact>
     Public Sub TimeSlotPrice()
         Dim t = CxTill()
-        t.Acc.SetMode(IAccSqliteInterFace.E_SetMode.销售)
-        t.Acc.RunSqlIud("insert into csttime (ny1,ny2,t1,t2,spno,lwspno,mdz,lwno1,spnomarkbz,ost1,oje1,cbmode,jemode,je,cb) values " &
-                        "('2000-01-01','2099-12-31','00:00:00','23:59:59','" & A & "','','','','SPNO','','','','FIX',7,0)," &
-                        "('2000-01-01','2099-12-31','00:00:00','23:59:59','" & B & "','','','','SPNO','够数','2','','JIX',5,0)")
+        Hq(t.Acc, "insert into csttime (ny1,ny2,t1,t2,spno,lwspno,mdz,lwno1,spnomarkbz,ost1,oje1,cbmode,jemode,je,cb) values " &
+                  "('2000-01-01','2099-12-31','00:00:00','23:59:59',@p0,'','','','SPNO','','','','FIX',7,0)," &
+                  "('2000-01-01','2099-12-31','00:00:00','23:59:59',@p1,'','','','SPNO','够数','2','','JIX',5,0)", A, B)
         t.Sale.cstTimeTab = t.Acc.GetDataTable("select * from csttime", "csttime")
         t.Sale.P_spnoLen = 8
         Sell(t, A)
@@ -102,17 +94,11 @@ Public Class PromotionTests
         Assert.Equal(4.8D, CDec(t.Sale.XsItems(0).Xs.xsje.value))
     End Sub
 
-    ''' <summary>E3: whole-order rule from csta0/csta1 (set as the start should); checkout (GlobalJz) applies it
-    ''' only once the order reaches its threshold; sRows: the csta1 rows (a gift is chosen through GetGlobalSelect).</summary>
-    Private Function GlobalTill(sTjtype As String, nJe As Decimal, ParamArray sRows() As String) As Pos.Till
-        Dim t = CxTill()
-        t.Acc.SetMode(IAccSqliteInterFace.E_SetMode.销售)
-        t.Acc.RunSqlIud("insert into csta0 (id,subject,cxmode,no1,ny1,ny2,time1,time2,spz,tjtype,tabletype,repeat,guid,je,dj,selectrow) values " &
-                        "('G1','t','ALL','ALL','2000-01-01','2099-12-31','00:00:00','23:59:59','ALL','" & sTjtype & "','','Y','a1b2'," & nJe & ",0,1)")
-        For Each r In sRows
-            t.Acc.RunSqlIud("insert into csta1 (id,typename,idsp,lw,spz,isonce,ifmustselect,other1,je,selectnum) values ('G1'," & r & ",1)")
-        Next
-        t.Sale.GlobalSale.SetDataTableV2(t.Acc.GetDataTable("select * from csta0", "csta0"), t.Acc.GetDataTable("select * from csta1", "csta1"))
+    ''' <summary>E3: whole-order rule (GlobalRule); checkout (GlobalJz) applies it only once the order reaches its
+    ''' threshold; sRows: the csta1 rows (a gift is chosen through GetGlobalSelect).</summary>
+    Private Function GlobalTill(ByVal sTjtype As String, ByVal nJe As Decimal, ByVal ParamArray sRows() As String) As Pos.Till
+        Dim t As Pos.Till = CxTill()
+        GlobalRule(t, sTjtype, nJe, sRows)
         t.Sale.GlobalSale.GetGlobalSelect = Function(g)
                                                 Dim s = ""
                                                 Return New List(Of seaPosTableInfo.CanSelectInfo) From {g.GetCstA1SpSelect(s, g.CstA1(1).spz.value, g.CstA1(1))}
@@ -122,7 +108,7 @@ Public Class PromotionTests
 
     <Fact>
     Public Sub WholeOrderAmountOff()
-        Dim t = GlobalTill("金额", 20, "'金额优惠','ALL','','','N','N','',5")
+        Dim t = GlobalTill("金额", 20, "金额优惠,,5")
         Sell(t, A)
         Assert.Equal("(够20.00)促销", t.Sale.XjZkItems(0).XjZk.mc.value)
         t.Sale.GlobalSale.GlobalJz()
@@ -134,7 +120,7 @@ Public Class PromotionTests
 
     <Fact>
     Public Sub WholeOrderGiftChosen()
-        Dim t = GlobalTill("数量", 2, "'赠送:赠送','ALL','','1*" & A & "','N','N','',0", "'赠送:赠送','ALL','','1*" & B & "','N','N','',1")
+        Dim t = GlobalTill("数量", 2, "赠送:赠送,1*" & A & ",0", "赠送:赠送,1*" & B & ",1")
         Sell(t, A)
         Sell(t, A)
         t.Sale.GlobalSale.GlobalJz()
@@ -146,7 +132,7 @@ Public Class PromotionTests
     ''' <summary>E3: the gift chosen at XJ stays through the first payment and is written with the sale.</summary>
     <Fact>
     Public Sub WholeOrderChoiceKeptThroughPayment()
-        Dim t = GlobalTill("金额", 20, "'金额优惠','ALL','','','N','N','',5", "'赠送:赠送','ALL','','1*" & B & "','N','N','',1")
+        Dim t = GlobalTill("金额", 20, "金额优惠,,5", "赠送:赠送,1*" & B & ",1")
         Sell(t, A)
         Sell(t, A)
         t.Run("XJ")

@@ -136,7 +136,7 @@ Public Class ScreenTests
     <Fact>
     Public Sub ScannedCardGivesMemberPrice()
         Dim f = NewForm()
-        f.oTill.Acc.RunSqlIud("update sc0 set hyj=8 where spno='" & A & "'")
+        Hq(f.oTill.Acc, "update sc0 set hyj=8 where spno=@p0", A)
         Key(f, "XS", A)
         Dim sId = NewCard(f.oTill, "价格", "hyj", "")
         Using Answering(Scan(sId))
@@ -146,25 +146,19 @@ Public Class ScreenTests
         Assert.Equal(A & ":8", Lines(f))
     End Sub
 
-    Private Shared Sub Rule(f As Pos.MainForm, sId As String, sMode As String, sSpz0 As String, nDj As Decimal, sSpz1 As String, nSelect As Integer)
-        f.oTill.Acc.RunSqlIud("insert into cst0 (id,subject,cxmode,no1,ny1,ny2,time1,time2,spz,isonce,cxsl,je,dj,selectrow,selectspz) values " &
-                              "('" & sId & "','t','" & sMode & "','ALL','2000-01-01','2099-12-31','00:00:00','23:59:59','" & sSpz0 & "','N',0,0," & nDj & ",1,1)")
-        If sSpz1 <> "" Then f.oTill.Acc.RunSqlIud("insert into cst1 (id,typename,spz,isonce,ifmustselect,other1,cxsl,je,selectnum) values ('" & sId & "','','" & sSpz1 & "','N','N','',0,0," & nSelect & ")")
-    End Sub
-
     ''' <summary>A gift of one of two items is chosen in SelectZs (the last, C); two promotions for one
     ''' item are chosen between in SelectCx (the second).</summary>
     <Fact>
     Public Sub PromotionChoicesAreAnsweredInTheirDialogs()
         Dim f = NewForm()
-        Rule(f, "C1", "赠送", "1*" & A, 0, B & "," & C, 1)
+        Rule(f.oTill, "C1", "赠送", "1*" & A, 0, 0, B & "," & C, 0)
         Using Answering(Pick("SelectZs", Keys.Add))
             Key(f, "XS", A)
         End Using
         Assert.Equal(A & ":10," & C & ":0", Lines(f))
         Dim g = NewForm()
-        Rule(g, "C1", "本身降价", B, 5, "", 0)
-        Rule(g, "C2", "本身降价", B, 4, "", 0)
+        Rule(g.oTill, "C1", "本身降价", B, 0, 5, "", 0)
+        Rule(g.oTill, "C2", "本身降价", B, 0, 4, "", 0)
         Using Answering(Pick("SelectCx", Keys.Right))
             Key(g, "XS", B)
         End Using
@@ -175,13 +169,7 @@ Public Class ScreenTests
     <Fact>
     Public Sub WholeOrderGiftIsChosenAtSubtotal()
         Dim f = NewForm()
-        Dim t = f.oTill
-        t.Acc.RunSqlIud("insert into csta0 (id,subject,cxmode,no1,ny1,ny2,time1,time2,spz,tjtype,tabletype,repeat,guid,je,dj,selectrow) values " &
-                        "('G1','t','ALL','ALL','2000-01-01','2099-12-31','00:00:00','23:59:59','ALL','数量','','Y','a1b2',2,0,1)")
-        For Each r In {"'1*" & A & "',0", "'1*" & B & "',1"}
-            t.Acc.RunSqlIud("insert into csta1 (id,typename,idsp,lw,spz,isonce,ifmustselect,other1,je,selectnum) values ('G1','赠送:赠送','ALL',''," & r.Split(","c)(0) & ",'N','N',''," & r.Split(","c)(1) & ",1)")
-        Next
-        f.Sale.GlobalSale.SetDataTableV2(t.Acc.GetDataTable("select * from csta0", "csta0"), t.Acc.GetDataTable("select * from csta1", "csta1"))
+        GlobalRule(f.oTill, "数量", 2, "赠送:赠送,1*" & A & ",0", "赠送:赠送,1*" & B & ",1")
         Key(f, "XS", A)
         Key(f, "XS", A)
         Using Answering(Pick("SelectGlobalZs", Keys.Add))

@@ -53,4 +53,23 @@ Public Module TestTill
         End Using
     End Function
 
+    ''' <summary>An item promotion sId of mode sMode on sSpz0 (je nJe, dj nDj), all day from 2000 to 2099 in every store;
+    ''' with its cst1 row on sSpz1 (je nJe1) when sSpz1 is given.</summary>
+    Public Sub Rule(ByVal t As Pos.Till, ByVal sId As String, ByVal sMode As String, ByVal sSpz0 As String, ByVal nJe As Decimal, ByVal nDj As Decimal, ByVal sSpz1 As String, ByVal nJe1 As Decimal)
+        Hq(t.Acc, "insert into cst0 (id,subject,cxmode,no1,ny1,ny2,time1,time2,spz,isonce,cxsl,je,dj,selectrow,selectspz) values " &
+                  "(@p0,'t',@p1,'ALL','2000-01-01','2099-12-31','00:00:00','23:59:59',@p2,'N',0,@p3,@p4,1,1)", sId, sMode, sSpz0, nJe, nDj)
+        If sSpz1 <> "" Then Hq(t.Acc, "insert into cst1 (id,typename,spz,isonce,ifmustselect,other1,cxsl,je,selectnum) values (@p0,'',@p1,'N','N','',0,@p2,1)", sId, sSpz1, nJe1)
+    End Sub
+
+    ''' <summary>The whole-order promotion G1 on a sTjtype of nJe, with its csta1 rows "typename,spz,je", set as the start sets it.</summary>
+    Public Sub GlobalRule(ByVal t As Pos.Till, ByVal sTjtype As String, ByVal nJe As Decimal, ByVal ParamArray sRows() As String)
+        Hq(t.Acc, "insert into csta0 (id,subject,cxmode,no1,ny1,ny2,time1,time2,spz,tjtype,tabletype,repeat,guid,je,dj,selectrow) values " &
+                  "('G1','t','ALL','ALL','2000-01-01','2099-12-31','00:00:00','23:59:59','ALL',@p0,'','Y','a1b2',@p1,0,1)", sTjtype, nJe)
+        For Each sRow As String In sRows
+            Dim s() As String = sRow.Split(","c)
+            Hq(t.Acc, "insert into csta1 (id,typename,idsp,lw,spz,isonce,ifmustselect,other1,je,selectnum) values ('G1',@p0,'ALL','',@p1,'N','N','',@p2,1)", s(0), s(1), s(2))
+        Next
+        t.Sale.GlobalSale.SetDataTableV2(t.Acc.GetDataTable("select * from csta0", "csta0"), t.Acc.GetDataTable("select * from csta1", "csta1"))
+    End Sub
+
 End Module
