@@ -3,8 +3,6 @@ Imports MiraVan
 Imports System.Windows.Forms
 
 Public Class CheckoutTests
-    Private Shared ReadOnly NoPub As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
-
     ''' <summary>A till with goods 00000001 (10.00) and 00000002 (12.37); sells the given codes.</summary>
     Private Function Till(ParamArray sCodes() As String) As Pos.Till
         Dim t = NewTill()
@@ -22,14 +20,6 @@ Public Class CheckoutTests
         t.Run(sId)
         Return t.Sale.XsUse.DisplayText
     End Function
-
-    Private Function Ctl(ByVal f As Control, ByVal sName As String) As Control
-        Return f.Controls.Find(sName, True)(0)
-    End Function
-
-    Private Sub Click(ByVal c As Control)
-        GetType(Control).GetMethod("OnClick", NoPub).Invoke(c, {EventArgs.Empty})
-    End Sub
 
     Private Function Xs(ByVal t As Pos.Till, ByVal sSql As String) As DataTable
         t.AccXs.SetMode(IAccSqliteInterFace.E_SetMode.Xs)
@@ -189,8 +179,8 @@ Public Class CheckoutTests
             f.SetValue("输入取消销售的密码")
             f.Show()
             Assert.Equal("NO_PASS", f.sPassWord)
-            Ctl(f, "textPassword").Text = "123"
-            CType(Ctl(f, "buttYes"), Button).PerformClick()
+            Find(f, "textPassword").Text = "123"
+            CType(Find(f, "buttYes"), Button).PerformClick()
             Assert.Equal("123", f.sPassWord)
         End Using
     End Sub
@@ -200,10 +190,10 @@ Public Class CheckoutTests
         Using f As New frmChgPassWord With {.sOldPassword = "111"}
             f.SetValue("修改会员密码")
             f.Show()
-            Ctl(f, "textPassword").Text = "111"
-            Ctl(f, "text_PasswordNew").Text = "222"
-            Ctl(f, "text_PasswordNewTow").Text = "222"
-            CType(Ctl(f, "buttYes"), Button).PerformClick()
+            Find(f, "textPassword").Text = "111"
+            Find(f, "text_PasswordNew").Text = "222"
+            Find(f, "text_PasswordNewTow").Text = "222"
+            CType(Find(f, "buttYes"), Button).PerformClick()
             Assert.Equal("222", f.sPassWord)
         End Using
     End Sub
@@ -213,8 +203,8 @@ Public Class CheckoutTests
         Using f As New frmSr With {._show = "充值金额"}
             f.setValue()
             f.Show()
-            Ctl(f, "textValue").Text = "50"
-            Click(Ctl(f, "labOk"))
+            Find(f, "textValue").Text = "50"
+            Raise(Find(f, "labOk"), "OnClick", EventArgs.Empty)
             Assert.Equal("50", f._Value)
             Assert.False(f._Canc)
             f.CancSr()
@@ -234,8 +224,8 @@ Public Class CheckoutTests
         Key(t, "QT_LSH", Val(sLsh).ToString)
         Using f As New frmLshSeek With {.oLshSeek = oSeek}
             f.LoadLsh()
-            Assert.Equal("流水号查询:" & sLsh, Ctl(f, "labLsh").Text)
-            Assert.Equal(3, CType(Ctl(f, "IG"), GroupTools.IGroupI).Items.Count)
+            Assert.Equal("流水号查询:" & sLsh, Find(f, "labLsh").Text)
+            Assert.Equal(3, CType(Find(f, "IG"), GroupTools.IGroupI).Items.Count)
         End Using
     End Sub
 
@@ -246,8 +236,8 @@ Public Class CheckoutTests
         o.Convert(t.Acc.GetDataTable("select * from sc0 where spno='00000002'", "s").Rows(0))
         Using f As New frmSpxx With {.oSc0 = o}
             f.Show()
-            Assert.Equal("品名:(00000002)面包", Ctl(f, "labmc").Text)
-            Assert.Equal("售价:12.37", Ctl(f, "lablsj").Text)
+            Assert.Equal("品名:(00000002)面包", Find(f, "labmc").Text)
+            Assert.Equal("售价:12.37", Find(f, "lablsj").Text)
         End Using
     End Sub
 
@@ -264,7 +254,7 @@ Public Class CheckoutTests
             f.setOldSp("00000008", "雪碧")
             f.setNowSp("00000009", "可乐")
             f.Show()
-            Click(Ctl(f, "pOk"))
+            Raise(Find(f, "pOk"), "OnClick", EventArgs.Empty)
             Assert.Equal("00000009,3,4,NO", String.Join(",", f._changeValue))
         End Using
     End Sub

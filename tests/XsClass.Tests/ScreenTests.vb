@@ -14,12 +14,7 @@ Public Class ScreenTests
 
     ''' <summary>The main window over fresh stores, shown, with A (10.00), B (6.00) and C (4.00).</summary>
     Private Function NewForm() As Pos.MainForm
-        Dim sBase = IO.Path.Combine(IO.Path.GetTempPath(), "PosTest_" & Guid.NewGuid.ToString("N"))
-        IO.Directory.CreateDirectory(IO.Path.Combine(sBase, "Setup"))
-        For Each s In IO.Directory.GetFiles(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Setup"))
-            IO.File.Copy(s, IO.Path.Combine(sBase, "Setup", IO.Path.GetFileName(s)))
-        Next
-        Dim f As New Pos.MainForm(sBase)
+        Dim f As New Pos.MainForm(NewFolder())
         Forms.Add(f)
         f.Show()
         Application.DoEvents()
@@ -35,20 +30,11 @@ Public Class ScreenTests
         f.RunKey(sId)
     End Sub
 
-    ''' <summary>Calls a protected member of a control (its key or mouse handling) as Windows would.</summary>
-    Private Shared Function Raise(o As Object, sName As String, ParamArray a() As Object) As Object
-        Return o.GetType.GetMethod(sName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(o, a)
-    End Function
-
     Private Shared Sub Press(f As Form, ParamArray k() As Keys)
         For Each x In k
             Raise(f, "ProcessCmdKey", New Message, x)
         Next
     End Sub
-
-    Private Shared Function Find(f As Control, sName As String) As Control
-        Return f.Controls.Find(sName, True)(0)
-    End Function
 
     ''' <summary>Texts of the message boxes answered.</summary>
     Private Shared Boxes As New List(Of String)

@@ -1,15 +1,21 @@
 Imports XsClass
+Imports System.Windows.Forms
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>Builds the sale with the start's own composition over fresh stores in a temporary folder.</summary>
 Public Module TestTill
-    Public Function NewTill() As Pos.Till
-        Dim sBase = IO.Path.Combine(IO.Path.GetTempPath(), "PosTest_" & Guid.NewGuid.ToString("N"))
+    ''' <summary>A fresh folder for a till: Setup\ holds a copy of the program's settings; the stores are made in it.</summary>
+    Public Function NewFolder() As String
+        Dim sBase As String = IO.Path.Combine(IO.Path.GetTempPath(), "PosTest_" & Guid.NewGuid.ToString("N"))
         IO.Directory.CreateDirectory(IO.Path.Combine(sBase, "Setup"))
-        For Each f In IO.Directory.GetFiles(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Setup"))
-            IO.File.Copy(f, IO.Path.Combine(sBase, "Setup", IO.Path.GetFileName(f)))
+        For Each sFile As String In IO.Directory.GetFiles(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Setup"))
+            IO.File.Copy(sFile, IO.Path.Combine(sBase, "Setup", IO.Path.GetFileName(sFile)))
         Next
-        Return New Pos.Till(sBase)
+        Return sBase
+    End Function
+
+    Public Function NewTill() As Pos.Till
+        Return New Pos.Till(NewFolder())
     End Function
 
     ''' <summary>Puts one item into the goods store of this till's store (no1 = the till's store); sMore: one more
@@ -71,5 +77,15 @@ Public Module TestTill
         Next
         t.Sale.GlobalSale.SetDataTableV2(t.Acc.GetDataTable("select * from csta0", "csta0"), t.Acc.GetDataTable("select * from csta1", "csta1"))
     End Sub
+
+    ''' <summary>The control of this name on the form or control.</summary>
+    Public Function Find(ByVal f As Control, ByVal sName As String) As Control
+        Return f.Controls.Find(sName, True)(0)
+    End Function
+
+    ''' <summary>Calls a protected member of a control (its key, mouse or click handling) as Windows would.</summary>
+    Public Function Raise(ByVal o As Object, ByVal sName As String, ByVal ParamArray a() As Object) As Object
+        Return o.GetType.GetMethod(sName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(o, a)
+    End Function
 
 End Module
