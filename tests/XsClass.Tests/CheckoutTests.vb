@@ -14,13 +14,6 @@ Public Class CheckoutTests
         Return t
     End Function
 
-    Private Function Key(ByVal t As Pos.Till, ByVal sId As String, Optional ByVal sText As String = "") As String
-        t.Sale.XsUse.DisplayText = ""
-        t.Sale.XsUse.Text = sText
-        t.Run(sId)
-        Return t.Sale.XsUse.DisplayText
-    End Function
-
     Private Function Xs(ByVal t As Pos.Till, ByVal sSql As String) As DataTable
         t.AccXs.SetMode(IAccSqliteInterFace.E_SetMode.Xs)
         Return t.AccXs.GetDataTable(sSql, "t")

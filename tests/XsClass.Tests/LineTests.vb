@@ -11,12 +11,6 @@ Public Class LineTests
         Return t
     End Function
 
-    Private Function Key(ByVal t As Pos.Till, ByVal sId As String, Optional ByVal sText As String = "") As String
-        t.Sale.XsUse.Text = sText
-        t.Run(sId)
-        Return t.Sale.XsUse.DisplayText
-    End Function
-
     Private Function Fix(ByVal t As Pos.Till) As List(Of String)
         Dim l As New List(Of String)
         AddHandler t.Sale.ShowVipFormFix, Sub(a, sShow, c, d) l.Add(sShow)

@@ -24,12 +24,6 @@ Public Class ScreenTests
         Return f
     End Function
 
-    ''' <summary>Types the text into the input box and presses the key.</summary>
-    Private Shared Sub Key(f As Pos.MainForm, sId As String, Optional sText As String = "")
-        f.TextInput.Text = sText
-        f.RunKey(sId)
-    End Sub
-
     Private Shared Sub Press(f As Form, ParamArray k() As Keys)
         For Each x In k
             Raise(f, "ProcessCmdKey", New Message, x)

@@ -31,6 +31,22 @@ Public Module TestTill
         Return oTill.Sale.AddSp()
     End Function
 
+    ''' <summary>Types the text and presses the key: on a MainForm into its input box, on a Till as the key table runs
+    ''' it (the message line cleared first); returns the message line.</summary>
+    Public Function Key(ByVal o As Object, ByVal sId As String, Optional ByVal sText As String = "") As String
+        If TypeOf o Is Pos.MainForm Then
+            Dim f As Pos.MainForm = o
+            f.TextInput.Text = sText
+            f.RunKey(sId)
+            Return f.oTill.Sale.XsUse.DisplayText
+        End If
+        Dim t As Pos.Till = o
+        t.Sale.XsUse.DisplayText = ""
+        t.Sale.XsUse.Text = sText
+        t.Run(sId)
+        Return t.Sale.XsUse.DisplayText
+    End Function
+
     ''' <summary>Runs SQL with @p0.. parameters; returns the first value. oDb: a till for its head-office stand-in's own
     ''' file (Wcf.Ini DbFile), or the till's Acc (goods) or AccXs (the store its mode picks) for that store.</summary>
     Public Function Hq(ByVal oDb As Object, ByVal sSql As String, ByVal ParamArray a() As Object) As Object
