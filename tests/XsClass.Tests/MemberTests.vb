@@ -23,26 +23,13 @@ Public Class MemberTests
         Return If(f.Exists, IO.File.ReadAllText(f.FullName).Length, 0)
     End Function
 
-    ''' <summary>Texts of the message boxes Answering closed.</summary>
-    Private Shared Boxes As New List(Of String)
-
-    ''' <summary>Answers the code's modal dialogs as a cashier would: types sCode in the id box and presses OK; closes message boxes.</summary>
-    Private Shared Function Answering(ByVal sCode As String) As Timer
-        Dim tm As New Timer With {.Interval = 100}
-        AddHandler tm.Tick, Sub()
-                                For Each f In Application.OpenForms.Cast(Of Form).ToList
-                                    Dim box = f.Controls.Find("text_DId", True)
-                                    If box.Length > 0 Then
-                                        box(0).Text = sCode
-                                        CType(f.Controls.Find("OK_Button", True)(0), Button).PerformClick()
-                                    ElseIf f.GetType.Name.Contains("MessageBox") Then
-                                        Boxes.AddRange(f.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(f))))
-                                        f.Close()
-                                    End If
-                                Next
-                            End Sub
-        tm.Start()
-        Return tm
+    ''' <summary>An id dialog (frm_Get_Kargo_Id, frm_Get_VOU_Id, frm_Get_3Pay_Id): the code typed into its box, then OK.</summary>
+    Private Shared Function TypeId(ByVal sForm As String, ByVal sCode As String) As KeyValuePair(Of String, Func(Of Form, Boolean))
+        Return Answer(sForm, Function(f)
+                                 Find(f, "text_DId").Text = sCode
+                                 CType(Find(f, "OK_Button"), Button).PerformClick()
+                                 Return True
+                             End Function)
     End Function
 
     <Fact>
@@ -172,7 +159,7 @@ Public Class MemberTests
         Dim sId = Guid.NewGuid.ToString("N")
         Hq(t, "insert into card(id,mid,mc,zt,syje) values(@p0,'K1','李四','NJ',30)", sId)
         Dim n = PrinterLen()
-        Using Answering(sId)
+        Using Answering(TypeId("frm_Get_Kargo_Id", sId))
             t.Run("HY_JH")
         End Using
         Assert.Equal("Y", Hq(t, "select zt from card where id=@p0", sId))
@@ -180,7 +167,7 @@ Public Class MemberTests
         ' a second activation of the same card is refused with the service's reason
         Dim sFix = ""
         AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, d) sFix = b
-        Using Answering(sId)
+        Using Answering(TypeId("frm_Get_Kargo_Id", sId))
             t.Run("HY_JH")
         End Using
         Assert.Equal("此卡不能激活,状态:Y", sFix)
@@ -193,7 +180,7 @@ Public Class MemberTests
         Sell(t, "00000014")
         Dim sVou = "V" & Guid.NewGuid.ToString("N").Substring(0, 10)
         Hq(t, "insert into vouchers(id,pid,je) values(@p0,'券50',50)", sVou)
-        Using Answering(sVou)
+        Using Answering(TypeId("frm_Get_VOU_Id", sVou))
             t.Run("VOUJZ")
         End Using
         Assert.Equal("V:50", t.Sale.XsFkItems(0).Xsfk.fkid.value)
@@ -204,7 +191,7 @@ Public Class MemberTests
         Dim t2 = NewTill()
         AddGoods(t2, "00000014", "6900000000144", "果汁", 30D)
         Sell(t2, "00000014")
-        Using Answering(sVou)
+        Using Answering(TypeId("frm_Get_VOU_Id", sVou))
             t2.Run("VOUJZ")
         End Using
         Assert.Equal(0, t2.Sale.XsFkItems.Count)
@@ -219,14 +206,14 @@ Public Class MemberTests
         ' the shipped Setup\WcfPara.Ini opens both gateways to this store
         AddGoods(t, "00000015", "6900000000155", "咖啡", 12D)
         Sell(t, "00000015")
-        Using Answering("281234567890123456")
+        Using Answering(TypeId("frm_Get_3Pay_Id", "281234567890123456"))
             t.Run("SFJZ")
         End Using
         Assert.Equal("第三方支付失败!!", t.Sale.XsUse.DisplayText)
         Assert.Contains("未付款", sFix)
         Assert.Equal(0, t.Sale.XsFkItems.Count)
         ' WeChat answers "not paid" too
-        Using Answering("134567890123456789")
+        Using Answering(TypeId("frm_Get_3Pay_Id", "134567890123456789"))
             t.Run("SFJZ")
         End Using
         Assert.Equal("第三方支付失败!!", t.Sale.XsUse.DisplayText)
@@ -235,7 +222,7 @@ Public Class MemberTests
         ' once the gateway answers paid, the payment line is taken and the sale is closed
         AliPayClass.Tools.TestPaid = True
         Try
-            Using Answering("281234567890123456")
+            Using Answering(TypeId("frm_Get_3Pay_Id", "281234567890123456"))
                 t.Run("SFJZ")
             End Using
         Finally

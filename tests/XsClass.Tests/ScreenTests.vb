@@ -30,38 +30,6 @@ Public Class ScreenTests
         Next
     End Sub
 
-    ''' <summary>Texts of the message boxes answered.</summary>
-    Private Shared Boxes As New List(Of String)
-
-    ''' <summary>Answers each dialog named in the map once its answer returns True (after the key it runs);
-    ''' message boxes are answered with their first button (Yes/OK) and their texts kept.</summary>
-    Private Shared Function Answering(ParamArray a() As KeyValuePair(Of String, Func(Of Form, Boolean))) As Timer
-        Dim tm As New Timer With {.Interval = 150}
-        Dim done As New HashSet(Of Form)
-        AddHandler tm.Tick, Sub()
-                                For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible AndAlso Not done.Contains(x)).ToList
-                                    If f.GetType.Name.Contains("MessageBox") Then
-                                        done.Add(f)
-                                        Boxes.AddRange(f.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(f))))
-                                        Dim oYes = f.Controls.OfType(Of Button).FirstOrDefault ' Yes or OK comes first
-                                        f.BeginInvoke(Sub() If oYes IsNot Nothing Then oYes.PerformClick() Else f.Close())
-                                    Else
-                                        Dim p = a.FirstOrDefault(Function(x) x.Key = f.GetType.Name)
-                                        If p.Value IsNot Nothing Then
-                                            done.Add(f)
-                                            f.BeginInvoke(Sub() If Not p.Value(f) Then done.Remove(f))
-                                        End If
-                                    End If
-                                Next
-                            End Sub
-        tm.Start()
-        Return tm
-    End Function
-
-    Private Shared Function Answer(sForm As String, fn As Func(Of Form, Boolean)) As KeyValuePair(Of String, Func(Of Form, Boolean))
-        Return New KeyValuePair(Of String, Func(Of Form, Boolean))(sForm, fn)
-    End Function
-
     ''' <summary>frmScanVip: the card id typed into its box, then Enter.</summary>
     Private Shared Function Scan(sId As String) As KeyValuePair(Of String, Func(Of Form, Boolean))
         Return Answer("frmScanVip", Function(f)

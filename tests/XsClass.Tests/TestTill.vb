@@ -104,4 +104,51 @@ Public Module TestTill
         Return o.GetType.GetMethod(sName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(o, a)
     End Function
 
+    ''' <summary>Texts of the message boxes answered.</summary>
+    Public Boxes As New List(Of String)
+
+    ''' <summary>Answers each dialog named in the map once its answer returns True (after the key it runs);
+    ''' message boxes are answered with their first button (Yes/OK) and their texts kept in Boxes.</summary>
+    Public Function Answering(ByVal ParamArray a() As KeyValuePair(Of String, Func(Of Form, Boolean))) As Timer
+        Dim tm As New Timer With {.Interval = 150}
+        Dim oDone As New HashSet(Of Form)
+        AddHandler tm.Tick, Sub() AnswerForms(a, oDone)
+        tm.Start()
+        Return tm
+    End Function
+
+    Private Sub AnswerForms(ByVal a() As KeyValuePair(Of String, Func(Of Form, Boolean)), ByVal oDone As HashSet(Of Form))
+        Dim oForms As New List(Of Form)
+        For Each f As Form In Application.OpenForms
+            If f.Visible AndAlso Not oDone.Contains(f) Then oForms.Add(f)
+        Next
+        For Each f As Form In oForms
+            Dim oForm As Form = f
+            If f.GetType.Name.Contains("MessageBox") Then
+                oDone.Add(f)
+                For Each oField As Reflection.FieldInfo In f.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                    If oField.FieldType Is GetType(String) Then Boxes.Add(CStr(oField.GetValue(f)))
+                Next
+                Dim oYes As Button = Nothing
+                For Each c As Control In f.Controls
+                    If oYes Is Nothing AndAlso TypeOf c Is Button Then oYes = c ' Yes or OK comes first
+                Next
+                f.BeginInvoke(Sub() If oYes IsNot Nothing Then oYes.PerformClick() Else oForm.Close())
+            Else
+                For Each p As KeyValuePair(Of String, Func(Of Form, Boolean)) In a
+                    If p.Key = f.GetType.Name Then
+                        Dim fn As Func(Of Form, Boolean) = p.Value
+                        oDone.Add(f)
+                        f.BeginInvoke(Sub() If Not fn(oForm) Then oDone.Remove(oForm))
+                        Exit For
+                    End If
+                Next
+            End If
+        Next
+    End Sub
+
+    Public Function Answer(ByVal sForm As String, ByVal fn As Func(Of Form, Boolean)) As KeyValuePair(Of String, Func(Of Form, Boolean))
+        Return New KeyValuePair(Of String, Func(Of Form, Boolean))(sForm, fn)
+    End Function
+
 End Module
