@@ -4,15 +4,6 @@ Imports MicrocodeShared.MicrocodeStrIoClass
 
 ''' <summary>Member card, voucher and third-party pay jobs against the head-office and payment stand-ins.</summary>
 Public Class MemberTests
-    ''' <summary>A card in its own business group with one rule (type, valuefield, valuemain); 100 of stored value and points.</summary>
-    Private Shared Function NewCard(ByVal t As Pos.Till, ByVal sType As String, Optional ByVal sField As String = "", Optional ByVal sMain As String = "") As String
-        Dim sId = "C" & Guid.NewGuid.ToString("N").Substring(0, 12)
-        Hq(t, "insert into card(id,mid,mc,pid,syje,jfds) values(@p0,@p0,'张三',@p0,100,100); insert into yw_group values(@p0,'金卡');" &
-              "insert into yw_lists(id,pid,type,valuefield,valuemain) values(@p0||'L',@p0,@p1,@p2,@p3)", sId, sType, sField, sMain)
-        t.Sale.GetCardId = Function(m) New String() {m, "VIP", sId}
-        Return sId
-    End Function
-
     Private Shared Function Printed(ByVal n As Long) As String
         Dim s = IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Printer.txt"))
         Return s.Substring(CInt(n))

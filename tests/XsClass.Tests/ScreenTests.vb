@@ -47,14 +47,6 @@ Public Class ScreenTests
                              End Function)
     End Function
 
-    ''' <summary>A card in its own business group with one rule; 100 points.</summary>
-    Private Shared Function NewCard(t As Pos.Till, sType As String, sField As String, sMain As String) As String
-        Dim sId = "C" & Guid.NewGuid.ToString("N").Substring(0, 12)
-        Hq(t, "insert into card(id,mid,mc,pid,jfds) values(@p0,@p0,'张三',@p0,100); insert into yw_group values(@p0,'金卡');" &
-              "insert into yw_lists(id,pid,type,valuefield,valuemain) values(@p0||'L',@p0,@p1,@p2,@p3)", sId, sType, sField, sMain)
-        Return sId
-    End Function
-
     Private Shared Function Lines(f As Pos.MainForm) As String
         Return String.Join(",", f.Sale.XsItems.Select(Function(x) x.Xs.spno.value & ":" & CDec(x.Xs.xsje.value)))
     End Function

@@ -104,6 +104,16 @@ Public Module TestTill
         Return o.GetType.GetMethod(sName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(o, a)
     End Function
 
+    ''' <summary>A card in its own business group with one rule (type, valuefield, valuemain); 100 of stored value and
+    ''' 100 points. A till without the window (no GetCardId of its own) is handed this card when it asks for one.</summary>
+    Public Function NewCard(ByVal t As Pos.Till, ByVal sType As String, Optional ByVal sField As String = "", Optional ByVal sMain As String = "") As String
+        Dim sId As String = "C" & Guid.NewGuid.ToString("N").Substring(0, 12)
+        Hq(t, "insert into card(id,mid,mc,pid,syje,jfds) values(@p0,@p0,'张三',@p0,100,100); insert into yw_group values(@p0,'金卡');" &
+              "insert into yw_lists(id,pid,type,valuefield,valuemain) values(@p0||'L',@p0,@p1,@p2,@p3)", sId, sType, sField, sMain)
+        If t.Sale.GetCardId Is Nothing Then t.Sale.GetCardId = Function(m) New String() {m, "VIP", sId}
+        Return sId
+    End Function
+
     ''' <summary>Texts of the message boxes answered.</summary>
     Public Boxes As New List(Of String)
 
