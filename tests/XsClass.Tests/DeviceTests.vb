@@ -15,21 +15,8 @@ Public Class DeviceTests
         Return Text.Encoding.UTF8.GetString(b, n, b.Length - n)
     End Function
 
-    ' Turns IC cards on (M1, a port of this test's own) and puts a card with these key=value lines in the reader.
-    Private Shared Function Card(t As Pos.Till, sId As String, ParamArray sKv() As String) As String
-        t.Para.ICCardType.Value = "M1"
-        t.Para.ICCardPort.Value = "COM" & (1000 + (Guid.NewGuid.GetHashCode And &HFFFFF))
-        Dim f = IO.Path.Combine(sBin, "ICCard_" & t.Para.ICCardPort.Value & ".txt")
-        IO.File.WriteAllLines(f, {"type=M1", "company=" & t.Para.ICCardQyId.Value, "vipId=" & sId, "vipMid=" & sId, "vipMc=王" & sId}.Concat(sKv))
-        Return f
-    End Function
-
     Private Shared Function CardValue(f As String, sKey As String) As String
         Return IO.File.ReadAllLines(f).First(Function(s) s.StartsWith(sKey & "=")).Substring(sKey.Length + 1)
-    End Function
-
-    Private Shared Function NewId() As String
-        Return "C" & Guid.NewGuid.ToString("N").Substring(0, 8)
     End Function
 
     Private Shared Function SaleOf(nLsj As Decimal, Optional nHyj As Decimal = -1) As Pos.Till
@@ -73,7 +60,7 @@ Public Class DeviceTests
         AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, e) sShown = b
         t.Run("IC_XS")
         Assert.Equal("没有启用IC不能使用【IC卡结账】功能", sShown)
-        Card(t, NewId, "vipIf_Hy=True", "Hy_Info_ifHyj=True")
+        IcCard(t, NewId, "vipIf_Hy=True", "Hy_Info_ifHyj=True")
         t.Run("IC_XS")
         Assert.NotNull(t.Sale.Xs_IC_Card)
         Assert.Equal(8D, CDec(t.Sale.XsItems(0).Xs.xsje.value))
@@ -85,7 +72,7 @@ Public Class DeviceTests
     Public Sub IcSaleRefusesLostCard()
         Dim t = SaleOf(10D, 8D)
         Dim sId = NewId()
-        Card(t, sId, "vipIf_Hy=True", "Hy_Info_ifHyj=True")
+        IcCard(t, sId, "vipIf_Hy=True", "Hy_Info_ifHyj=True")
         Hq(t.Acc, "insert into card (id,mc,zf,sr) values (@p0,'王','N','')", sId)
         t.Run("IC_XS")
         Assert.Null(t.Sale.Xs_IC_Card)
@@ -101,7 +88,7 @@ Public Class DeviceTests
     Public Sub IcStoredValuePaysAndIsDebitedAtCheckout()
         Dim t = SaleOf(10D)
         Dim sId = NewId()
-        Dim f = Card(t, sId, "vipIf_Cash=True", "Cash_data_Syje=25")
+        Dim f = IcCard(t, sId, "vipIf_Cash=True", "Cash_data_Syje=25")
         t.Run("XJ")
         t.Run("IC_JZ")
         Assert.Equal("IC", t.Sale.XsFkItems(0).Xsfk.fkid.value)
@@ -114,7 +101,7 @@ Public Class DeviceTests
     <Fact>
     Public Sub IcPaymentNeedsMoneyOnTheCard()
         Dim t = SaleOf(10D)
-        Card(t, NewId, "vipIf_Cash=True", "Cash_data_Syje=0")
+        IcCard(t, NewId, "vipIf_Cash=True", "Cash_data_Syje=0")
         t.Run("XJ")
         t.Run("IC_JZ")
         Assert.Equal("本卡内金额为0!", t.Sale.XsUse.DisplayText)
@@ -126,10 +113,10 @@ Public Class DeviceTests
         Dim t = NewTill()
         Dim sId = NewId(), sSeen = ""
         AddHandler t.Sale.ShowSeekICVip, Sub(a, b, oIc, x) sSeen = oIc.vipInfo.vipId
-        IO.File.Delete(Card(t, sId))
+        IO.File.Delete(IcCard(t, sId))
         t.Run("IC_CX")
         Assert.Equal("查询IC卡错误!!", t.Sale.XsUse.DisplayText)
-        Card(t, sId)
+        IcCard(t, sId)
         t.Run("IC_CX")
         Assert.Equal(sId, sSeen)
     End Sub
@@ -138,7 +125,7 @@ Public Class DeviceTests
     Public Sub IcTopUpIsRecordedOnServerThenCard()
         Dim t = NewTill()
         Dim sId = NewId()
-        Dim f = Card(t, sId, "Cash_data_Syje=50")
+        Dim f = IcCard(t, sId, "Cash_data_Syje=50")
         Dim oIc As New ICProperty
         oIc.vipInfo.vipId = sId : oIc.vipInfo.vipMid = sId : oIc.VipCash.Cash_data_Syje = 50
         Assert.Equal("【" & sId & "】 在服务器上没有注册!!", t.Sale.VipICFill("JE", oIc, "", "30"))
@@ -153,7 +140,7 @@ Public Class DeviceTests
     Public Sub IcTopUpV2IsRecordedLocallyOnce()
         Dim t = NewTill()
         Dim sId = NewId()
-        Dim f = Card(t, sId, "Cash_data_Syje=5")
+        Dim f = IcCard(t, sId, "Cash_data_Syje=5")
         Dim oIc As New ICProperty
         oIc.vipInfo.vipId = sId
         Assert.Equal("OK:", t.Sale.VipICFillV2("JE", oIc, "", "20"))
@@ -174,10 +161,10 @@ Public Class DeviceTests
         Dim sId = NewId(), sShown = ""
         AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, e) sShown = b
         Dim oIc As ICProperty = Nothing
-        Card(t, sId, "Hy_data_TotalJf=100")
+        IcCard(t, sId, "Hy_data_TotalJf=100")
         Assert.Null(t.Sale.VipJfdh_IC("", oIc))
         Assert.Equal("没有积分功能不允许兑换", sShown)
-        Dim f = Card(t, sId, "Hy_info_ifJf=True", "Hy_data_TotalJf=100")
+        Dim f = IcCard(t, sId, "Hy_info_ifJf=True", "Hy_data_TotalJf=100")
         Hq(t, "insert into card (id,mid,jfds) values (@p0,@p0,10); insert into jfdh (onlyid,parentid,spno,longmc,dssl) values (@p0,'P',@p0,'杯子',5)", sId)
         Dim ds = t.Sale.VipJfdh_IC("", oIc)
         Assert.Equal(sId, oIc.vipInfo.vipId)
@@ -198,7 +185,7 @@ Public Class DeviceTests
         Dim t = NewTill()
         AddGoods(t, "00000001", "6901234567892", "面包", 8.5D, ",ifdel", "N")
         Sell(t, "00000001")
-        Dim f = Card(t, NewId, "vipIf_Hy=True", "Hy_info_ifJf=True", "Hy_Info_nJfSale=2", "Hy_Info_nJfDs=3", "Hy_data_TotalJf=50")
+        Dim f = IcCard(t, NewId, "vipIf_Hy=True", "Hy_info_ifJf=True", "Hy_Info_nJfSale=2", "Hy_Info_nJfDs=3", "Hy_data_TotalJf=50")
         t.Run("IC_XS")
         t.Run("XJJZ")
         t.Run("JZOK")
@@ -212,7 +199,7 @@ Public Class DeviceTests
     Public Sub IcPointsForStoredValueCreditTheCardAsTheHeadOffice()
         Dim t = NewTill()
         Dim sId = NewId()
-        Dim f = Card(t, sId, "Hy_data_TotalJf=100", "Cash_data_Syje=50")
+        Dim f = IcCard(t, sId, "Hy_data_TotalJf=100", "Cash_data_Syje=50")
         Hq(t, "insert into card (id,mid,jfds,syje) values (@p0,@p0,100,50)", sId)
         Dim oIc As New ICProperty
         oIc.vipInfo.vipId = sId
@@ -232,7 +219,7 @@ Public Class DeviceTests
         Dim t = NewTill()
         Dim sId = NewId(), sShown = ""
         AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, e) sShown = b
-        Dim f = Card(t, sId, "Cash_data_Syje=12")
+        Dim f = IcCard(t, sId, "Cash_data_Syje=12")
         t.Run("IC_SJ")
         Assert.StartsWith("此IC卡不需要升级", sShown)
         IO.File.WriteAllText(f, IO.File.ReadAllText(f).Replace("type=M1", "type=SLE4442"))
@@ -264,7 +251,7 @@ Public Class DeviceTests
         Dim t = NewTill()
         AddGoods(t, "00000001", "6901234567892", "矿泉水", 12.5D, ",ifdel", "N")
         Sell(t, "00000001") : Sell(t, "00000001")
-        Card(t, NewId, "vipIf_Hy=True", "Hy_info_ifJf=True", "Hy_Info_nJfSale=10", "Hy_Info_nJfDs=2")
+        IcCard(t, NewId, "vipIf_Hy=True", "Hy_info_ifJf=True", "Hy_Info_nJfSale=10", "Hy_Info_nJfDs=2")
         t.Run("IC_XS")
         t.Sale.JsIC_JF(t.Sale.Xs_IC_Card)
         Assert.Equal(4D, t.Sale.Xs_IC_Card.JfDs)

@@ -267,23 +267,13 @@ Public Class ScreenTests
         Assert.Equal(C & ",套换,3", oRow("spno") & "," & oRow("bz") & "," & CDec(oRow("xsje")))
     End Sub
 
-    ''' <summary>Turns IC cards on (a port of this test's own) and puts a card with these key=value lines in the reader.</summary>
-    Private Shared Function IcCard(f As Pos.MainForm, ParamArray sKv() As String) As String
-        Dim p = f.oTill.Para
-        Dim sId = "I" & Guid.NewGuid.ToString("N").Substring(0, 10)
-        p.ICCardType.Value = "M1"
-        p.ICCardPort.Value = "COM" & (1000 + (Guid.NewGuid.GetHashCode And &HFFFFF))
-        IO.File.WriteAllLines(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ICCard_" & p.ICCardPort.Value & ".txt"),
-                              {"type=M1", "company=" & p.ICCardQyId.Value, "vipId=" & sId, "vipMid=" & sId, "vipMc=王"}.Concat(sKv))
-        Return sId
-    End Function
-
     ''' <summary>IC_XS reads the card onto the sale; the card it hands over is shown on the message line.</summary>
     <Fact>
     Public Sub IcCardOnTheSaleIsShown()
         Dim f = NewForm()
         Key(f, "XS", A)
-        Dim sId = IcCard(f, "vipIf_Hy=True")
+        Dim sId As String = NewId()
+        IcCard(f.oTill, sId, "vipIf_Hy=True")
         Key(f, "IC_XS")
         Assert.Equal("IC卡:" & sId & " 王", f.LabDisplay.Text)
     End Sub
@@ -317,7 +307,8 @@ Public Class ScreenTests
     <Fact>
     Public Sub IcTopUpKeepsTheEngineMessage()
         Dim f = NewForm()
-        Dim sId = IcCard(f, "vipIf_Cash=True", "Cash_data_Syje=50")
+        Dim sId As String = NewId()
+        IcCard(f.oTill, sId, "vipIf_Cash=True", "Cash_data_Syje=50")
         Dim fill = {Answer("frmSeekICVip", Function(d)
                                                Raise(d, "OnKeyDown", New KeyEventArgs(Keys.F1))
                                                Return True

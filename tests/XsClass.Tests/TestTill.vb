@@ -104,10 +104,26 @@ Public Module TestTill
         Return o.GetType.GetMethod(sName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(o, a)
     End Function
 
+    Public Function NewId() As String
+        Return "C" & Guid.NewGuid.ToString("N").Substring(0, 8)
+    End Function
+
+    ''' <summary>Turns IC cards on (M1, a port of this test's own) and puts the card sId with these key=value lines in
+    ''' the reader; returns the card's file.</summary>
+    Public Function IcCard(ByVal t As Pos.Till, ByVal sId As String, ByVal ParamArray sKv() As String) As String
+        t.Para.ICCardType.Value = "M1"
+        t.Para.ICCardPort.Value = "COM" & (1000 + (Guid.NewGuid.GetHashCode And &HFFFFF))
+        Dim sFile As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ICCard_" & t.Para.ICCardPort.Value & ".txt")
+        Dim sLines As New List(Of String) From {"type=M1", "company=" & t.Para.ICCardQyId.Value, "vipId=" & sId, "vipMid=" & sId, "vipMc=王"}
+        sLines.AddRange(sKv)
+        IO.File.WriteAllLines(sFile, sLines)
+        Return sFile
+    End Function
+
     ''' <summary>A card in its own business group with one rule (type, valuefield, valuemain); 100 of stored value and
     ''' 100 points. A till without the window (no GetCardId of its own) is handed this card when it asks for one.</summary>
     Public Function NewCard(ByVal t As Pos.Till, ByVal sType As String, Optional ByVal sField As String = "", Optional ByVal sMain As String = "") As String
-        Dim sId As String = "C" & Guid.NewGuid.ToString("N").Substring(0, 12)
+        Dim sId As String = NewId()
         Hq(t, "insert into card(id,mid,mc,pid,syje,jfds) values(@p0,@p0,'张三',@p0,100,100); insert into yw_group values(@p0,'金卡');" &
               "insert into yw_lists(id,pid,type,valuefield,valuemain) values(@p0||'L',@p0,@p1,@p2,@p3)", sId, sType, sField, sMain)
         If t.Sale.GetCardId Is Nothing Then t.Sale.GetCardId = Function(m) New String() {m, "VIP", sId}
