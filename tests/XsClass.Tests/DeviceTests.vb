@@ -5,16 +5,6 @@ Imports ICCard_APP
 Public Class DeviceTests
     Private Shared ReadOnly sBin As String = AppDomain.CurrentDomain.BaseDirectory
 
-    ' What the job appends to the device file <sDevice>.txt (the file is shared by the tests in this folder).
-    Private Shared Function Output(sDevice As String, oJob As Action) As String
-        Dim f = IO.Path.Combine(sBin, sDevice & ".txt")
-        Dim n = If(IO.File.Exists(f), New IO.FileInfo(f).Length, 0)
-        oJob()
-        If Not IO.File.Exists(f) Then Return ""
-        Dim b = IO.File.ReadAllBytes(f)
-        Return Text.Encoding.UTF8.GetString(b, n, b.Length - n)
-    End Function
-
     Private Shared Function CardValue(f As String, sKey As String) As String
         Return IO.File.ReadAllLines(f).First(Function(s) s.StartsWith(sKey & "=")).Substring(sKey.Length + 1)
     End Function

@@ -4,16 +4,6 @@ Imports MicrocodeShared.MicrocodeStrIoClass
 
 ''' <summary>Member card, voucher and third-party pay jobs against the head-office and payment stand-ins.</summary>
 Public Class MemberTests
-    Private Shared Function Printed(ByVal n As Long) As String
-        Dim s = IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Printer.txt"))
-        Return s.Substring(CInt(n))
-    End Function
-
-    Private Shared Function PrinterLen() As Long
-        Dim f = New IO.FileInfo(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Printer.txt"))
-        Return If(f.Exists, IO.File.ReadAllText(f.FullName).Length, 0)
-    End Function
-
     ''' <summary>An id dialog (frm_Get_Kargo_Id, frm_Get_VOU_Id, frm_Get_3Pay_Id): the code typed into its box, then OK.</summary>
     Private Shared Function TypeId(ByVal sForm As String, ByVal sCode As String) As KeyValuePair(Of String, Func(Of Form, Boolean))
         Return Answer(sForm, Function(f)
@@ -56,10 +46,9 @@ Public Class MemberTests
     Public Sub TopUpIsReadByTheNextLookup()
         Dim t = NewTill()
         Dim sId = NewCard(t, "支付")
-        Dim n = PrinterLen()
-        Assert.StartsWith("OK:100,50,150,", t.Sale.VipFill("JE", sId, "张三", "", "50"))
-        Assert.Contains("充值后金额:150.00", Printed(n))
-        Assert.Contains("备份打印张三", Printed(n))
+        Dim sPrinted As String = Output("Printer", Sub() Assert.StartsWith("OK:100,50,150,", t.Sale.VipFill("JE", sId, "张三", "", "50")))
+        Assert.Contains("充值后金额:150.00", sPrinted)
+        Assert.Contains("备份打印张三", sPrinted)
         Dim oSeen As XsCardItemInfo = Nothing
         AddHandler t.Sale.ShowSeekVip, Sub(a, b, c, d) oSeen = c
         t.Run("HY_CX")
@@ -98,11 +87,10 @@ Public Class MemberTests
             d.Columns.Add(c)
         Next
         d.Rows.Add("G1", "JF", sSpno, "雨伞", "1", "30")
-        Dim n = PrinterLen()
-        Assert.Equal("OK", t.Sale.VipSubJfdh(sId, 100, 30, 70, d))
+        Dim sPrinted As String = Output("Printer", Sub() Assert.Equal("OK", t.Sale.VipSubJfdh(sId, 100, 30, 70, d)))
         Assert.Equal(70D, CDec(Hq(t, "select jfds from card where id=@p0", sId)))
         Assert.Equal(4D, CDec(Hq(t, "select dssl from jfdh where onlyid=@p0", sSpno)))
-        Assert.Contains("卡内剩余积分:70.00", Printed(n))
+        Assert.Contains("卡内剩余积分:70.00", sPrinted)
         ' a card with no points gets the code's own refusal
         Dim sFix = ""
         AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c2, e) sFix = b
@@ -149,12 +137,13 @@ Public Class MemberTests
         Dim t = NewTill()
         Dim sId = Guid.NewGuid.ToString("N")
         Hq(t, "insert into card(id,mid,mc,zt,syje) values(@p0,'K1','李四','NJ',30)", sId)
-        Dim n = PrinterLen()
-        Using Answering(TypeId("frm_Get_Kargo_Id", sId))
-            t.Run("HY_JH")
-        End Using
+        Dim sPrinted As String = Output("Printer", Sub()
+                                                      Using Answering(TypeId("frm_Get_Kargo_Id", sId))
+                                                          t.Run("HY_JH")
+                                                      End Using
+                                                  End Sub)
         Assert.Equal("Y", Hq(t, "select zt from card where id=@p0", sId))
-        Assert.Contains("Kargo卡激活成功", Printed(n))
+        Assert.Contains("Kargo卡激活成功", sPrinted)
         ' a second activation of the same card is refused with the service's reason
         Dim sFix = ""
         AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, d) sFix = b

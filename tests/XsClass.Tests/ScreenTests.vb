@@ -286,13 +286,11 @@ Public Class ScreenTests
         f.oTill.AccXs.RunSqlIud("drop table xs")
         Key(f, "XS", A)
         Key(f, "XJJZ", "10")
-        Dim sFile = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Printer.txt")
-        Dim sId = "", sPrinted = ""
+        Dim sId As String = ""
+        Dim sPrinted As String = ""
         Dim er = Answer("JzError", Function(d)
                                       sId = Find(d, "textVipOnlyid").Text
-                                      Dim n = IO.File.ReadAllText(sFile).Length
-                                      CType(Find(d, "buttPrint"), Button).PerformClick()
-                                      sPrinted = IO.File.ReadAllText(sFile).Substring(n)
+                                      sPrinted = Output("Printer", Sub() CType(Find(d, "buttPrint"), Button).PerformClick())
                                       d.Close()
                                       Return True
                                   End Function)

@@ -130,6 +130,17 @@ Public Module TestTill
         Return sId
     End Function
 
+    ''' <summary>What the job appends to the device file sDevice.txt in the program's folder (the file is shared by the tests).</summary>
+    Public Function Output(ByVal sDevice As String, ByVal oJob As Action) As String
+        Dim sFile As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, sDevice & ".txt")
+        Dim n As Integer = 0
+        If IO.File.Exists(sFile) Then n = CInt(New IO.FileInfo(sFile).Length)
+        oJob()
+        If Not IO.File.Exists(sFile) Then Return ""
+        Dim b() As Byte = IO.File.ReadAllBytes(sFile)
+        Return System.Text.Encoding.UTF8.GetString(b, n, b.Length - n)
+    End Function
+
     ''' <summary>Texts of the message boxes answered.</summary>
     Public Boxes As New List(Of String)
 
