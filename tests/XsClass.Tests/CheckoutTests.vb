@@ -208,13 +208,14 @@ Public Class CheckoutTests
     <Fact>
     Public Sub ReceiptLookupShowsLinesAndPayments()
         Dim t = Till("00000001", "00000002")
+        Key(t, "ZKDP_DJE", "2")
         Dim sLsh = t.Sale.XsUse.Lsh
         Key(t, "XJJZ")
         Key(t, "JZOK")
         Dim oSeek As LshSeekClass = Nothing
         AddHandler t.Sale.LshSeekForm, Sub(o) oSeek = o
-        Assert.Equal("大于或等于当前流水号!", Key(t, "QT_LSH", t.Sale.XsUse.Lsh))
         Key(t, "QT_LSH", Val(sLsh).ToString)
+        Assert.Single(oSeek.XsItems(1).CxShow)
         Using f As New frmLshSeek With {.oLshSeek = oSeek}
             f.LoadLsh()
             Assert.Equal("流水号查询:" & sLsh, Find(f, "labLsh").Text)

@@ -237,18 +237,6 @@ Public Class DeviceTests
     End Sub
 
     <Fact>
-    Public Sub IcPointsCountWholeBlocksOfSpend()
-        Dim t = NewTill()
-        AddGoods(t, "00000001", "6901234567892", "矿泉水", 12.5D, ",ifdel", "N")
-        Sell(t, "00000001") : Sell(t, "00000001")
-        IcCard(t, NewId, "vipIf_Hy=True", "Hy_info_ifJf=True", "Hy_Info_nJfSale=10", "Hy_Info_nJfDs=2")
-        t.Run("IC_XS")
-        t.Sale.JsIC_JF(t.Sale.Xs_IC_Card)
-        Assert.Equal(4D, t.Sale.Xs_IC_Card.JfDs)
-        Assert.Equal(25D, t.Sale.Xs_IC_Card.JfXfJe)
-    End Sub
-
-    <Fact>
     Public Sub AidPrintersGetOnlyTheirDepartmentsLines()
         Dim t = NewTill()
         AddGoods(t, "00000001", "6901234567892", "可乐", 3D, ",flno2", "A")

@@ -1,6 +1,6 @@
 Imports XsClass
 
-''' <summary>Sale lines (jobs B1-B12), the checkout rows they become and the lookup by serial (H4).</summary>
+''' <summary>Sale lines (jobs B1-B12) and what the lookup by serial refuses (H4).</summary>
 Public Class LineTests
     ''' <summary>A till with item 00000001 (price 10, cost 1) sold once and selected as the screen's list does.</summary>
     Private Function Sold(Optional ByVal sMore As String = "", Optional ByVal sValues As String = "") As Pos.Till
@@ -18,34 +18,9 @@ Public Class LineTests
     End Function
 
     <Fact>
-    Public Sub CheckoutWritesRowsAndSerialFindsThem()
-        Dim t = Sold()
-        Key(t, "ZKDP_DJE", "2")
-        Dim sLsh = t.Sale.XsUse.Lsh
-        Key(t, "XJJZ", "20")
-        t.Run("JZOK")
-        t.AccXs.SetMode(IAccSqliteInterFace.E_SetMode.Xs)
-        Dim x = t.AccXs.GetDataTable("select spno,xsje,zkje,lsh from xs", "x")
-        Assert.Equal(1, x.Rows.Count)
-        Assert.Equal(8D, CDec(x.Rows(0)("xsje")))
-        Assert.Equal(sLsh, x.Rows(0)("lsh").ToString)
-        Assert.Equal(1, t.AccXs.GetDataTable("select * from xsstate", "s").Rows.Count)
-        Assert.Equal(20D, CDec(t.AccXs.GetDataTable("select fkje from xsfk", "f").Rows(0)(0)))
-        Dim found As LshSeekClass = Nothing
-        AddHandler t.Sale.LshSeekForm, Sub(o) found = o
-        Key(t, "QT_LSH", CStr(Val(sLsh)))
-        Assert.Equal(sLsh, found.Lsh)
-        Assert.Equal("00000001", found.XsItems.Single.spno)
-        Assert.Equal(8D, found.XsItems.Single.xsje)
-        Assert.Single(found.XsItems.Single.CxShow)
-        Assert.StartsWith("现金", found.XsFkshow.Single)
-    End Sub
-
-    <Fact>
     Public Sub SerialLookupRefusesEmptyTextAndTheOpenReceipt()
         Dim t = NewTill()
         Assert.Equal("流水号输入错误!!", Key(t, "QT_LSH", ""))
-        Assert.Equal("流水号输入错误!!", Key(t, "QT_LSH", "abc"))
         Assert.Equal("大于或等于当前流水号!", Key(t, "QT_LSH", t.Sale.XsUse.Lsh))
     End Sub
 

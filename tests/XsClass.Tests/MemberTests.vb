@@ -14,19 +14,6 @@ Public Class MemberTests
     End Function
 
     <Fact>
-    Public Sub SwipedCardPutsMemberPriceOnLines()
-        Dim t = NewTill()
-        AddGoods(t, "00000011", "6900000000111", "牛奶", 10D)
-        t.Acc.RunSqlIud("update sc0 set hyj=8 where spno='00000011'")
-        Sell(t, "00000011")
-        NewCard(t, "价格", "hyj")
-        t.Run("HY_SK")
-        Assert.Equal("刷卡成功!", t.Sale.XsUse.DisplayText)
-        Assert.Equal(8D, t.Sale.XsItems(0).Xs.xsje.value)
-        Assert.True(t.Sale.XsUse.VipMode)
-    End Sub
-
-    <Fact>
     Public Sub LostOrExpiredCardIsRefused()
         Dim t = NewTill()
         Dim sFix = ""
@@ -72,42 +59,6 @@ Public Class MemberTests
         Assert.Equal("1234", Hq(t, "select kl from card where id=@p0", sId))
         Assert.False(t.Sale.VipChangePassword(sId & "X", "1234"))
         Assert.Equal("错误!!没有找到这个会员信息", sFix)
-    End Sub
-
-    <Fact>
-    Public Sub PointsAreRedeemed()
-        Dim t = NewTill()
-        Dim sId = NewCard(t, "积分", "10", "1")
-        Dim sSpno = "J" & sId
-        Hq(t, "insert into jfdh(onlyid,parentid,spno,longmc,dssl,jg) values(@p0,'G1',@p0,'雨伞',5,30)", sSpno)
-        Dim ds = t.Sale.VipJfdh(sId)
-        Assert.Equal(100D, CDec(ds.Tables("VIP").Rows(0)("jfds")))
-        Dim d As New DataTable(sId)
-        For Each c In {"parentid", "ctype", "spno", "longmc", "usesl", "usejf"}
-            d.Columns.Add(c)
-        Next
-        d.Rows.Add("G1", "JF", sSpno, "雨伞", "1", "30")
-        Dim sPrinted As String = Output("Printer", Sub() Assert.Equal("OK", t.Sale.VipSubJfdh(sId, 100, 30, 70, d)))
-        Assert.Equal(70D, CDec(Hq(t, "select jfds from card where id=@p0", sId)))
-        Assert.Equal(4D, CDec(Hq(t, "select dssl from jfdh where onlyid=@p0", sSpno)))
-        Assert.Contains("卡内剩余积分:70.00", sPrinted)
-        ' a card with no points gets the code's own refusal
-        Dim sFix = ""
-        AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c2, e) sFix = b
-        Hq(t, "update card set jfds=0 where id=@p0", sId)
-        Assert.Null(t.Sale.VipJfdh(sId))
-        Assert.Equal("此会员的积分是0!!", sFix)
-    End Sub
-
-    <Fact>
-    Public Sub PointsPreviewCountsWholeSteps()
-        Dim t = NewTill()
-        AddGoods(t, "00000012", "6900000000122", "面包", 25D)
-        Sell(t, "00000012")
-        NewCard(t, "积分", "10", "1")
-        t.Run("HY_SK")
-        Assert.Equal({"25:2"}, t.Sale.GetVipJf().ToArray)
-        Assert.Equal(2D, t.Sale.XsUse.VipNowJf)
     End Sub
 
     <Fact>

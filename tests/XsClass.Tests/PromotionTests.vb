@@ -118,17 +118,6 @@ Public Class PromotionTests
         Assert.Equal(-5D, CDec(t.Sale.XjZkItems(0).XjZk.zkje.value))
     End Sub
 
-    <Fact>
-    Public Sub WholeOrderGiftChosen()
-        Dim t = GlobalTill("数量", 2, "赠送:赠送,1*" & A & ",0", "赠送:赠送,1*" & B & ",1")
-        Sell(t, A)
-        Sell(t, A)
-        t.Sale.GlobalSale.GlobalJz()
-        Assert.Equal(3, t.Sale.XsItems.Count)
-        Assert.Equal(B, t.Sale.XsItems(2).Xs.spno.value)
-        Assert.Equal(1D, CDec(t.Sale.XsItems(2).Xs.xsje.value))
-    End Sub
-
     ''' <summary>E3: the gift chosen at XJ stays through the first payment and is written with the sale.</summary>
     <Fact>
     Public Sub WholeOrderChoiceKeptThroughPayment()

@@ -83,6 +83,7 @@ Public Class ScreenTests
             Key(f, "HY_SK")
         End Using
         Assert.Equal("刷卡成功!", f.XsUse.DisplayText)
+        Assert.True(f.XsUse.VipMode)
         Assert.Equal(A & ":8", Lines(f))
     End Sub
 
@@ -118,7 +119,7 @@ Public Class ScreenTests
         Assert.Equal(A & ":10," & A & ":10," & B & ":1", Lines(f))
     End Sub
 
-    ''' <summary>HY_DH: the card is scanned, one unit of the catalogue item is added (+) and submitted (Y, confirmed).</summary>
+    ''' <summary>HY_DH: the card is scanned, one unit of the catalogue item is added (+) and submitted (Y, confirmed); the slip is printed.</summary>
     <Fact>
     Public Sub PointsRedeemedInTheRedemptionDialog()
         Dim f = NewForm()
@@ -131,9 +132,12 @@ Public Class ScreenTests
                                         Press(d, Keys.Add, Keys.Y)
                                         Return True
                                     End Function)
-        Using Answering(Scan(sId), dh)
-            Key(f, "HY_DH")
-        End Using
+        Dim sPrinted As String = Output("Printer", Sub()
+                                                      Using Answering(Scan(sId), dh)
+                                                          Key(f, "HY_DH")
+                                                      End Using
+                                                  End Sub)
+        Assert.Contains("卡内剩余积分:70.00", sPrinted)
         Assert.Equal(70D, CDec(Hq(f.oTill, "select jfds from card where id=@p0", sId)))
         Assert.Equal(4D, CDec(Hq(f.oTill, "select dssl from jfdh where onlyid=@p0", sSpno)))
         Assert.Contains("★兑换成功★", Boxes)

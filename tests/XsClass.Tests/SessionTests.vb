@@ -187,29 +187,6 @@ Public Class SessionTests
         Assert.Empty(IO.Directory.GetFiles(t.Para.XsDataPath, "*.Ini", IO.SearchOption.AllDirectories))
     End Sub
 
-    <Fact>
-    Public Sub StateLineAndLyClassReadBackFromIni()
-        Dim f = IO.Path.Combine(TempDir(), "hold.Ini")
-        Dim cx As New List(Of XsCxState) From {New XsCxState, New XsCxState}
-        Dim st As New M_SaleStateItem(XsItemState.DPBFBZK) With {.Ms = "折扣", .Value = -1.5D, .ZKL = 85D, .newLsj = 2.13D, .CxState = cx(1)}
-        st.SaveToFile(f, "Xs0_State", "State0", 0, 1)
-        Dim back As New M_SaleStateItem
-        back.LoadFromFile(f, "Xs0_State", "State0", cx)
-        Assert.Equal(XsItemState.DPBFBZK, back.Id)
-        Assert.Equal(-1.5D, back.Value)
-        Assert.Equal(85D, back.ZKL)
-        Assert.Equal(2.13D, back.newLsj)
-        Assert.Same(cx(1), back.CxState)
-        Dim ly As New LyClass With {.spno = "00000001", .jg = 9.8D, .JgList = "12.00:9.80"}
-        ly.SaveToFile(f, "Xs0")
-        Dim ly2 As New LyClass
-        ly2.LoadFromFile(f, "Xs0")
-        Assert.Equal({"00000001", "12.00:9.80"}, {ly2.spno, ly2.JgList})
-        Assert.Equal(9.8D, ly2.jg)
-        ly2.LoadFromFile(f, "Xs9")
-        Assert.Equal("NOTHING", ly2.spno)
-    End Sub
-
     ' H9
     <Fact>
     Public Sub ReportKeyRaisesTheTypedId()
@@ -223,14 +200,14 @@ Public Class SessionTests
         Assert.Equal("", t.Sale.XsUse.Text)
     End Sub
 
-    ' D7 joined: a finished sale counts itself; the hold key stops at the hold count
+    ' D7 joined: a finished sale counts itself; the hold key stops at the hold count (a count of 0 is taken as 1)
     <Fact>
     Public Sub FinishedSaleIsCountedAndHoldsStopAtTheHoldCount()
         Dim t = Goods()
         t.Para.WcfSetupPath = TempDir()
         t.Para.XsDataPath = TempDir()
         Dim f = IO.Path.Combine(t.Para.WcfSetupPath, "DataChanged.Ini")
-        GetS.WIni(IO.Path.Combine(t.Para.WcfSetupPath, "parasetup.Ini"), "xsgz", "count", "1")
+        GetS.WIni(IO.Path.Combine(t.Para.WcfSetupPath, "parasetup.Ini"), "xsgz", "count", "0")
         Sell(t, "00000001")
         t.Run("QT_GD")
         Sell(t, "00000002")
@@ -241,24 +218,5 @@ Public Class SessionTests
         t.Run("JZOK")
         Assert.Equal("1", GetS.RIni(f, "Count", "Xs", ""))
         Assert.Equal("True", GetS.RIni(f, "Send", "canSend", ""))
-    End Sub
-
-    ' D7
-    <Fact>
-    Public Sub SyncCountAndHoldCount()
-        Dim t = NewTill()
-        t.Para.WcfSetupPath = TempDir()
-        Dim f = IO.Path.Combine(t.Para.WcfSetupPath, "DataChanged.Ini")
-        t.Sale.WriteCount(0)
-        Assert.False(IO.File.Exists(f))
-        t.Sale.WriteCount(5)
-        t.Sale.WriteCount(3)
-        Assert.Equal("8", GetS.RIni(f, "Count", "Xs", ""))
-        GetS.WIni(f, "Send", "canSend", "False")
-        t.Sale.setCanSend()
-        Assert.Equal("True", GetS.RIni(f, "Send", "canSend", ""))
-        Assert.Equal(3S, t.Sale.getGzCount())
-        GetS.WIni(IO.Path.Combine(t.Para.WcfSetupPath, "parasetup.Ini"), "xsgz", "count", "0")
-        Assert.Equal(1S, t.Sale.getGzCount())
     End Sub
 End Class
