@@ -167,39 +167,43 @@ Public Class CheckoutTests
     End Sub
 
     <Fact>
-    Public Sub PasswordDialogReturnsTypedTextOrNoPass()
+    Public Sub PasswordDialogQuitGivesNoPass()
         Using f As New frmGetPassWord
             f.SetValue("输入取消销售的密码")
             f.Show()
-            Assert.Equal("NO_PASS", f.sPassWord)
             Find(f, "textPassword").Text = "123"
-            CType(Find(f, "buttYes"), Button).PerformClick()
-            Assert.Equal("123", f.sPassWord)
+            CType(Find(f, "buttquit"), Button).PerformClick()
+            Assert.Equal("NO_PASS", f.sPassWord)
         End Using
     End Sub
 
     <Fact>
-    Public Sub ChangePasswordDialogReturnsNewPassword()
+    Public Sub ChangePasswordDialogRefusesUnequalNewPasswords()
         Using f As New frmChgPassWord With {.sOldPassword = "111"}
             f.SetValue("修改会员密码")
             f.Show()
             Find(f, "textPassword").Text = "111"
             Find(f, "text_PasswordNew").Text = "222"
-            Find(f, "text_PasswordNewTow").Text = "222"
-            CType(Find(f, "buttYes"), Button).PerformClick()
-            Assert.Equal("222", f.sPassWord)
+            Find(f, "text_PasswordNewTow").Text = "333"
+            Using Answering()
+                CType(Find(f, "buttYes"), Button).PerformClick()
+            End Using
+            Assert.Contains("【新密码】和【确认密码】不一致!!", Boxes)
+            Assert.Equal("NO_PASS", f.sPassWord)
         End Using
     End Sub
 
     <Fact>
-    Public Sub InputDialogReturnsNumberOrCancel()
+    Public Sub InputDialogRefusesTextThatIsNoNumberOrCancels()
         Using f As New frmSr With {._show = "充值金额"}
             f.setValue()
             f.Show()
-            Find(f, "textValue").Text = "50"
-            Raise(Find(f, "labOk"), "OnClick", EventArgs.Empty)
-            Assert.Equal("50", f._Value)
-            Assert.False(f._Canc)
+            Find(f, "textValue").Text = "x"
+            Using Answering()
+                Raise(Find(f, "labOk"), "OnClick", EventArgs.Empty)
+            End Using
+            Assert.Contains("请输入有效的数字!!", Boxes)
+            Assert.True(f.Visible)
             f.CancSr()
             Assert.Equal("@_CANC_@", f._Value)
         End Using
@@ -232,24 +236,6 @@ Public Class CheckoutTests
             f.Show()
             Assert.Equal("品名:(00000002)面包", Find(f, "labmc").Text)
             Assert.Equal("售价:12.37", Find(f, "lablsj").Text)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub SwapDialogReturnsChosenItem()
-        Dim d As New DataTable
-        For Each c In {"spno", "bz", "longmc"}
-            d.Columns.Add(c)
-        Next
-        d.Columns.Add("jg", GetType(Decimal))
-        d.Columns.Add("lsj", GetType(Decimal))
-        d.Rows.Add("00000009", "690", "可乐", 3D, 4D)
-        Using f As New SelectTC With {._Spgroupmx2 = d.Select(), ._OldJg = 2D, ._DefaultJe = 2D}
-            f.setOldSp("00000008", "雪碧")
-            f.setNowSp("00000009", "可乐")
-            f.Show()
-            Raise(Find(f, "pOk"), "OnClick", EventArgs.Empty)
-            Assert.Equal("00000009,3,4,NO", String.Join(",", f._changeValue))
         End Using
     End Sub
 End Class

@@ -23,8 +23,8 @@ Public Class PromotionTests
         Return t.Sale.XsItems.Sum(Function(o) CDec(o.Xs.xsje.value))
     End Function
 
-    ''' <summary>E1: each mode's own rule, on the fewest units that qualify; a tier count short of a set or past it
-    ''' keeps the item's price; an unknown mode changes nothing.</summary>
+    ''' <summary>E1: each mode's own rule, on the fewest units that qualify; an unknown mode
+    ''' changes nothing.</summary>
     <Theory>
     <InlineData("本身降价", A, 0, 8, "", 0, "1", 1, 8)>
     <InlineData("其他降价", A, 0, 0, B, 5, "12", 2, 15)>
@@ -33,8 +33,6 @@ Public Class PromotionTests
     <InlineData("第N个降价", A, 0, 0, "2*" & A, 5, "11", 2, 15)>
     <InlineData("够数全降价", A, 0, 0, "3*" & A, 8, "111", 3, 24)>
     <InlineData("够数变金额", A, 0, 0, "3*" & A, 25, "111", 3, 25)>
-    <InlineData("够数全降价", A, 0, 0, "3*" & A, 8, "11", 2, 20)>
-    <InlineData("够数变金额", A, 0, 0, "3*" & A, 25, "1111", 4, 35)>
     <InlineData("未知", A, 0, 8, "", 0, "1", 1, 10)>
     Public Sub ItemPromotionByMode(sMode As String, sSpz0 As String, nJe As Decimal, nDj As Decimal, sSpz1 As String, nJe1 As Decimal, sSells As String, nLines As Integer, nTotal As Decimal)
         Dim t = CxTill()

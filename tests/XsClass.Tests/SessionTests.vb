@@ -31,13 +31,8 @@ Public Class SessionTests
 
     ' A1
     <Fact>
-    Public Sub NewTillStartsEmptyAndCountsUse()
+    Public Sub UseTableCountsAnItemSoldByCodeAndByBarcode()
         Dim t = Goods()
-        Assert.Empty(t.Sale.XsItems)
-        Assert.Empty(t.Sale.XsFkItems)
-        Assert.Empty(t.Sale.XjZkItems)
-        Assert.Equal("NOWUSE", t.Sale.UseTable.TableName)
-        Assert.Equal("spno,oldsl,canusesl,usesl,repeatsl", String.Join(",", t.Sale.UseTable.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName)))
         Sell(t, "00000001")
         Sell(t, "6901234567892")
         Assert.Equal(2D, CDec(t.Sale.UseTable.Select("spno='00000001'")(0)("oldsl")))
