@@ -23,8 +23,7 @@ Public Class PromotionTests
         Return t.Sale.XsItems.Sum(Function(o) CDec(o.Xs.xsje.value))
     End Function
 
-    ''' <summary>E1: each mode's own rule, on the fewest units that qualify; an unknown mode
-    ''' changes nothing.</summary>
+    ''' <summary>E1: each mode's own rule, on the fewest units that qualify; an unknown mode changes nothing.</summary>
     <Theory>
     <InlineData("本身降价", A, 0, 8, "", 0, "1", 1, 8)>
     <InlineData("其他降价", A, 0, 0, B, 5, "12", 2, 15)>

@@ -2,7 +2,7 @@ Imports XsClass
 Imports System.Windows.Forms
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-''' <summary>Builds the sale with the start's own composition over fresh stores in a temporary folder.</summary>
+''' <summary>Builds the sale with the start's own composition over fresh stores in a temporary folder; the helpers the tests share.</summary>
 Public Module TestTill
     ''' <summary>A fresh folder for a till: Setup\ holds a copy of the program's settings; the stores are made in it.</summary>
     Public Function NewFolder() As String
@@ -104,6 +104,7 @@ Public Module TestTill
         Return o.GetType.GetMethod(sName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(o, a)
     End Function
 
+    ''' <summary>A fresh card id.</summary>
     Public Function NewId() As String
         Return "C" & Guid.NewGuid.ToString("N").Substring(0, 8)
     End Function
