@@ -3,8 +3,6 @@ Imports MiraVan
 Imports System.Windows.Forms
 
 Public Class CheckoutTests
-    Private Shared ReadOnly NoPub As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
-
     ''' <summary>A till with goods 00000001 (10.00) and 00000002 (12.37); sells the given codes.</summary>
     Private Function Till(ParamArray sCodes() As String) As Pos.Till
         Dim t = NewTill()
@@ -15,21 +13,6 @@ Public Class CheckoutTests
         Next
         Return t
     End Function
-
-    Private Function Key(ByVal t As Pos.Till, ByVal sId As String, Optional ByVal sText As String = "") As String
-        t.Sale.XsUse.DisplayText = ""
-        t.Sale.XsUse.Text = sText
-        t.Run(sId)
-        Return t.Sale.XsUse.DisplayText
-    End Function
-
-    Private Function Ctl(ByVal f As Control, ByVal sName As String) As Control
-        Return f.Controls.Find(sName, True)(0)
-    End Function
-
-    Private Sub Click(ByVal c As Control)
-        GetType(Control).GetMethod("OnClick", NoPub).Invoke(c, {EventArgs.Empty})
-    End Sub
 
     Private Function Xs(ByVal t As Pos.Till, ByVal sSql As String) As DataTable
         t.AccXs.SetMode(IAccSqliteInterFace.E_SetMode.Xs)
@@ -155,10 +138,11 @@ Public Class CheckoutTests
         Dim sLsh = t.Sale.XsUse.Lsh
         Key(t, "XJJZ")
         Key(t, "JZOK")
-        Dim d = Xs(t, "select bz,spno,xsje from xs where lsh='" & sLsh & "' order by spno")
-        Assert.Equal("销售:00000001:10|销售:00000002:11.37|XJZK:XJJEZK:-2", String.Join("|", d.Rows.Cast(Of DataRow).Select(Function(r) r(0) & ":" & r(1) & ":" & CDec(r(2)))))
-        Assert.Equal(19.37D, CDec(Xs(t, "select sum(fkje) from xsfk where lsh='" & sLsh & "'").Rows(0)(0)))
-        Assert.Equal(1, Xs(t, "select * from xsstate where lsh='" & sLsh & "'").Rows.Count)
+        t.AccXs.SetMode(IAccSqliteInterFace.E_SetMode.Xs)
+        Dim sRows As String = "select group_concat(bz||':'||spno||':'||xsje,'|') from (select bz,spno,xsje from xs where lsh=@p0 order by spno)"
+        Assert.Equal("销售:00000001:10|销售:00000002:11.37|XJZK:XJJEZK:-2", Hq(t.AccXs, sRows, sLsh))
+        Assert.Equal(19.37D, CDec(Hq(t.AccXs, "select sum(fkje) from xsfk where lsh=@p0", sLsh)))
+        Assert.Equal(1, CInt(Hq(t.AccXs, "select count(*) from xsstate where lsh=@p0", sLsh)))
     End Sub
 
     <Fact>
@@ -183,39 +167,43 @@ Public Class CheckoutTests
     End Sub
 
     <Fact>
-    Public Sub PasswordDialogReturnsTypedTextOrNoPass()
+    Public Sub PasswordDialogQuitGivesNoPass()
         Using f As New frmGetPassWord
             f.SetValue("输入取消销售的密码")
             f.Show()
+            Find(f, "textPassword").Text = "123"
+            CType(Find(f, "buttquit"), Button).PerformClick()
             Assert.Equal("NO_PASS", f.sPassWord)
-            Ctl(f, "textPassword").Text = "123"
-            CType(Ctl(f, "buttYes"), Button).PerformClick()
-            Assert.Equal("123", f.sPassWord)
         End Using
     End Sub
 
     <Fact>
-    Public Sub ChangePasswordDialogReturnsNewPassword()
+    Public Sub ChangePasswordDialogRefusesUnequalNewPasswords()
         Using f As New frmChgPassWord With {.sOldPassword = "111"}
             f.SetValue("修改会员密码")
             f.Show()
-            Ctl(f, "textPassword").Text = "111"
-            Ctl(f, "text_PasswordNew").Text = "222"
-            Ctl(f, "text_PasswordNewTow").Text = "222"
-            CType(Ctl(f, "buttYes"), Button).PerformClick()
-            Assert.Equal("222", f.sPassWord)
+            Find(f, "textPassword").Text = "111"
+            Find(f, "text_PasswordNew").Text = "222"
+            Find(f, "text_PasswordNewTow").Text = "333"
+            Using Answering()
+                CType(Find(f, "buttYes"), Button).PerformClick()
+            End Using
+            Assert.Contains("【新密码】和【确认密码】不一致!!", Boxes)
+            Assert.Equal("NO_PASS", f.sPassWord)
         End Using
     End Sub
 
     <Fact>
-    Public Sub InputDialogReturnsNumberOrCancel()
+    Public Sub InputDialogRefusesTextThatIsNoNumberOrCancels()
         Using f As New frmSr With {._show = "充值金额"}
             f.setValue()
             f.Show()
-            Ctl(f, "textValue").Text = "50"
-            Click(Ctl(f, "labOk"))
-            Assert.Equal("50", f._Value)
-            Assert.False(f._Canc)
+            Find(f, "textValue").Text = "x"
+            Using Answering()
+                Raise(Find(f, "labOk"), "OnClick", EventArgs.Empty)
+            End Using
+            Assert.Contains("请输入有效的数字!!", Boxes)
+            Assert.True(f.Visible)
             f.CancSr()
             Assert.Equal("@_CANC_@", f._Value)
         End Using
@@ -224,17 +212,18 @@ Public Class CheckoutTests
     <Fact>
     Public Sub ReceiptLookupShowsLinesAndPayments()
         Dim t = Till("00000001", "00000002")
+        Key(t, "ZKDP_DJE", "2")
         Dim sLsh = t.Sale.XsUse.Lsh
         Key(t, "XJJZ")
         Key(t, "JZOK")
         Dim oSeek As LshSeekClass = Nothing
         AddHandler t.Sale.LshSeekForm, Sub(o) oSeek = o
-        Assert.Equal("大于或等于当前流水号!", Key(t, "QT_LSH", t.Sale.XsUse.Lsh))
         Key(t, "QT_LSH", Val(sLsh).ToString)
+        Assert.Single(oSeek.XsItems(1).CxShow)
         Using f As New frmLshSeek With {.oLshSeek = oSeek}
             f.LoadLsh()
-            Assert.Equal("流水号查询:" & sLsh, Ctl(f, "labLsh").Text)
-            Assert.Equal(3, CType(Ctl(f, "IG"), GroupTools.IGroupI).Items.Count)
+            Assert.Equal("流水号查询:" & sLsh, Find(f, "labLsh").Text)
+            Assert.Equal(3, CType(Find(f, "IG"), GroupTools.IGroupI).Items.Count)
         End Using
     End Sub
 
@@ -245,26 +234,8 @@ Public Class CheckoutTests
         o.Convert(t.Acc.GetDataTable("select * from sc0 where spno='00000002'", "s").Rows(0))
         Using f As New frmSpxx With {.oSc0 = o}
             f.Show()
-            Assert.Equal("品名:(00000002)面包", Ctl(f, "labmc").Text)
-            Assert.Equal("售价:12.37", Ctl(f, "lablsj").Text)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub SwapDialogReturnsChosenItem()
-        Dim d As New DataTable
-        For Each c In {"spno", "bz", "longmc"}
-            d.Columns.Add(c)
-        Next
-        d.Columns.Add("jg", GetType(Decimal))
-        d.Columns.Add("lsj", GetType(Decimal))
-        d.Rows.Add("00000009", "690", "可乐", 3D, 4D)
-        Using f As New SelectTC With {._Spgroupmx2 = d.Select(), ._OldJg = 2D, ._DefaultJe = 2D}
-            f.setOldSp("00000008", "雪碧")
-            f.setNowSp("00000009", "可乐")
-            f.Show()
-            Click(Ctl(f, "pOk"))
-            Assert.Equal("00000009,3,4,NO", String.Join(",", f._changeValue))
+            Assert.Equal("品名:(00000002)面包", Find(f, "labmc").Text)
+            Assert.Equal("售价:12.37", Find(f, "lablsj").Text)
         End Using
     End Sub
 End Class

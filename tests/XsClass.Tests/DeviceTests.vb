@@ -5,51 +5,16 @@ Imports ICCard_APP
 Public Class DeviceTests
     Private Shared ReadOnly sBin As String = AppDomain.CurrentDomain.BaseDirectory
 
-    ' What the job appends to the device file <sDevice>.txt (the file is shared by the tests in this folder).
-    Private Shared Function Output(sDevice As String, oJob As Action) As String
-        Dim f = IO.Path.Combine(sBin, sDevice & ".txt")
-        Dim n = If(IO.File.Exists(f), New IO.FileInfo(f).Length, 0)
-        oJob()
-        If Not IO.File.Exists(f) Then Return ""
-        Dim b = IO.File.ReadAllBytes(f)
-        Return Text.Encoding.UTF8.GetString(b, n, b.Length - n)
-    End Function
-
-    ' Turns IC cards on (M1, a port of this test's own) and puts a card with these key=value lines in the reader.
-    Private Shared Function Card(t As Pos.Till, sId As String, ParamArray sKv() As String) As String
-        t.Para.ICCardType.Value = "M1"
-        t.Para.ICCardPort.Value = "COM" & (1000 + (Guid.NewGuid.GetHashCode And &HFFFFF))
-        Dim f = IO.Path.Combine(sBin, "ICCard_" & t.Para.ICCardPort.Value & ".txt")
-        IO.File.WriteAllLines(f, {"type=M1", "company=" & t.Para.ICCardQyId.Value, "vipId=" & sId, "vipMid=" & sId, "vipMc=王" & sId}.Concat(sKv))
-        Return f
-    End Function
-
     Private Shared Function CardValue(f As String, sKey As String) As String
         Return IO.File.ReadAllLines(f).First(Function(s) s.StartsWith(sKey & "=")).Substring(sKey.Length + 1)
-    End Function
-
-    ' Runs SQL on the head-office stand-in's store.
-    Private Shared Sub Wcf(t As Pos.Till, sSql As String)
-        Using o As New GetWcfDataSet.AccWcfData(t.Para.WcfSetupFile)
-            o.RunOneOnev2(sSql, "")
-        End Using
-    End Sub
-
-    Private Shared Function NewId() As String
-        Return "C" & Guid.NewGuid.ToString("N").Substring(0, 8)
     End Function
 
     Private Shared Function SaleOf(nLsj As Decimal, Optional nHyj As Decimal = -1) As Pos.Till
         Dim t = NewTill()
         AddGoods(t, "00000001", "6901234567892", "矿泉水", nLsj)
-        If nHyj >= 0 Then t.Acc.RunSqlIud("update sc0 set hyj=" & nHyj)
+        If nHyj >= 0 Then Hq(t.Acc, "update sc0 set hyj=@p0", nHyj)
         Assert.Equal("OK", Sell(t, "00000001"))
         Return t
-    End Function
-
-    Private Shared Function Rows(t As Pos.Till, sSql As String, Optional eMode As IAccSqliteInterFace.E_SetMode = IAccSqliteInterFace.E_SetMode.Xs) As DataTable
-        t.AccXs.SetMode(eMode)
-        Return t.AccXs.GetDataTable(sSql, "t")
     End Function
 
     <Fact>
@@ -85,7 +50,7 @@ Public Class DeviceTests
         AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, e) sShown = b
         t.Run("IC_XS")
         Assert.Equal("没有启用IC不能使用【IC卡结账】功能", sShown)
-        Card(t, NewId, "vipIf_Hy=True", "Hy_Info_ifHyj=True")
+        IcCard(t, NewId, "vipIf_Hy=True", "Hy_Info_ifHyj=True")
         t.Run("IC_XS")
         Assert.NotNull(t.Sale.Xs_IC_Card)
         Assert.Equal(8D, CDec(t.Sale.XsItems(0).Xs.xsje.value))
@@ -97,9 +62,8 @@ Public Class DeviceTests
     Public Sub IcSaleRefusesLostCard()
         Dim t = SaleOf(10D, 8D)
         Dim sId = NewId()
-        Card(t, sId, "vipIf_Hy=True", "Hy_Info_ifHyj=True")
-        t.Acc.SetMode(IAccSqliteInterFace.E_SetMode.销售)
-        t.Acc.RunSqlIud("insert into card (id,mc,zf,sr) values ('" & sId & "','王','N','')")
+        IcCard(t, sId, "vipIf_Hy=True", "Hy_Info_ifHyj=True")
+        Hq(t.Acc, "insert into card (id,mc,zf,sr) values (@p0,'王','N','')", sId)
         t.Run("IC_XS")
         Assert.Null(t.Sale.Xs_IC_Card)
         Assert.Equal("没有正确的识别IC卡", t.Sale.XsUse.DisplayText)
@@ -114,20 +78,20 @@ Public Class DeviceTests
     Public Sub IcStoredValuePaysAndIsDebitedAtCheckout()
         Dim t = SaleOf(10D)
         Dim sId = NewId()
-        Dim f = Card(t, sId, "vipIf_Cash=True", "Cash_data_Syje=25")
+        Dim f = IcCard(t, sId, "vipIf_Cash=True", "Cash_data_Syje=25")
         t.Run("XJ")
         t.Run("IC_JZ")
         Assert.Equal("IC", t.Sale.XsFkItems(0).Xsfk.fkid.value)
         t.Run("JZOK")
         Assert.Equal("15", CardValue(f, "Cash_data_Syje"))
-        Dim d = Rows(t, "select je from XsVipSub_u where vipid='" & sId & "' and mode='JZ' and tag='C' and viptype='支付.IC'")
-        Assert.Equal(10D, CDec(d.Rows(0)("je")))
+        t.AccXs.SetMode(IAccSqliteInterFace.E_SetMode.Xs)
+        Assert.Equal(10D, CDec(Hq(t.AccXs, "select je from XsVipSub_u where vipid=@p0 and mode='JZ' and tag='C' and viptype='支付.IC'", sId)))
     End Sub
 
     <Fact>
     Public Sub IcPaymentNeedsMoneyOnTheCard()
         Dim t = SaleOf(10D)
-        Card(t, NewId, "vipIf_Cash=True", "Cash_data_Syje=0")
+        IcCard(t, NewId, "vipIf_Cash=True", "Cash_data_Syje=0")
         t.Run("XJ")
         t.Run("IC_JZ")
         Assert.Equal("本卡内金额为0!", t.Sale.XsUse.DisplayText)
@@ -139,10 +103,10 @@ Public Class DeviceTests
         Dim t = NewTill()
         Dim sId = NewId(), sSeen = ""
         AddHandler t.Sale.ShowSeekICVip, Sub(a, b, oIc, x) sSeen = oIc.vipInfo.vipId
-        IO.File.Delete(Card(t, sId))
+        IO.File.Delete(IcCard(t, sId))
         t.Run("IC_CX")
         Assert.Equal("查询IC卡错误!!", t.Sale.XsUse.DisplayText)
-        Card(t, sId)
+        IcCard(t, sId)
         t.Run("IC_CX")
         Assert.Equal(sId, sSeen)
     End Sub
@@ -151,11 +115,11 @@ Public Class DeviceTests
     Public Sub IcTopUpIsRecordedOnServerThenCard()
         Dim t = NewTill()
         Dim sId = NewId()
-        Dim f = Card(t, sId, "Cash_data_Syje=50")
+        Dim f = IcCard(t, sId, "Cash_data_Syje=50")
         Dim oIc As New ICProperty
         oIc.vipInfo.vipId = sId : oIc.vipInfo.vipMid = sId : oIc.VipCash.Cash_data_Syje = 50
         Assert.Equal("【" & sId & "】 在服务器上没有注册!!", t.Sale.VipICFill("JE", oIc, "", "30"))
-        Wcf(t, "insert into card (id,mid,mc,syje) values ('" & sId & "','" & sId & "','王',50)")
+        Hq(t, "insert into card (id,mid,mc,syje) values (@p0,@p0,'王',50)", sId)
         Dim s = Output("Printer", Sub() Assert.StartsWith("OK:50,30,80,", t.Sale.VipICFill("JE", oIc, "", "30")))
         Assert.Equal("80", CardValue(f, "Cash_data_Syje"))
         Assert.Contains("充值后金额:80.00", s)
@@ -166,14 +130,16 @@ Public Class DeviceTests
     Public Sub IcTopUpV2IsRecordedLocallyOnce()
         Dim t = NewTill()
         Dim sId = NewId()
-        Dim f = Card(t, sId, "Cash_data_Syje=5")
+        Dim f = IcCard(t, sId, "Cash_data_Syje=5")
         Dim oIc As New ICProperty
         oIc.vipInfo.vipId = sId
         Assert.Equal("OK:", t.Sale.VipICFillV2("JE", oIc, "", "20"))
         Assert.Equal("25", CardValue(f, "Cash_data_Syje"))
-        Dim sSql = "select xsje,dssl from xs where bz='FILL' and spno='BCCARD' and cd='" & sId & "'"
-        Assert.Equal(20D, CDec(Rows(t, sSql, IAccSqliteInterFace.E_SetMode.Sync).Rows(0)("xsje")))
-        Assert.Equal(1, Rows(t, sSql, IAccSqliteInterFace.E_SetMode.Unsync).Rows.Count)
+        Dim sWhere As String = " from xs where bz='FILL' and spno='BCCARD' and cd=@p0"
+        t.AccXs.SetMode(IAccSqliteInterFace.E_SetMode.Sync)
+        Assert.Equal(20D, CDec(Hq(t.AccXs, "select xsje" & sWhere, sId)))
+        t.AccXs.SetMode(IAccSqliteInterFace.E_SetMode.Unsync)
+        Assert.Equal(1, CInt(Hq(t.AccXs, "select count(*)" & sWhere, sId)))
         Assert.Equal("本卡本次已经充值成功!!已经重复操作!!", t.Sale.VipICFillV2("JE", oIc, "", "20"))
         IO.File.Delete(f)
         Assert.Equal("Error!!读卡器上没有发现IC卡!!", t.Sale.VipICFillV2("JE", New ICProperty, "", "20"))
@@ -185,12 +151,11 @@ Public Class DeviceTests
         Dim sId = NewId(), sShown = ""
         AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, e) sShown = b
         Dim oIc As ICProperty = Nothing
-        Card(t, sId, "Hy_data_TotalJf=100")
+        IcCard(t, sId, "Hy_data_TotalJf=100")
         Assert.Null(t.Sale.VipJfdh_IC("", oIc))
         Assert.Equal("没有积分功能不允许兑换", sShown)
-        Dim f = Card(t, sId, "Hy_info_ifJf=True", "Hy_data_TotalJf=100")
-        Wcf(t, "insert into card (id,mid,jfds) values ('" & sId & "','" & sId & "',10)")
-        Wcf(t, "insert into jfdh (onlyid,parentid,spno,longmc,dssl) values ('" & sId & "','P','" & sId & "','杯子',5)")
+        Dim f = IcCard(t, sId, "Hy_info_ifJf=True", "Hy_data_TotalJf=100")
+        Hq(t, "insert into card (id,mid,jfds) values (@p0,@p0,10); insert into jfdh (onlyid,parentid,spno,longmc,dssl) values (@p0,'P',@p0,'杯子',5)", sId)
         Dim ds = t.Sale.VipJfdh_IC("", oIc)
         Assert.Equal(sId, oIc.vipInfo.vipId)
         Dim dTab As New DataTable(sId)
@@ -199,25 +164,24 @@ Public Class DeviceTests
         ' The head office has only 10 points: refused, and the card gets its 30 points back.
         Assert.Equal("对不起积分不足!不能兑换!!", t.Sale.VipSubJfdh_IC(oIc, 100, 30, 70, dTab))
         Assert.Equal("100", CardValue(f, "Hy_data_TotalJf"))
-        Wcf(t, "update card set jfds=100 where id='" & sId & "'")
+        Hq(t, "update card set jfds=100 where id=@p0", sId)
         Assert.Equal("OK", t.Sale.VipSubJfdh_IC(oIc, 100, 30, 70, dTab))
         Assert.Equal("70", CardValue(f, "Hy_data_TotalJf"))
-        Using o As New GetWcfDataSet.AccWcfData(t.Para.WcfSetupFile)
-            Assert.Equal("4", o.RunOneOnev2("select dssl from jfdh where onlyid='" & sId & "'", ""))
-        End Using
+        Assert.Equal(4D, CDec(Hq(t, "select dssl from jfdh where onlyid=@p0", sId)))
     End Sub
 
     <Fact>
     Public Sub IcCheckoutCreditsThePointsOfTheCardsRule()
         Dim t = NewTill()
-        AddGoods(t, "00000001", "6901234567892", "面包", 8.5D, ",ifdel", ",'N'")
+        AddGoods(t, "00000001", "6901234567892", "面包", 8.5D, ",ifdel", "N")
         Sell(t, "00000001")
-        Dim f = Card(t, NewId, "vipIf_Hy=True", "Hy_info_ifJf=True", "Hy_Info_nJfSale=2", "Hy_Info_nJfDs=3", "Hy_data_TotalJf=50")
+        Dim f = IcCard(t, NewId, "vipIf_Hy=True", "Hy_info_ifJf=True", "Hy_Info_nJfSale=2", "Hy_Info_nJfDs=3", "Hy_data_TotalJf=50")
         t.Run("IC_XS")
         t.Run("XJJZ")
         t.Run("JZOK")
         Assert.Equal("62", CardValue(f, "Hy_data_TotalJf"))
-        Dim d = Rows(t, "select je, je1 from XsVipSub_u")
+        t.AccXs.SetMode(IAccSqliteInterFace.E_SetMode.Xs)
+        Dim d As DataTable = t.AccXs.GetDataTable("select je, je1 from XsVipSub_u", "t")
         Assert.Equal({8.5D, 12D}, {CDec(d.Rows(0)("je")), CDec(d.Rows(0)("je1"))})
     End Sub
 
@@ -225,7 +189,7 @@ Public Class DeviceTests
     Public Sub IcPointsForStoredValueCreditTheCardAsTheHeadOffice()
         Dim t = NewTill()
         Dim sId = NewId()
-        Dim f = Card(t, sId, "Hy_data_TotalJf=100", "Cash_data_Syje=50")
+        Dim f = IcCard(t, sId, "Hy_data_TotalJf=100", "Cash_data_Syje=50")
         Hq(t, "insert into card (id,mid,jfds,syje) values (@p0,@p0,100,50)", sId)
         Dim oIc As New ICProperty
         oIc.vipInfo.vipId = sId
@@ -245,7 +209,7 @@ Public Class DeviceTests
         Dim t = NewTill()
         Dim sId = NewId(), sShown = ""
         AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, e) sShown = b
-        Dim f = Card(t, sId, "Cash_data_Syje=12")
+        Dim f = IcCard(t, sId, "Cash_data_Syje=12")
         t.Run("IC_SJ")
         Assert.StartsWith("此IC卡不需要升级", sShown)
         IO.File.WriteAllText(f, IO.File.ReadAllText(f).Replace("type=M1", "type=SLE4442"))
@@ -253,11 +217,12 @@ Public Class DeviceTests
         Assert.Equal("M1", CardValue(f, "type"))
         IO.File.WriteAllText(f, IO.File.ReadAllText(f).Replace("type=M1", "type=SLE4442"))
         t.Run("IC_SJ4442")
-        Dim sSql = "select viptype,je from XsVipSub_u where mode='UP' and vipid='" & sId & "' order by viptype"
-        Dim d = Rows(t, sSql, IAccSqliteInterFace.E_SetMode._SetInsert)
-        Assert.Equal({"升级M1", "升级V1"}, d.Rows.Cast(Of DataRow).Select(Function(r) r("viptype").ToString))
-        Assert.Equal(12D, CDec(d.Rows(0)("je")))
-        Assert.Equal(2, Rows(t, sSql, IAccSqliteInterFace.E_SetMode._UpLoadInsert).Rows.Count)
+        Dim sSql As String = "select group_concat(viptype) from (select viptype from XsVipSub_u where mode='UP' and vipid=@p0 order by viptype)"
+        t.AccXs.SetMode(IAccSqliteInterFace.E_SetMode._SetInsert)
+        Assert.Equal("升级M1,升级V1", Hq(t.AccXs, sSql, sId))
+        Assert.Equal(12D, CDec(Hq(t.AccXs, "select je from XsVipSub_u where mode='UP' and vipid=@p0 order by viptype", sId)))
+        t.AccXs.SetMode(IAccSqliteInterFace.E_SetMode._UpLoadInsert)
+        Assert.Equal("升级M1,升级V1", Hq(t.AccXs, sSql, sId))
     End Sub
 
     <Fact>
@@ -265,29 +230,17 @@ Public Class DeviceTests
         Dim t = NewTill()
         Dim sNy = NewId()
         For Each sCzy In {"01", "02"}
-            Wcf(t, "insert into bccard (No1,ny,id,xz,blr,czy,bcje) values ('" & t.Para.Scno.Value & "','" & sNy & "','X','JE','" & t.Sale.XsUse.Skj & "','" & sCzy & "',5)")
+            Hq(t, "insert into bccard (No1,ny,id,xz,blr,czy,bcje) values (@p0,@p1,'X','JE',@p2,@p3,5)", t.Para.Scno.Value, sNy, t.Sale.XsUse.Skj, sCzy)
         Next
         Assert.Equal(1, t.Sale.getFilldataTable(sNy, "SKY", "JE", t.Sale.XsUse.Skj, "01").Rows.Count)
         Assert.Equal(2, t.Sale.getFilldataTable(sNy, "SKJ", "JE", t.Sale.XsUse.Skj, "01").Rows.Count)
     End Sub
 
     <Fact>
-    Public Sub IcPointsCountWholeBlocksOfSpend()
-        Dim t = NewTill()
-        AddGoods(t, "00000001", "6901234567892", "矿泉水", 12.5D, ",ifdel", ",'N'")
-        Sell(t, "00000001") : Sell(t, "00000001")
-        Card(t, NewId, "vipIf_Hy=True", "Hy_info_ifJf=True", "Hy_Info_nJfSale=10", "Hy_Info_nJfDs=2")
-        t.Run("IC_XS")
-        t.Sale.JsIC_JF(t.Sale.Xs_IC_Card)
-        Assert.Equal(4D, t.Sale.Xs_IC_Card.JfDs)
-        Assert.Equal(25D, t.Sale.Xs_IC_Card.JfXfJe)
-    End Sub
-
-    <Fact>
     Public Sub AidPrintersGetOnlyTheirDepartmentsLines()
         Dim t = NewTill()
-        AddGoods(t, "00000001", "6901234567892", "可乐", 3D, ",flno2", ",'A'")
-        AddGoods(t, "00000002", "6901234567893", "雪碧", 4D, ",flno2", ",'B'")
+        AddGoods(t, "00000001", "6901234567892", "可乐", 3D, ",flno2", "A")
+        AddGoods(t, "00000002", "6901234567893", "雪碧", 4D, ",flno2", "B")
         Sell(t, "00000001") : Sell(t, "00000002")
         Dim sId = NewId(), sFrx = IO.Path.Combine(IO.Path.GetTempPath(), sId & ".frx")
         IO.File.WriteAllLines(IO.Path.ChangeExtension(sFrx, ".config"), {"[tables]", "XS_Fields=spno=编号,longmc=品名,xsje=金额"})

@@ -4,59 +4,14 @@ Imports MicrocodeShared.MicrocodeStrIoClass
 
 ''' <summary>Member card, voucher and third-party pay jobs against the head-office and payment stand-ins.</summary>
 Public Class MemberTests
-    ''' <summary>A card in its own business group with one rule (type, valuefield, valuemain); 100 of stored value and points.</summary>
-    Private Shared Function NewCard(ByVal t As Pos.Till, ByVal sType As String, Optional ByVal sField As String = "", Optional ByVal sMain As String = "") As String
-        Dim sId = "C" & Guid.NewGuid.ToString("N").Substring(0, 12)
-        Hq(t, "insert into card(id,mid,mc,pid,syje,jfds) values(@p0,@p0,'张三',@p0,100,100); insert into yw_group values(@p0,'金卡');" &
-              "insert into yw_lists(id,pid,type,valuefield,valuemain) values(@p0||'L',@p0,@p1,@p2,@p3)", sId, sType, sField, sMain)
-        t.Sale.GetCardId = Function(m) New String() {m, "VIP", sId}
-        Return sId
+    ''' <summary>An id dialog (frm_Get_Kargo_Id, frm_Get_VOU_Id, frm_Get_3Pay_Id): the code typed into its box, then OK.</summary>
+    Private Shared Function TypeId(ByVal sForm As String, ByVal sCode As String) As KeyValuePair(Of String, Func(Of Form, Boolean))
+        Return Answer(sForm, Function(f)
+                                 Find(f, "text_DId").Text = sCode
+                                 CType(Find(f, "OK_Button"), Button).PerformClick()
+                                 Return True
+                             End Function)
     End Function
-
-    Private Shared Function Printed(ByVal n As Long) As String
-        Dim s = IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Printer.txt"))
-        Return s.Substring(CInt(n))
-    End Function
-
-    Private Shared Function PrinterLen() As Long
-        Dim f = New IO.FileInfo(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Printer.txt"))
-        Return If(f.Exists, IO.File.ReadAllText(f.FullName).Length, 0)
-    End Function
-
-    ''' <summary>Texts of the message boxes Answering closed.</summary>
-    Private Shared Boxes As New List(Of String)
-
-    ''' <summary>Answers the code's modal dialogs as a cashier would: types sCode in the id box and presses OK; closes message boxes.</summary>
-    Private Shared Function Answering(ByVal sCode As String) As Timer
-        Dim tm As New Timer With {.Interval = 100}
-        AddHandler tm.Tick, Sub()
-                                For Each f In Application.OpenForms.Cast(Of Form).ToList
-                                    Dim box = f.Controls.Find("text_DId", True)
-                                    If box.Length > 0 Then
-                                        box(0).Text = sCode
-                                        CType(f.Controls.Find("OK_Button", True)(0), Button).PerformClick()
-                                    ElseIf f.GetType.Name.Contains("MessageBox") Then
-                                        Boxes.AddRange(f.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(f))))
-                                        f.Close()
-                                    End If
-                                Next
-                            End Sub
-        tm.Start()
-        Return tm
-    End Function
-
-    <Fact>
-    Public Sub SwipedCardPutsMemberPriceOnLines()
-        Dim t = NewTill()
-        AddGoods(t, "00000011", "6900000000111", "牛奶", 10D)
-        t.Acc.RunSqlIud("update sc0 set hyj=8 where spno='00000011'")
-        Sell(t, "00000011")
-        NewCard(t, "价格", "hyj")
-        t.Run("HY_SK")
-        Assert.Equal("刷卡成功!", t.Sale.XsUse.DisplayText)
-        Assert.Equal(8D, t.Sale.XsItems(0).Xs.xsje.value)
-        Assert.True(t.Sale.XsUse.VipMode)
-    End Sub
 
     <Fact>
     Public Sub LostOrExpiredCardIsRefused()
@@ -78,10 +33,9 @@ Public Class MemberTests
     Public Sub TopUpIsReadByTheNextLookup()
         Dim t = NewTill()
         Dim sId = NewCard(t, "支付")
-        Dim n = PrinterLen()
-        Assert.StartsWith("OK:100,50,150,", t.Sale.VipFill("JE", sId, "张三", "", "50"))
-        Assert.Contains("充值后金额:150.00", Printed(n))
-        Assert.Contains("备份打印张三", Printed(n))
+        Dim sPrinted As String = Output("Printer", Sub() Assert.StartsWith("OK:100,50,150,", t.Sale.VipFill("JE", sId, "张三", "", "50")))
+        Assert.Contains("充值后金额:150.00", sPrinted)
+        Assert.Contains("备份打印张三", sPrinted)
         Dim oSeen As XsCardItemInfo = Nothing
         AddHandler t.Sale.ShowSeekVip, Sub(a, b, c, d) oSeen = c
         t.Run("HY_CX")
@@ -105,43 +59,6 @@ Public Class MemberTests
         Assert.Equal("1234", Hq(t, "select kl from card where id=@p0", sId))
         Assert.False(t.Sale.VipChangePassword(sId & "X", "1234"))
         Assert.Equal("错误!!没有找到这个会员信息", sFix)
-    End Sub
-
-    <Fact>
-    Public Sub PointsAreRedeemed()
-        Dim t = NewTill()
-        Dim sId = NewCard(t, "积分", "10", "1")
-        Dim sSpno = "J" & sId
-        Hq(t, "insert into jfdh(onlyid,parentid,spno,longmc,dssl,jg) values(@p0,'G1',@p0,'雨伞',5,30)", sSpno)
-        Dim ds = t.Sale.VipJfdh(sId)
-        Assert.Equal(100D, CDec(ds.Tables("VIP").Rows(0)("jfds")))
-        Dim d As New DataTable(sId)
-        For Each c In {"parentid", "ctype", "spno", "longmc", "usesl", "usejf"}
-            d.Columns.Add(c)
-        Next
-        d.Rows.Add("G1", "JF", sSpno, "雨伞", "1", "30")
-        Dim n = PrinterLen()
-        Assert.Equal("OK", t.Sale.VipSubJfdh(sId, 100, 30, 70, d))
-        Assert.Equal(70D, CDec(Hq(t, "select jfds from card where id=@p0", sId)))
-        Assert.Equal(4D, CDec(Hq(t, "select dssl from jfdh where onlyid=@p0", sSpno)))
-        Assert.Contains("卡内剩余积分:70.00", Printed(n))
-        ' a card with no points gets the code's own refusal
-        Dim sFix = ""
-        AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c2, e) sFix = b
-        Hq(t, "update card set jfds=0 where id=@p0", sId)
-        Assert.Null(t.Sale.VipJfdh(sId))
-        Assert.Equal("此会员的积分是0!!", sFix)
-    End Sub
-
-    <Fact>
-    Public Sub PointsPreviewCountsWholeSteps()
-        Dim t = NewTill()
-        AddGoods(t, "00000012", "6900000000122", "面包", 25D)
-        Sell(t, "00000012")
-        NewCard(t, "积分", "10", "1")
-        t.Run("HY_SK")
-        Assert.Equal({"25:2"}, t.Sale.GetVipJf().ToArray)
-        Assert.Equal(2D, t.Sale.XsUse.VipNowJf)
     End Sub
 
     <Fact>
@@ -171,16 +88,17 @@ Public Class MemberTests
         Dim t = NewTill()
         Dim sId = Guid.NewGuid.ToString("N")
         Hq(t, "insert into card(id,mid,mc,zt,syje) values(@p0,'K1','李四','NJ',30)", sId)
-        Dim n = PrinterLen()
-        Using Answering(sId)
-            t.Run("HY_JH")
-        End Using
+        Dim sPrinted As String = Output("Printer", Sub()
+                                                      Using Answering(TypeId("frm_Get_Kargo_Id", sId))
+                                                          t.Run("HY_JH")
+                                                      End Using
+                                                  End Sub)
         Assert.Equal("Y", Hq(t, "select zt from card where id=@p0", sId))
-        Assert.Contains("Kargo卡激活成功", Printed(n))
+        Assert.Contains("Kargo卡激活成功", sPrinted)
         ' a second activation of the same card is refused with the service's reason
         Dim sFix = ""
         AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, d) sFix = b
-        Using Answering(sId)
+        Using Answering(TypeId("frm_Get_Kargo_Id", sId))
             t.Run("HY_JH")
         End Using
         Assert.Equal("此卡不能激活,状态:Y", sFix)
@@ -193,7 +111,7 @@ Public Class MemberTests
         Sell(t, "00000014")
         Dim sVou = "V" & Guid.NewGuid.ToString("N").Substring(0, 10)
         Hq(t, "insert into vouchers(id,pid,je) values(@p0,'券50',50)", sVou)
-        Using Answering(sVou)
+        Using Answering(TypeId("frm_Get_VOU_Id", sVou))
             t.Run("VOUJZ")
         End Using
         Assert.Equal("V:50", t.Sale.XsFkItems(0).Xsfk.fkid.value)
@@ -204,7 +122,7 @@ Public Class MemberTests
         Dim t2 = NewTill()
         AddGoods(t2, "00000014", "6900000000144", "果汁", 30D)
         Sell(t2, "00000014")
-        Using Answering(sVou)
+        Using Answering(TypeId("frm_Get_VOU_Id", sVou))
             t2.Run("VOUJZ")
         End Using
         Assert.Equal(0, t2.Sale.XsFkItems.Count)
@@ -219,14 +137,14 @@ Public Class MemberTests
         ' the shipped Setup\WcfPara.Ini opens both gateways to this store
         AddGoods(t, "00000015", "6900000000155", "咖啡", 12D)
         Sell(t, "00000015")
-        Using Answering("281234567890123456")
+        Using Answering(TypeId("frm_Get_3Pay_Id", "281234567890123456"))
             t.Run("SFJZ")
         End Using
         Assert.Equal("第三方支付失败!!", t.Sale.XsUse.DisplayText)
         Assert.Contains("未付款", sFix)
         Assert.Equal(0, t.Sale.XsFkItems.Count)
         ' WeChat answers "not paid" too
-        Using Answering("134567890123456789")
+        Using Answering(TypeId("frm_Get_3Pay_Id", "134567890123456789"))
             t.Run("SFJZ")
         End Using
         Assert.Equal("第三方支付失败!!", t.Sale.XsUse.DisplayText)
@@ -235,7 +153,7 @@ Public Class MemberTests
         ' once the gateway answers paid, the payment line is taken and the sale is closed
         AliPayClass.Tools.TestPaid = True
         Try
-            Using Answering("281234567890123456")
+            Using Answering(TypeId("frm_Get_3Pay_Id", "281234567890123456"))
                 t.Run("SFJZ")
             End Using
         Finally

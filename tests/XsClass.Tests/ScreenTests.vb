@@ -14,12 +14,7 @@ Public Class ScreenTests
 
     ''' <summary>The main window over fresh stores, shown, with A (10.00), B (6.00) and C (4.00).</summary>
     Private Function NewForm() As Pos.MainForm
-        Dim sBase = IO.Path.Combine(IO.Path.GetTempPath(), "PosTest_" & Guid.NewGuid.ToString("N"))
-        IO.Directory.CreateDirectory(IO.Path.Combine(sBase, "Setup"))
-        For Each s In IO.Directory.GetFiles(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Setup"))
-            IO.File.Copy(s, IO.Path.Combine(sBase, "Setup", IO.Path.GetFileName(s)))
-        Next
-        Dim f As New Pos.MainForm(sBase)
+        Dim f As New Pos.MainForm(NewFolder())
         Forms.Add(f)
         f.Show()
         Application.DoEvents()
@@ -29,58 +24,11 @@ Public Class ScreenTests
         Return f
     End Function
 
-    ''' <summary>Types the text into the input box and presses the key.</summary>
-    Private Shared Sub Key(f As Pos.MainForm, sId As String, Optional sText As String = "")
-        f.TextInput.Text = sText
-        f.RunKey(sId)
-    End Sub
-
-    ''' <summary>Calls a protected member of a control (its key or mouse handling) as Windows would.</summary>
-    Private Shared Function Raise(o As Object, sName As String, ParamArray a() As Object) As Object
-        Return o.GetType.GetMethod(sName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(o, a)
-    End Function
-
     Private Shared Sub Press(f As Form, ParamArray k() As Keys)
         For Each x In k
             Raise(f, "ProcessCmdKey", New Message, x)
         Next
     End Sub
-
-    Private Shared Function Find(f As Control, sName As String) As Control
-        Return f.Controls.Find(sName, True)(0)
-    End Function
-
-    ''' <summary>Texts of the message boxes answered.</summary>
-    Private Shared Boxes As New List(Of String)
-
-    ''' <summary>Answers each dialog named in the map once its answer returns True (after the key it runs);
-    ''' message boxes are answered with their first button (Yes/OK) and their texts kept.</summary>
-    Private Shared Function Answering(ParamArray a() As KeyValuePair(Of String, Func(Of Form, Boolean))) As Timer
-        Dim tm As New Timer With {.Interval = 150}
-        Dim done As New HashSet(Of Form)
-        AddHandler tm.Tick, Sub()
-                                For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible AndAlso Not done.Contains(x)).ToList
-                                    If f.GetType.Name.Contains("MessageBox") Then
-                                        done.Add(f)
-                                        Boxes.AddRange(f.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(f))))
-                                        Dim oYes = f.Controls.OfType(Of Button).FirstOrDefault ' Yes or OK comes first
-                                        f.BeginInvoke(Sub() If oYes IsNot Nothing Then oYes.PerformClick() Else f.Close())
-                                    Else
-                                        Dim p = a.FirstOrDefault(Function(x) x.Key = f.GetType.Name)
-                                        If p.Value IsNot Nothing Then
-                                            done.Add(f)
-                                            f.BeginInvoke(Sub() If Not p.Value(f) Then done.Remove(f))
-                                        End If
-                                    End If
-                                Next
-                            End Sub
-        tm.Start()
-        Return tm
-    End Function
-
-    Private Shared Function Answer(sForm As String, fn As Func(Of Form, Boolean)) As KeyValuePair(Of String, Func(Of Form, Boolean))
-        Return New KeyValuePair(Of String, Func(Of Form, Boolean))(sForm, fn)
-    End Function
 
     ''' <summary>frmScanVip: the card id typed into its box, then Enter.</summary>
     Private Shared Function Scan(sId As String) As KeyValuePair(Of String, Func(Of Form, Boolean))
@@ -97,14 +45,6 @@ Public Class ScreenTests
                                  Press(f, k.Concat({Keys.Enter}).ToArray)
                                  Return True
                              End Function)
-    End Function
-
-    ''' <summary>A card in its own business group with one rule; 100 points.</summary>
-    Private Shared Function NewCard(t As Pos.Till, sType As String, sField As String, sMain As String) As String
-        Dim sId = "C" & Guid.NewGuid.ToString("N").Substring(0, 12)
-        Hq(t, "insert into card(id,mid,mc,pid,jfds) values(@p0,@p0,'张三',@p0,100); insert into yw_group values(@p0,'金卡');" &
-              "insert into yw_lists(id,pid,type,valuefield,valuemain) values(@p0||'L',@p0,@p1,@p2,@p3)", sId, sType, sField, sMain)
-        Return sId
     End Function
 
     Private Shared Function Lines(f As Pos.MainForm) As String
@@ -136,20 +76,15 @@ Public Class ScreenTests
     <Fact>
     Public Sub ScannedCardGivesMemberPrice()
         Dim f = NewForm()
-        f.oTill.Acc.RunSqlIud("update sc0 set hyj=8 where spno='" & A & "'")
+        Hq(f.oTill.Acc, "update sc0 set hyj=8 where spno=@p0", A)
         Key(f, "XS", A)
         Dim sId = NewCard(f.oTill, "价格", "hyj", "")
         Using Answering(Scan(sId))
             Key(f, "HY_SK")
         End Using
         Assert.Equal("刷卡成功!", f.oXsUse.DisplayText)
+        Assert.True(f.oXsUse.VipMode)
         Assert.Equal(A & ":8", Lines(f))
-    End Sub
-
-    Private Shared Sub Rule(f As Pos.MainForm, sId As String, sMode As String, sSpz0 As String, nDj As Decimal, sSpz1 As String, nSelect As Integer)
-        f.oTill.Acc.RunSqlIud("insert into cst0 (id,subject,cxmode,no1,ny1,ny2,time1,time2,spz,isonce,cxsl,je,dj,selectrow,selectspz) values " &
-                              "('" & sId & "','t','" & sMode & "','ALL','2000-01-01','2099-12-31','00:00:00','23:59:59','" & sSpz0 & "','N',0,0," & nDj & ",1,1)")
-        If sSpz1 <> "" Then f.oTill.Acc.RunSqlIud("insert into cst1 (id,typename,spz,isonce,ifmustselect,other1,cxsl,je,selectnum) values ('" & sId & "','','" & sSpz1 & "','N','N','',0,0," & nSelect & ")")
     End Sub
 
     ''' <summary>A gift of one of two items is chosen in SelectZs (the last, C); two promotions for one
@@ -157,14 +92,14 @@ Public Class ScreenTests
     <Fact>
     Public Sub PromotionChoicesAreAnsweredInTheirDialogs()
         Dim f = NewForm()
-        Rule(f, "C1", "赠送", "1*" & A, 0, B & "," & C, 1)
+        Rule(f.oTill, "C1", "赠送", "1*" & A, 0, 0, B & "," & C, 0)
         Using Answering(Pick("SelectZs", Keys.Add))
             Key(f, "XS", A)
         End Using
         Assert.Equal(A & ":10," & C & ":0", Lines(f))
         Dim g = NewForm()
-        Rule(g, "C1", "本身降价", B, 5, "", 0)
-        Rule(g, "C2", "本身降价", B, 4, "", 0)
+        Rule(g.oTill, "C1", "本身降价", B, 0, 5, "", 0)
+        Rule(g.oTill, "C2", "本身降价", B, 0, 4, "", 0)
         Using Answering(Pick("SelectCx", Keys.Right))
             Key(g, "XS", B)
         End Using
@@ -175,13 +110,7 @@ Public Class ScreenTests
     <Fact>
     Public Sub WholeOrderGiftIsChosenAtSubtotal()
         Dim f = NewForm()
-        Dim t = f.oTill
-        t.Acc.RunSqlIud("insert into csta0 (id,subject,cxmode,no1,ny1,ny2,time1,time2,spz,tjtype,tabletype,repeat,guid,je,dj,selectrow) values " &
-                        "('G1','t','ALL','ALL','2000-01-01','2099-12-31','00:00:00','23:59:59','ALL','数量','','Y','a1b2',2,0,1)")
-        For Each r In {"'1*" & A & "',0", "'1*" & B & "',1"}
-            t.Acc.RunSqlIud("insert into csta1 (id,typename,idsp,lw,spz,isonce,ifmustselect,other1,je,selectnum) values ('G1','赠送:赠送','ALL',''," & r.Split(","c)(0) & ",'N','N',''," & r.Split(","c)(1) & ",1)")
-        Next
-        f.oSale.GlobalSale.SetDataTableV2(t.Acc.GetDataTable("select * from csta0", "csta0"), t.Acc.GetDataTable("select * from csta1", "csta1"))
+        GlobalRule(f.oTill, "数量", 2, "赠送:赠送,1*" & A & ",0", "赠送:赠送,1*" & B & ",1")
         Key(f, "XS", A)
         Key(f, "XS", A)
         Using Answering(Pick("SelectGlobalZs", Keys.Add))
@@ -190,7 +119,7 @@ Public Class ScreenTests
         Assert.Equal(A & ":10," & A & ":10," & B & ":1", Lines(f))
     End Sub
 
-    ''' <summary>HY_DH: the card is scanned, one unit of the catalogue item is added (+) and submitted (Y, confirmed).</summary>
+    ''' <summary>HY_DH: the card is scanned, one unit of the catalogue item is added (+) and submitted (Y, confirmed); the slip is printed.</summary>
     <Fact>
     Public Sub PointsRedeemedInTheRedemptionDialog()
         Dim f = NewForm()
@@ -203,9 +132,12 @@ Public Class ScreenTests
                                         Press(d, Keys.Add, Keys.Y)
                                         Return True
                                     End Function)
-        Using Answering(Scan(sId), dh)
-            Key(f, "HY_DH")
-        End Using
+        Dim sPrinted As String = Output("Printer", Sub()
+                                                      Using Answering(Scan(sId), dh)
+                                                          Key(f, "HY_DH")
+                                                      End Using
+                                                  End Sub)
+        Assert.Contains("卡内剩余积分:70.00", sPrinted)
         Assert.Equal(70D, CDec(Hq(f.oTill, "select jfds from card where id=@p0", sId)))
         Assert.Equal(4D, CDec(Hq(f.oTill, "select dssl from jfdh where onlyid=@p0", sSpno)))
         Assert.Contains("★兑换成功★", Boxes)
@@ -339,23 +271,13 @@ Public Class ScreenTests
         Assert.Equal(C & ",套换,3", oRow("spno") & "," & oRow("bz") & "," & CDec(oRow("xsje")))
     End Sub
 
-    ''' <summary>Turns IC cards on (a port of this test's own) and puts a card with these key=value lines in the reader.</summary>
-    Private Shared Function IcCard(f As Pos.MainForm, ParamArray sKv() As String) As String
-        Dim p = f.oTill.Para
-        Dim sId = "I" & Guid.NewGuid.ToString("N").Substring(0, 10)
-        p.ICCardType.Value = "M1"
-        p.ICCardPort.Value = "COM" & (1000 + (Guid.NewGuid.GetHashCode And &HFFFFF))
-        IO.File.WriteAllLines(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ICCard_" & p.ICCardPort.Value & ".txt"),
-                              {"type=M1", "company=" & p.ICCardQyId.Value, "vipId=" & sId, "vipMid=" & sId, "vipMc=王"}.Concat(sKv))
-        Return sId
-    End Function
-
     ''' <summary>IC_XS reads the card onto the sale; the card it hands over is shown on the message line.</summary>
     <Fact>
     Public Sub IcCardOnTheSaleIsShown()
         Dim f = NewForm()
         Key(f, "XS", A)
-        Dim sId = IcCard(f, "vipIf_Hy=True")
+        Dim sId As String = NewId()
+        IcCard(f.oTill, sId, "vipIf_Hy=True")
         Key(f, "IC_XS")
         Assert.Equal("IC卡:" & sId & " 王", f.LabDisplay.Text)
     End Sub
@@ -368,13 +290,11 @@ Public Class ScreenTests
         f.oTill.AccXs.RunSqlIud("drop table xs")
         Key(f, "XS", A)
         Key(f, "XJJZ", "10")
-        Dim sFile = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Printer.txt")
-        Dim sId = "", sPrinted = ""
+        Dim sId As String = ""
+        Dim sPrinted As String = ""
         Dim er = Answer("JzError", Function(d)
                                       sId = Find(d, "textVipOnlyid").Text
-                                      Dim n = IO.File.ReadAllText(sFile).Length
-                                      CType(Find(d, "buttPrint"), Button).PerformClick()
-                                      sPrinted = IO.File.ReadAllText(sFile).Substring(n)
+                                      sPrinted = Output("Printer", Sub() CType(Find(d, "buttPrint"), Button).PerformClick())
                                       d.Close()
                                       Return True
                                   End Function)
@@ -389,7 +309,8 @@ Public Class ScreenTests
     <Fact>
     Public Sub IcTopUpKeepsTheEngineMessage()
         Dim f = NewForm()
-        Dim sId = IcCard(f, "vipIf_Cash=True", "Cash_data_Syje=50")
+        Dim sId As String = NewId()
+        IcCard(f.oTill, sId, "vipIf_Cash=True", "Cash_data_Syje=50")
         Dim fill = {Answer("frmSeekICVip", Function(d)
                                                Raise(d, "OnKeyDown", New KeyEventArgs(Keys.F1))
                                                Return True
