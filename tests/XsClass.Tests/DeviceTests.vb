@@ -36,20 +36,18 @@ Public Class DeviceTests
     Public Sub DrawerOpensByKeyUnlessOnlyAtCheckout()
         Dim t = NewTill()
         Assert.Contains("OPEN DRAWER", Output("Drawer", Sub() t.Run("QT_OPENBOX")))
-        Dim sShown = ""
-        AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, e) sShown = b
+        Dim oFix As List(Of String) = Fix(t)
         t.Para.MustJzOpenBox.Value = "Y"
         Assert.Equal("", Output("Drawer", Sub() Assert.Equal("NO", t.Sale.OpenBox(True))))
-        Assert.Equal("系统设置为【只能结账时开钱箱】!!", sShown)
+        Assert.Equal("系统设置为【只能结账时开钱箱】!!", oFix.Last)
     End Sub
 
     <Fact>
     Public Sub IcSaleGivesMemberPrice()
         Dim t = SaleOf(10D, 8D)
-        Dim sShown = ""
-        AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, e) sShown = b
+        Dim oFix As List(Of String) = Fix(t)
         t.Run("IC_XS")
-        Assert.Equal("没有启用IC不能使用【IC卡结账】功能", sShown)
+        Assert.Equal("没有启用IC不能使用【IC卡结账】功能", oFix.Last)
         IcCard(t, NewId, "vipIf_Hy=True", "Hy_Info_ifHyj=True")
         t.Run("IC_XS")
         Assert.NotNull(t.Sale.Xs_IC_Card)
@@ -148,12 +146,12 @@ Public Class DeviceTests
     <Fact>
     Public Sub IcPointsRedemptionDebitsCardAndServer()
         Dim t = NewTill()
-        Dim sId = NewId(), sShown = ""
-        AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, e) sShown = b
+        Dim sId = NewId()
+        Dim oFix As List(Of String) = Fix(t)
         Dim oIc As ICProperty = Nothing
         IcCard(t, sId, "Hy_data_TotalJf=100")
         Assert.Null(t.Sale.VipJfdh_IC("", oIc))
-        Assert.Equal("没有积分功能不允许兑换", sShown)
+        Assert.Equal("没有积分功能不允许兑换", oFix.Last)
         Dim f = IcCard(t, sId, "Hy_info_ifJf=True", "Hy_data_TotalJf=100")
         Hq(t, "insert into card (id,mid,jfds) values (@p0,@p0,10); insert into jfdh (onlyid,parentid,spno,longmc,dssl) values (@p0,'P',@p0,'杯子',5)", sId)
         Dim ds = t.Sale.VipJfdh_IC("", oIc)
@@ -207,11 +205,11 @@ Public Class DeviceTests
     <Fact>
     Public Sub IcUpgradeRewritesCardAndRecordsIt()
         Dim t = NewTill()
-        Dim sId = NewId(), sShown = ""
-        AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, e) sShown = b
+        Dim sId = NewId()
+        Dim oFix As List(Of String) = Fix(t)
         Dim f = IcCard(t, sId, "Cash_data_Syje=12")
         t.Run("IC_SJ")
-        Assert.StartsWith("此IC卡不需要升级", sShown)
+        Assert.StartsWith("此IC卡不需要升级", oFix.Last)
         IO.File.WriteAllText(f, IO.File.ReadAllText(f).Replace("type=M1", "type=SLE4442"))
         t.Run("IC_SJ")
         Assert.Equal("M1", CardValue(f, "type"))

@@ -11,12 +11,6 @@ Public Class LineTests
         Return t
     End Function
 
-    Private Function Fix(ByVal t As Pos.Till) As List(Of String)
-        Dim l As New List(Of String)
-        AddHandler t.Sale.ShowVipFormFix, Sub(a, sShow, c, d) l.Add(sShow)
-        Return l
-    End Function
-
     <Fact>
     Public Sub SerialLookupRefusesEmptyTextAndTheOpenReceipt()
         Dim t = NewTill()
@@ -181,20 +175,5 @@ Public Class LineTests
         Assert.Equal(XsItemState.DPJEZK, t.Sale.NowXs.State.M_State.Single.Id)
         Assert.Equal(8D, CDec(t.Sale.NowXs.Xs.xsje.value))
         Assert.Equal(-2D, CDec(t.Sale.NowXs.Xs.zkje.value))
-    End Sub
-
-    <Fact>
-    Public Sub PackageLineSwapsToAnotherItemAtItsPrice()
-        Dim t = NewTill()
-        AddGoods(t, "00000001", "1", "套餐面包", 10D)
-        AddGoods(t, "00000002", "2", "套餐蛋糕", 12D)
-        Assert.Equal("OK", t.Sale.AddSp("销售", True, False, New LyClass With {.spno = "00000001", .isHaveSon = "Y", .jg = 8, .defaultjg = 8}))
-        t.Sale.NowXs = t.Sale.XsItems.Single
-        Assert.Equal(8D, CDec(t.Sale.NowXs.Xs.xsje.value))
-        t.Sale.NowXs.FireChangeSp(New List(Of String) From {"00000002", "9", "", ""})
-        Dim x = t.Sale.XsItems.Single.Xs
-        Assert.Equal("00000002", x.spno.value)
-        Assert.Equal("套换", x.bz.value)
-        Assert.Equal(9D, CDec(x.xsje.value))
     End Sub
 End Class

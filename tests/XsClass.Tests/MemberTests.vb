@@ -16,8 +16,7 @@ Public Class MemberTests
     <Fact>
     Public Sub LostOrExpiredCardIsRefused()
         Dim t = NewTill()
-        Dim sFix = ""
-        AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, d) sFix = b
+        Dim oFix As List(Of String) = Fix(t)
         Dim sId = NewCard(t, "价格", "hyj")
         Hq(t, "update card set zt='GS' where id=@p0", sId)
         t.Run("HY_SK")
@@ -25,7 +24,7 @@ Public Class MemberTests
         Hq(t, "update card set zt='Y',yxq='2000-01-01' where id=@p0", sId)
         t.Run("HY_SK")
         Assert.Equal("此会员信息已经[过期]", t.Sale.XsUse.DisplayText)
-        Assert.Equal("此会员信息已经[过期]!!!", sFix)
+        Assert.Equal("此会员信息已经[过期]!!!", oFix.Last)
         Assert.Equal(0, t.Sale.SaleCardItems.Count)
     End Sub
 
@@ -52,20 +51,18 @@ Public Class MemberTests
     <Fact>
     Public Sub PasswordChangeReachesTheCard()
         Dim t = NewTill()
-        Dim sFix = ""
-        AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, d) sFix = b
+        Dim oFix As List(Of String) = Fix(t)
         Dim sId = NewCard(t, "支付")
         Assert.True(t.Sale.VipChangePassword(sId, "1234"))
         Assert.Equal("1234", Hq(t, "select kl from card where id=@p0", sId))
         Assert.False(t.Sale.VipChangePassword(sId & "X", "1234"))
-        Assert.Equal("错误!!没有找到这个会员信息", sFix)
+        Assert.Equal("错误!!没有找到这个会员信息", oFix.Last)
     End Sub
 
     <Fact>
     Public Sub MemberPaysFromStoredValueWithItsPassword()
         Dim t = NewTill()
-        Dim sFix = ""
-        AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, d) sFix &= b & "|"
+        Dim oFix As List(Of String) = Fix(t)
         AddGoods(t, "00000013", "6900000000133", "饼干", 10D)
         Sell(t, "00000013")
         Dim sId = NewCard(t, "支付")
@@ -76,7 +73,7 @@ Public Class MemberTests
         Assert.Equal(10D, t.Sale.XsFkItems(0).Xsfk.fkje.value)
         t.Sale.GetPassword = Function(s) "0000"
         t.Run("JZOK")
-        Assert.StartsWith("【消费密码】输入【错误】!!|", sFix)
+        Assert.Equal("【消费密码】输入【错误】!!", oFix(0))
         Assert.Equal(100D, CDec(Hq(t, "select syje from card where id=@p0", sId)))
         t.Sale.GetPassword = Function(s) "1234"
         t.Run("JZOK")
@@ -96,12 +93,11 @@ Public Class MemberTests
         Assert.Equal("Y", Hq(t, "select zt from card where id=@p0", sId))
         Assert.Contains("Kargo卡激活成功", sPrinted)
         ' a second activation of the same card is refused with the service's reason
-        Dim sFix = ""
-        AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, d) sFix = b
+        Dim oFix As List(Of String) = Fix(t)
         Using Answering(TypeId("frm_Get_Kargo_Id", sId))
             t.Run("HY_JH")
         End Using
-        Assert.Equal("此卡不能激活,状态:Y", sFix)
+        Assert.Equal("此卡不能激活,状态:Y", oFix.Last)
     End Sub
 
     <Fact>
@@ -132,8 +128,7 @@ Public Class MemberTests
     <Fact>
     Public Sub UnpaidThirdPartyPayAddsNoPayment()
         Dim t = NewTill()
-        Dim sFix = ""
-        AddHandler t.Sale.ShowVipFormFix, Sub(a, b, c, d) sFix = b
+        Dim oFix As List(Of String) = Fix(t)
         ' the shipped Setup\WcfPara.Ini opens both gateways to this store
         AddGoods(t, "00000015", "6900000000155", "咖啡", 12D)
         Sell(t, "00000015")
@@ -141,7 +136,7 @@ Public Class MemberTests
             t.Run("SFJZ")
         End Using
         Assert.Equal("第三方支付失败!!", t.Sale.XsUse.DisplayText)
-        Assert.Contains("未付款", sFix)
+        Assert.Contains("未付款", oFix.Last)
         Assert.Equal(0, t.Sale.XsFkItems.Count)
         ' WeChat answers "not paid" too
         Using Answering(TypeId("frm_Get_3Pay_Id", "134567890123456789"))

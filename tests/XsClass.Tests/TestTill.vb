@@ -189,4 +189,10 @@ Public Module TestTill
         Return New KeyValuePair(Of String, Func(Of Form, Boolean))(sForm, fn)
     End Function
 
+    ''' <summary>The texts the sale shows in its message box (ShowVipFormFix), in order.</summary>
+    Public Function Fix(ByVal t As Pos.Till) As List(Of String)
+        Dim l As New List(Of String)
+        AddHandler t.Sale.ShowVipFormFix, Sub(a, sShow, c, d) l.Add(sShow)
+        Return l
+    End Function
 End Module
