@@ -224,12 +224,11 @@ Partial Public Class MainForm
     ''' last line and payment are the current ones, as for an added line.</summary>
     Private Sub oSale_LoadXsItemAll(ByVal sMode As String) Handles oSale.ELoadXsItemAll
         For Each oXsItem As XsItemInfo In oSale.XsItems
-            oXsItem.Index = oSale.XsItems.IndexOf(oXsItem)
-            oSale.NowXs = oXsItem
+            oTill.FollowAdd(oXsItem)
             oSale_XsItemAdded(oXsItem)
         Next
         For Each oXsFkItem As XsfkItemInfo In oSale.XsFkItems
-            oSale.NowXsfk = oXsFkItem
+            oTill.FollowFkAdd(oXsFkItem)
             oSale_XsFkItemAdded(oXsFkItem)
         Next
         oView.LoadAllXjzk(oSale.XjZkItems, "SALE")
@@ -283,13 +282,7 @@ Partial Public Class MainForm
         oView.ShowXx = sShow
     End Sub
 
-    ''' <summary>The clicked row (the row of the list holding the control clicked) is chosen before the list chooses it.</summary>
     Private Sub oView_ItemClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles oView.ItemClick
-        Dim oRow As Control = sender
-        Do Until TypeOf oRow Is GroupTools.iGroupItem AndAlso oRow.Parent Is oView.ISaleI
-            oRow = oRow.Parent
-        Loop
-        oView.SelectItem(oRow)
         SelectNow()
     End Sub
 

@@ -60,12 +60,12 @@ Public Class Till
         Sale.WriteCount(1)
     End Sub
 
-    Private Sub FollowAdd(ByVal oXsItem As XsItemInfo)
+    Friend Sub FollowAdd(ByVal oXsItem As XsItemInfo)
         Sale.NowXs = oXsItem
         oXsItem.Index = Sale.XsItems.IndexOf(oXsItem)
     End Sub
 
-    Private Sub FollowFkAdd(ByVal oXsFkItem As XsfkItemInfo)
+    Friend Sub FollowFkAdd(ByVal oXsFkItem As XsfkItemInfo)
         Sale.NowXsfk = oXsFkItem
     End Sub
 

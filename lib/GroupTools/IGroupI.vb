@@ -190,14 +190,12 @@ Public Class IGroupI
     Private Sub Attach(ByVal oItem As iGroupItem)
         oItem.MeParent = Me
         oItem.NaturalWidth = oItem.Width
-        AddHandler oItem.ItemClick, AddressOf RowClick
         AddHandler oItem.SizeChanged, AddressOf RowSizeChanged
         Controls.Add(oItem)
         oItem.SetIndex(_Items.IndexOf(oItem))
         ReLayout()
     End Sub
     Private Sub Detach(ByVal oItem As iGroupItem, ByVal nIndex As Integer)
-        RemoveHandler oItem.ItemClick, AddressOf RowClick
         RemoveHandler oItem.SizeChanged, AddressOf RowSizeChanged
         If oItem Is _Sel Then
             If _Items.Count = 0 Then
@@ -212,12 +210,9 @@ Public Class IGroupI
         Controls.Remove(oItem)
         ReLayout()
     End Sub
-    Private Sub RowClick(ByVal sender As Object, ByVal index As Integer, ByVal e As MouseEventArgs)
-        Dim oRow As Control = TryCast(sender, Control)
-        While oRow IsNot Nothing AndAlso Not (TypeOf oRow Is iGroupItem AndAlso oRow.Parent Is Me)
-            oRow = oRow.Parent
-        End While
-        If AllowSelected AndAlso oRow IsNot Nothing AndAlso oRow IsNot _Sel Then SelectItem = CType(oRow, iGroupItem)
+    ''' <summary>A click on a row (or a control in it) chooses the row, before the row raises ItemClick.</summary>
+    Friend Sub RowClick(ByVal oRow As iGroupItem)
+        If AllowSelected AndAlso oRow IsNot _Sel Then SelectItem = oRow
     End Sub
     Private Sub RowSizeChanged(ByVal sender As Object, ByVal e As EventArgs)
         ReLayout()

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Base of every row shown in an IGroupI. A click on the row or on any control inside it (also
 ''' controls added later, e.g. the rows of a nested IGroupI) raises ItemClick with that control as
-''' sender.
+''' sender, once the owning list has chosen the row.
 ''' </summary>
 Public Class iGroupItem
     Inherits UserControl
@@ -43,6 +43,7 @@ Public Class iGroupItem
         Hook(e.Control)
     End Sub
     Private Sub ChildClick(ByVal sender As Object, ByVal e As MouseEventArgs)
+        If MeParent IsNot Nothing Then MeParent.RowClick(Me)
         RaiseEvent ItemClick(sender, CInt(Index), e)
     End Sub
     Private Sub ChildDoubleClick(ByVal sender As Object, ByVal e As MouseEventArgs)
@@ -50,6 +51,7 @@ Public Class iGroupItem
     End Sub
     Protected Overrides Sub OnMouseClick(ByVal e As MouseEventArgs)
         MyBase.OnMouseClick(e)
+        If MeParent IsNot Nothing Then MeParent.RowClick(Me)
         RaiseEvent ItemClick(Me, CInt(Index), e)
     End Sub
     Protected Overrides Sub OnMouseDoubleClick(ByVal e As MouseEventArgs)
