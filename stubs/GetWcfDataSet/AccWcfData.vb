@@ -162,7 +162,7 @@ Public Class AccWcfData
         dSet.Tables.Add(Tab("VIP_LW_LISTS", "select pid,field,type,value1 from vip_lw_lists where pid in (select id from yw_lists where pid=@p0)", sPid))
         dSet.Tables.Add(Tab("VIP_XZ_LISTS", "select pid,field,type,value1 from vip_xz_lists where pid in (select id from yw_lists where pid=@p0)", sPid))
         dSet.Tables.Add(Tab("SPGROUPMX", "select id,parentid,spno,ishaveson,jg from spgroupmx where parentid in (select valuemain from yw_lists where pid=@p0)", sPid))
-        dSet.Tables.Add(Tab("SPGROUPMX2", "select pid,spno,bz,longmc,jg from spgroupmx2 where pid in (select s.id from spgroupmx s, yw_lists y where s.parentid=y.valuemain and y.pid=@p0)", sPid))
+        dSet.Tables.Add(Tab("SPGROUPMX2", "select pid,spno,bz,longmc,jg,lsj from spgroupmx2 where pid in (select s.id from spgroupmx s, yw_lists y where s.parentid=y.valuemain and y.pid=@p0)", sPid))
         Return Zip(dSet)
     End Function
 

@@ -8,7 +8,7 @@ create table yw_lists (id text primary key, pid text, type text default '', valu
 create table vip_lw_lists (pid text, field text, type text default '', value1 text default '');
 create table vip_xz_lists (pid text, field text, type text default '', value1 text default '');
 create table spgroupmx (id text, parentid text, spno text, ishaveson text default 'N', jg decimal default 0);
-create table spgroupmx2 (pid text, spno text, bz text default '', longmc text default '', jg decimal default 0);
+create table spgroupmx2 (pid text, spno text, bz text default '', longmc text default '', jg decimal default 0, lsj decimal default 0);
 create table vip_pq_lists (id text primary key, pid text, zt text default 'Y');
 create table jfdh (onlyid text primary key, parentid text default '', spno text, longmc text default '', lsj decimal default 0, dssl decimal default 0,
   jg decimal default 0, otherje2 decimal default 0, other2 text default '', RowIndex text default '00--00');

@@ -246,14 +246,15 @@ Public Class ScreenTests
     End Function
 
     ''' <summary>A card's package puts a swappable 1套 line of A; a click on its index opens SelectTC, and the
-    ''' item chosen there (C at 3.00) takes the line on the screen and, after checkout, in sales.db.</summary>
+    ''' item chosen there (C at 12.00, dearer than the package's 8, so its lsj is read) takes the line on the
+    ''' screen and, after checkout, in sales.db.</summary>
     <Fact>
     Public Sub PackageLineIsSwappedByAClickOnItsIndex()
         Dim f As Pos.MainForm = NewForm()
         Dim sId As String = NewCard(f.oTill, "套餐", "", "")
         Hq(f.oTill, "update card set sycs=1 where id=@p0; update yw_lists set valuemain=@p0 where pid=@p0;" &
                     "insert into spgroupmx(id,parentid,spno,ishaveson,jg) values(@p0||'M',@p0,@p1,'Y',8);" &
-                    "insert into spgroupmx2(pid,spno,bz,longmc,jg) values(@p0||'M',@p2,'','丙',3)", sId, A, C)
+                    "insert into spgroupmx2(pid,spno,bz,longmc,jg,lsj) values(@p0||'M',@p2,'','丙',12,12)", sId, A, C)
         Using Answering(Scan(sId))
             Key(f, "HY_SK")
         End Using
@@ -262,13 +263,13 @@ Public Class ScreenTests
             Raise(Find(oLine, "labIndex"), "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
         End Using
         Assert.Equal("丙", Find(oLine, "textMc").Text)
-        Assert.Equal("3.00", Find(oLine, "textXsje").Text)
+        Assert.Equal("12.00", Find(oLine, "textXsje").Text)
         Key(f, "XJ")
-        Key(f, "XJJZ", "10")
+        Key(f, "XJJZ", "20")
         Key(f, "JZOK")
         f.oTill.AccXs.SetMode(IAccSqliteInterFace.E_SetMode.Xs)
         Dim oRow As DataRow = f.oTill.AccXs.GetDataTable("select spno,bz,xsje from xs", "xs").Rows(0)
-        Assert.Equal(C & ",套换,3", oRow("spno") & "," & oRow("bz") & "," & CDec(oRow("xsje")))
+        Assert.Equal(C & ",套换,12", oRow("spno") & "," & oRow("bz") & "," & CDec(oRow("xsje")))
     End Sub
 
     ''' <summary>IC_XS reads the card onto the sale; the card it hands over is shown on the message line.</summary>
