@@ -16,23 +16,12 @@ Public Class FRX_Class
         Next
         If dHasSale = False Then Return
         Dim oSb As New System.Text.StringBuilder
-        Dim sLine As String
         For Each dTab As DataTable In dPrintData.Tables
             If dTab.Rows.Count = 0 Then Continue For
             oSb.AppendLine("[" & dTab.TableName & "]")
-            sLine = ""
-            For i As Integer = 0 To dTab.Columns.Count - 1
-                If i > 0 Then sLine &= vbTab
-                sLine &= dTab.Columns(i).Caption
-            Next
-            oSb.AppendLine(sLine)
+            oSb.AppendLine(String.Join(vbTab, dTab.Columns.Cast(Of DataColumn).Select(Function(c) c.Caption)))
             For Each dRow As DataRow In dTab.Rows
-                sLine = ""
-                For i As Integer = 0 To dTab.Columns.Count - 1
-                    If i > 0 Then sLine &= vbTab
-                    sLine &= dRow.Item(i).ToString
-                Next
-                oSb.AppendLine(sLine)
+                oSb.AppendLine(String.Join(vbTab, dRow.ItemArray))
             Next
         Next
         File.AppendAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, PrinterName & ".txt"), oSb.ToString & vbCrLf)
