@@ -79,6 +79,8 @@ Public Class GlobalSaleS
             ' Each comma-separated entry in spz becomes its own choice entry.
             sNo = ai.spz.value.ToString.Split(",")
             For Each sSpzItem As String In sNo
+                d = 0
+                sSpz = ""
                 Select Case UCase(ai.typename.value)
                     Case "赠送:赠送"
                         Call GlobalTools.GetCxPv(sSpzItem, d, sSpz, "*")
@@ -156,8 +158,8 @@ Public Class GlobalSaleS
         Dim oG1 As GlobalSaleItem
         oG0 = DirectCast(x, GlobalSaleItem)
         oG1 = DirectCast(y, GlobalSaleItem)
-        ' Descending by OldValue: x = 10 and y = 12 returns 2, so y sorts first.
-        Return Val(oG1.OldValue) - Val(oG0.OldValue)
+        ' Descending by OldValue: x = 10 and y = 12 returns 1, so y sorts first.
+        Return Math.Sign(Val(oG1.OldValue) - Val(oG0.OldValue))
     End Function
     Private T0 As DataTable = Nothing
     Private T1 As DataTable = Nothing
