@@ -34,8 +34,9 @@ Public Class PrintList
 		If Not My.Computer.FileSystem.DirectoryExists(sPath) Then
 			My.Computer.FileSystem.CreateDirectory(sPath)
 		End If
-		Dim sw As New StreamWriter(saveFile, False)
+		Dim sw As StreamWriter = Nothing
 		Try
+			sw = New StreamWriter(saveFile, False)
 			Dim xs As XmlSerializer = New XmlSerializer(GetType(PrintList))
 			xs.Serialize(sw, Me)
 			Return True
@@ -45,8 +46,10 @@ Public Class PrintList
 		Finally
 			' Runs on success and on failure, so the file handle is released even when
 			' serialization throws.
-			sw.Close()
-			sw.Dispose()
+			If sw IsNot Nothing Then
+				sw.Close()
+				sw.Dispose()
+			End If
 		End Try
 	End Function
 

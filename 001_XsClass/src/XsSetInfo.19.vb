@@ -468,10 +468,10 @@ Partial Public Class XsSetInfo
         ' Since XsUse is marked XmlIgnore, it is not written to or read from the XML.
         Dim [nameSpace] As New XmlSerializerNamespaces
         Dim settings As New Xml.XmlWriterSettings
-        Dim writer As StreamWriter
+        Dim writer As StreamWriter = Nothing
 
-        writer = New StreamWriter(sFile)
         Try
+            writer = New StreamWriter(sFile)
             Dim formatter As New XmlSerializer(GetType(XsSetInfo), "MyObj")
 
             ' The prefix for the "MyObj" namespace is empty, so elements carry no prefix.
