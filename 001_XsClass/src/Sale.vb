@@ -89,9 +89,11 @@ Public Class M_SaleStateItem
         MicrocodeStrIoClass.GetS.WIni(sFile, sSection, sIdKey, sValue)
         If Me.CxState IsNot Nothing Then
             ' The promotion index is written to a parallel "<section>_XsCxState" section under
-            ' the same key, and only when a promotion is set. LoadFromFile reads a missing key
+            ' the same key, and -1 is written there when no promotion is set. LoadFromFile reads a missing key
             ' as -1, meaning no promotion.
             MicrocodeStrIoClass.GetS.WIni(sFile, sSection & "_XsCxState", sIdKey, XsCxstateIndex.ToString)
+        Else
+            MicrocodeStrIoClass.GetS.WIni(sFile, sSection & "_XsCxState", sIdKey, "-1")
         End If
 
     End Sub
