@@ -226,8 +226,10 @@ Public Module XsClassTools
 			xFie.SetValue(obj, CInt(sValue))
 		ElseIf xFie.FieldType Is GetType(Short) Then
 			xFie.SetValue(obj, CShort(sValue))
-		ElseIf xFie.FieldType Is GetType(Integer) Then
-			xFie.SetValue(obj, CInt(sValue))
+		ElseIf xFie.FieldType Is GetType(Long) Then
+			xFie.SetValue(obj, CLng(sValue))
+		ElseIf xFie.FieldType Is GetType(Double) Then
+			xFie.SetValue(obj, CDbl(sValue))
 		Else
 			xFie.SetValue(obj, sValue.ToString)
 		End If
@@ -253,8 +255,10 @@ Public Module XsClassTools
 				xPro.SetValue(obj, CInt(sValue), Nothing)
 			ElseIf xPro.PropertyType Is GetType(Short) Then
 				xPro.SetValue(obj, CShort(sValue), Nothing)
-			ElseIf xPro.PropertyType Is GetType(Integer) Then
-				xPro.SetValue(obj, CInt(sValue), Nothing)
+			ElseIf xPro.PropertyType Is GetType(Long) Then
+				xPro.SetValue(obj, CLng(sValue), Nothing)
+			ElseIf xPro.PropertyType Is GetType(Double) Then
+				xPro.SetValue(obj, CDbl(sValue), Nothing)
 			ElseIf xPro.PropertyType.IsEnum Then
 				xPro.SetValue(obj, System.Enum.Parse(xPro.PropertyType, sValue, True), Nothing)
 			Else
@@ -297,7 +301,7 @@ Public Module XsClassTools
 			' Types in oLw are compared by reference with the property type, so they must be Type
 			' objects.
 			If CheckObjectHave(oPro.PropertyType, oLw) = False Then
-				sTmp = ReplacePara(oPro.GetValue(obj, Nothing).ToString)
+				sTmp = ReplacePara(Convert.ToString(oPro.GetValue(obj, Nothing)))
 				sFinal = sFinal & oPro.Name & "=" & sTmp & ","
 			End If
 		Next
@@ -312,7 +316,7 @@ Public Module XsClassTools
 		For Each oPro In oPros
 			' The test is equality, so static or ReadOnly public fields are left out.
 			If oPro.Attributes = FieldAttributes.Public And CheckObjectHave(oPro.FieldType, oLw) = False Then
-				sTmp = ReplacePara(oPro.GetValue(obj).ToString)
+				sTmp = ReplacePara(Convert.ToString(oPro.GetValue(obj)))
 				sFinal = sFinal & oPro.Name & "=" & sTmp & ","
 			End If
 		Next
@@ -337,7 +341,7 @@ Public Module XsClassTools
 			oItem = CType(oPro.GetValue(obj, Nothing), Object)
 			' Exact type test: properties holding a subclass of InfoBase are skipped. The key
 			' written is InfoBase.name, not the property name.
-			If oItem.GetType Is GetType(InfoBase) Then
+			If oItem IsNot Nothing AndAlso oItem.GetType Is GetType(InfoBase) Then
 				oInfo = CType(oItem, InfoBase)
 				sTmp = ReplacePara(oInfo.value.ToString)
 				sFinal = sFinal & oInfo.name & "=" & sTmp & ","
