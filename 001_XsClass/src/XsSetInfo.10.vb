@@ -222,7 +222,7 @@ Partial Public Class XsSetInfo
                     sWriteText &= "[2级错误描述]" & ex.InnerException.Message & vbNewLine
                     ' Builds the report from the exception thrown while writing, so the original
                     ' error text is not included here.
-                    If Not oEx.InnerException.Source Is Nothing Then
+                    If Not ex.InnerException.Source Is Nothing Then
                         sWriteText &= "[2级Source]" & ex.InnerException.Source.ToString & vbNewLine
                     End If
                 End If
