@@ -98,6 +98,7 @@ Partial Public Class XsSetInfo
         oFrm.Je = nXsJe
         oFrm.ShowDialog()
         sRet = oFrm.sPayType
+        oFrm.Dispose()
         Return sRet
     End Function
     Private Function get3PayType(ByVal nJe As Decimal, ByRef sGmid As String) As String
@@ -114,6 +115,7 @@ Partial Public Class XsSetInfo
         oFrm.ShowDialog()
         sGmid = ""
         sGmid = oFrm.sDynamic_Id
+        oFrm.Dispose()
         If sGmid = "" Then
             Return ""
         Else
