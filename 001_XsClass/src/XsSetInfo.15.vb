@@ -73,6 +73,7 @@ Partial Public Class XsSetInfo
 
             If NowXs Is Nothing Then
                 XsNowIsNothingError()
+                EndChange(sMode)
                 Exit Sub
             End If
             ' If the current item has states, only its newest state is undone, and the item stays
