@@ -87,6 +87,8 @@ Partial Public Class XsSetInfo
 
         Dim sReturn = ""
 
+        Dim bInChange As Boolean = False
+
         Try
             Acc.SetMode(IAccSqliteInterFace.E_SetMode.销售)
 
@@ -115,6 +117,7 @@ Partial Public Class XsSetInfo
 
             '数据级别修改,批量修改.
             BeginChange("NOCHANGE")
+            bInChange = True
 
             Dim oSpxx = New seaPosTableInfo.sc0Info
             Dim XsItem As New seaPosTableInfo.xsInfo
@@ -276,6 +279,7 @@ Partial Public Class XsSetInfo
 
             ' Closes the change block opened with BeginChange("NOCHANGE") above, so the item edits
             ' between them are applied as one batch.
+            bInChange = False
             EndChange("CHANGE")
 
             oXsItem.isCanCx = dCanCx
@@ -303,6 +307,10 @@ Partial Public Class XsSetInfo
         Finally
             ' The database is closed here on every path out of the Try, including early returns
             ' and exceptions.
+            If bInChange Then
+                bInChange = False
+                EndChange("CHANGE")
+            End If
             Acc.Close()
         End Try
     End Function
