@@ -318,7 +318,7 @@ Partial Public Class XsSetInfo
             sResult = SetMStateNewValue(oMState, oItem, nYsje, nJe, 0, 0, nZk, nZq, 0, 0, dIsOnly, "", sMode, Nothing)
         End If
         ' A fixed discount amount is applied with the same sign rule as the percentage branch.
-        If oMState.Id = XsItemState.DPJEZK Then
+        If oMState.Id = XsItemState.DPJEZK Or oMState.Id = XsItemState.ZDZJE Then
             Dim nZkje As Decimal = nSr
             If sFh <> "+" Then
                 If nZkje > 0 Then nZkje = -nZkje
@@ -415,16 +415,20 @@ Partial Public Class XsSetInfo
                     ReSetState(oItem, iitem, sFh, nSr, True, sMode)
 
                 Case XsItemState.DPJEZK
-                    Dim nSr As Decimal = iitem.newJe
-                    ReSetState(oItem, iitem, "", nSr, True, sMode)
+                    Dim sFh As String = ""
+                    Dim nSr As Decimal = iitem.Value
+                    If nSr > 0 Then sFh = "+"
+                    ReSetState(oItem, iitem, sFh, nSr, True, sMode)
                 Case XsItemState.VIPJG
-                    Dim nSr As Decimal = iitem.newJe
-                    ReSetState(oItem, iitem, "", nSr, True, sMode)
+                    Dim sFh As String = ""
+                    Dim nSr As Decimal = iitem.Value
+                    If nSr > 0 Then sFh = "+"
+                    ReSetState(oItem, iitem, sFh, nSr, True, sMode)
                 Case XsItemState.DPZDJG
                     Dim nSr As Decimal = iitem.newLsj
                     ReSetState(oItem, iitem, "", nSr, True, sMode)
                 Case XsItemState.DPZDJECHGXSSL, XsItemState.DPZDJE, XsItemState.DPZDPFJ, XsItemState.DPBJ
-                    Dim nSr As Decimal = iitem.newLsj
+                    Dim nSr As Decimal = iitem.newJe
                     ReSetState(oItem, iitem, "", nSr, True, sMode)
             End Select
         Next
