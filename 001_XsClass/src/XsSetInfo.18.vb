@@ -309,6 +309,8 @@ Partial Public Class XsSetInfo
                     Dim nZhMg As Decimal = (nXsje - (oItem.Xs.jhj.value * oItem.Xs.xssl.value)) / oItem.Xs.xssl.value
                     If nZhMg < oItem.Sc0.mlldq.value Then
                         RaiseEvent ShowVipFormFix("毛利检测", "指定价格的毛利小于系统中指定的数值!!(" + oItem.Sc0.spno.value + " " + oItem.Sc0.longmc.value + ")", "", False)
+                        oItem.StateEndeddEvent(sMode)
+                        EndChange(sMode)
                         Return "NO"
                     End If
                 End If
@@ -383,7 +385,11 @@ Partial Public Class XsSetInfo
         '执行会员价格
         If oStateId = XsItemState.VIPJG Then
             '会员价检测
-            If Not VipCheckOk(oItem) Then Return "NO"
+            If Not VipCheckOk(oItem) Then
+                oItem.StateEndeddEvent(sMode)
+                EndChange(sMode)
+                Return "NO"
+            End If
             Dim nSrJe As Decimal = 0
             Dim oldXsje As Decimal = 0
             Dim nXsje As Decimal = 0
@@ -537,10 +543,16 @@ Partial Public Class XsSetInfo
             ' This check must stay before PfjCheckOk. "NONE" is what ZdPfJg tests to show the
             ' no-wholesale-price message, while PfjCheckOk's own zero check returns "NO".
             If oItem.Sc0.pfj.value = 0 Then
+                oItem.StateEndeddEvent(sMode)
+                EndChange(sMode)
                 Return "NONE"
             End If
 
-            If Not PfjCheckOk(oItem) Then Return "NO"
+            If Not PfjCheckOk(oItem) Then
+                oItem.StateEndeddEvent(sMode)
+                EndChange(sMode)
+                Return "NO"
+            End If
 
 
             '删除已有的状态
@@ -594,7 +606,7 @@ Partial Public Class XsSetInfo
             End If
             '同一个条码状态为优惠
             nTmpJe = oItem.Xs.xsje.value
-            nTmpXsje = oItem.Xs.xsje.value + nSr
+            nTmpXsje = oItem.Xs.xsje.value + nSr2
             nTmpXssl = oItem.Xs.xssl.value
             noldTmpXsll = oItem.Xs.xssl.value
 
