@@ -190,6 +190,7 @@ Partial Public Class XsSetInfo
         SaveXsItemsToMdb(dTableRun)
         SaveXsfkToMdb(dTableRun)
         SaveXjzkToMdb(dTableRun)
+        Return True
 
     End Function
     Private Sub GlobalSaleToFile(ByVal sFile As String, ByVal sMode As String)
@@ -497,9 +498,10 @@ Partial Public Class XsSetInfo
     Public Function LoadCx(ByVal sFile As String) As XsSetInfo
         Dim oInfo As XsSetInfo
         Try
-            Dim fs As New FileStream(sFile, FileMode.Open)
-            Dim formatter As New XmlSerializer(GetType(XsSetInfo), "MyObj")
-            oInfo = DirectCast(formatter.Deserialize(fs), XsSetInfo)
+            Using fs As New FileStream(sFile, FileMode.Open)
+                Dim formatter As New XmlSerializer(GetType(XsSetInfo), "MyObj")
+                oInfo = DirectCast(formatter.Deserialize(fs), XsSetInfo)
+            End Using
         Catch ex As Exception
             WriteError(ex, "")
             MsgBox(ex.Message)
