@@ -291,11 +291,11 @@ Partial Public Class XsSetInfo
         ReplGlobalValue = ReplaceExp(ReplGlobalValue, "@NowDateTime", Format(Date.Now, "yyyy-MM-dd HH:mm:ss"))
         '当前时间
         ReplGlobalValue = ReplaceExp(ReplGlobalValue, "@NowTime", Format(Date.Now, "HH:mm:ss"))
-        '当前日期
-        ReplGlobalValue = ReplaceExp(ReplGlobalValue, "@NowDate", Format(Date.Now, "yyyy-MM-dd"))
-
         '当前时间
         ReplGlobalValue = ReplaceExp(ReplGlobalValue, "@NowDateLong", Format(Date.Now, "yyyy年MM月dd日 HH时mm分ss秒  dddd"))
+
+        '当前日期
+        ReplGlobalValue = ReplaceExp(ReplGlobalValue, "@NowDate", Format(Date.Now, "yyyy-MM-dd"))
         '当前时间
         If sFormat.Trim <> "" Then
             ReplGlobalValue = ReplaceExp(ReplGlobalValue, "@DateUserFormat", Format(Date.Now, sFormat))
@@ -335,7 +335,7 @@ Partial Public Class XsSetInfo
                 End If
             Case "CARD"
             Case "XJZK"
-                GetForNum = XjZkItems.Count
+                GetForNum = XjZkItems.Count - 1
             Case Else
 
 
@@ -755,6 +755,7 @@ nextrow:
 
 
             sValue = p.GetValue(obj, Nothing)
+            If sValue Is Nothing Then GoTo NEXTROW
             ' Only properties of exactly type ParaItem are replaced; all others, including
             ' subclasses, are skipped.
             If sValue.GetType IsNot GetType(ParaInfoClass.ParaItem) Then GoTo NEXTROW
