@@ -137,7 +137,7 @@ Partial Public Class XsSetInfo
         '记录所有状态
         For Each oProp In oProps
             o1 = oProp.GetValue(oState, Nothing)
-            SetItemValue(o, oProp.Name, o1.ToString)
+            SetItemValue(o, oProp.Name, Convert.ToString(o1))
         Next
     End Sub
     '写到本地数据库
@@ -371,7 +371,7 @@ Partial Public Class XsSetInfo
     End Function
     ''' <summary>
     ''' The quantity counts only items whose spno matches, using a case-sensitive comparison.
-    ''' Promotion usage is adjusted for every item in the sale.
+    ''' Promotion usage is adjusted for those matching items only.
     ''' </summary>
     Private Function GetSpCanuseRepeatSl_N_DownPrice(ByVal sId As String, ByVal sSpno As String) As Decimal
         Dim nAllSl As Decimal = 0
@@ -379,7 +379,6 @@ Partial Public Class XsSetInfo
         For Each oXsItem As XsItemInfo In XsItems
             If oXsItem.Xs.spno.value = sSpno Then
                 nAllSl = nAllSl + oXsItem.Xs.xssl.value
-            End If
             For Each oCx As XsCxState In oXsItem.CxList
                 nAllSl = nAllSl - oCx.UseSl
                 If oCx.RepeatSl <> 0 Then
@@ -388,6 +387,7 @@ Partial Public Class XsSetInfo
                     End If
                 End If
             Next
+            End If
         Next
         Return nAllSl
     End Function
