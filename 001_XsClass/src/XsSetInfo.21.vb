@@ -46,6 +46,9 @@ Partial Public Class XsSetInfo
         XsUse.VipSyje = 0
         XsUse.VipSycs = 0
         XsUse.VipNowJf = 0
+        XsUse.VipSycsQ = 0
+        XsUse.VipSyjeQ = 0
+        XsUse.VipJfQ = 0
 
         Dim dSubJz As DataTable = Nothing
 
@@ -468,24 +471,26 @@ Partial Public Class XsSetInfo
 
     Private Function checkVipPassword() As Boolean
         Dim password As String = ""
-        ' The password comes from the first paying card only.
+        Dim allPW As String = ""
+        Dim checkedIds As New List(Of String)
+        ' Each paying card's password is asked for in turn, once per card.
         For Each _xsf As XsfkItemInfo In XsFkItems
             If _xsf.Vip Is Nothing Then Continue For
+            If checkedIds.Contains(UCase(_xsf.Vip.Card.id.value)) Then Continue For
+            checkedIds.Add(UCase(_xsf.Vip.Card.id.value))
             password = _xsf.Vip.Card.kl.value.ToString
-            Exit For
+
+            ' A blank password means no prompt is shown.
+            If password.Trim = "" Then Continue For
+
+            ' Without a GetPassword delegate the check passes.
+            If GetPassword Is Nothing Then Return True
+            allPW = GetPassword.Invoke("请输入消费密码")
+
+            ' Exact, case-sensitive match with no trimming.
+            If allPW <> password Then Return False
         Next
-
-        ' A blank password means no prompt is shown.
-        If password.Trim = "" Then Return True
-
-        Dim allPW As String = ""
-        ' Without a GetPassword delegate the check passes.
-        If GetPassword Is Nothing Then Return True
-        allPW = GetPassword.Invoke("请输入消费密码")
-
-        ' Exact, case-sensitive match with no trimming.
-        If allPW = password Then Return True
-        Return False
+        Return True
     End Function
 
     ''' <summary>
