@@ -19,10 +19,12 @@ Partial Public Class XsSetInfo
 
 
         rvalue = wcf.VipFill(sMode, XsUse.Sc, XsUse.Skj, XsUse.Sky, sId, sPassword, Val(sJe), XsUse.Ny)
+        wcf.Dispose()
 
 
         If rvalue = "NZ" Then
             XsUse.DisplayText = "(error) Vip服务器 没有发现安全认证码！！"
+            RaiseEvent ShowVipForm("充值/积分", "正在登录充值/积分服务器...", "", True)
 
             Return rvalue
         End If
@@ -30,18 +32,21 @@ Partial Public Class XsSetInfo
 
         If rvalue = "NODOG" Then
             XsUse.DisplayText = "(error) Vip 安全设备验证错误！！"
+            RaiseEvent ShowVipForm("充值/积分", "正在登录充值/积分服务器...", "", True)
 
             Return rvalue
         End If
 
         If rvalue = "D" Then
             XsUse.DisplayText = "(error) Vip服务器 安全设备未注册！！"
+            RaiseEvent ShowVipForm("充值/积分", "正在登录充值/积分服务器...", "", True)
 
             Return rvalue
         End If
 
         If rvalue = "X" Then
             XsUse.DisplayText = "(error) Vip服务器 安全设备已经停用！！"
+            RaiseEvent ShowVipForm("充值/积分", "正在登录充值/积分服务器...", "", True)
 
             Return rvalue
         End If
@@ -157,6 +162,7 @@ Partial Public Class XsSetInfo
         RaiseEvent ShowVipForm("兑换", "提交会员兑换请求...(23秒后超时.)", "", False)
 
         rst = wcf.VipSubJfDh(XsUse.Sc, XsUse.Skj, XsUse.Sky, XsUse.Ny, Guidstr, Nothing, rvalue)
+        wcf.Dispose()
 
         ' Only the exact reply "OK" counts as success. Anything else is returned unprinted.
         If rst = "OK" Then
@@ -362,6 +368,7 @@ Partial Public Class XsSetInfo
     Private Function VipJFDhFromServer(ByVal sVipId As String()) As Boolean
 
         Dim wcf As New GetWcfDataSet.AccWcfData(XsUse.Para.WcfSetupFile)
+        Try
         Dim dst As DataSet = Nothing
         Dim rvalue As Byte() = Nothing
         XsUse.DisplayText = "正在向服务器发送请求..."
@@ -385,6 +392,9 @@ Partial Public Class XsSetInfo
         dst = wcf.GetZipSDataSet(rvalue)
 
         Return True
+        Finally
+            wcf.Dispose()
+        End Try
     End Function
 #End Region
 #End Region
@@ -450,6 +460,7 @@ Partial Public Class XsSetInfo
         RaiseEvent ShowVipForm("代金券支付", "正在进行【代金券支付】请稍后...(20秒后超时.)", "", False)
 
         rvalue = wcf.GetSeekZVip("VOU_PAY", sCs, "vou", "vou", "vou", "vou")
+        wcf.Dispose()
 
         RaiseEvent ShowVipForm("代金券支付", "正在进行【代金券支付】请稍后....", "", True)
         ' Callers can tell four outcomes apart: "" means no reply, "FF" means a network failure on
@@ -502,6 +513,7 @@ Partial Public Class XsSetInfo
         RaiseEvent ShowVipForm("代金券", "正在检测【代金券】请稍后...(20秒后超时.)", "", False)
 
         rvalue = wcf.GetSeekZVip("vouchers_get", sCs, "vou", "vou", "vou", "vou")
+        wcf.Dispose()
         RaiseEvent ShowVipForm("代金券", "正在检测【代金券】....", "", True)
         If rvalue Is Nothing Then
             XsUse.DisplayText = "使用【代金券】出现问题.无法连接服务器.网络错误!"
@@ -556,6 +568,7 @@ Partial Public Class XsSetInfo
         RaiseEvent ShowVipForm("Kargo", "正在激活Kargo请稍后...(20秒后超时.)", "", False)
 
         rvalue = wcf.GetSeekZVip("KarGo", sCs, "", "", "", "")
+        wcf.Dispose()
         RaiseEvent ShowVipForm("Kargo", "正在激活Kargo请稍后....", "", True)
         If rvalue Is Nothing Then
             XsUse.DisplayText = "激活卡出现问题.无法连接服务器.网络错误!"

@@ -168,11 +168,14 @@ Partial Public Class XsSetInfo
         Catch ex As Exception
             RaiseEvent ShowVipForm("充值/积分", "正在登录充值/积分服务器...", "", True)
             Return "Error:" & ex.Message
+        Finally
+            If sBack <> "Y" Then oFs.Dispose()
         End Try
 
 
         sIcOk = check_ICIdOk(oIC)
         If sIcOk <> "OK" Then
+            oFs.Dispose()
             Return sIcOk
         End If
         XsUse.DisplayText = "登录充值/积分服务器..."
@@ -187,6 +190,7 @@ Partial Public Class XsSetInfo
             sBack = "NZ"
             ShowErr(ex, "")
         Finally
+            oFs.Dispose()
             RaiseEvent ShowVipForm("充值/积分", "正在登录充值/积分服务器...", "", True)
         End Try
 
