@@ -34,7 +34,7 @@ Partial Public Class XsSetInfo : Implements IDisposable
                     ' ReJsXjzk for this item.
                     If Val(item.XjZk.zkje.value.ToString) <> 0 Then
                         '非零值不取XsItemInfo的值
-                        e = item.XjZk.zkje.value
+                        e = e + item.XjZk.zkje.value
                         Continue For
                     Else
                         Dim dj As Decimal = Val(item.XjZk.xsdj.value)
@@ -49,6 +49,7 @@ Partial Public Class XsSetInfo : Implements IDisposable
                         End If
                         item.XjZk.zkje.value = je_zk
                         item.XjZk.xsje.value = je_zk
+                        e = e + je_zk
                     End If
                 Case XsItemState.XJQL
                     Dim je As Decimal = 0
