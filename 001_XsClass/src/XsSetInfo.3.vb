@@ -315,7 +315,7 @@ Partial Public Class XsSetInfo
                             End If
                             ' Carries the remaining group units over to the next entry, so earlier
                             ' entries in AllSaleDownCanUse take the group rate first.
-                            nCanUseBeUse = nCanUseBeUse - nIsUseSl
+                            nCanUseBeUse = Math.Max(0D, nCanUseBeUse - nIsUseSl)
 
                         Else
 
