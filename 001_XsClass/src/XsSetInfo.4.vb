@@ -59,6 +59,7 @@ Partial Public Class XsSetInfo
         '①step2:根据图数量去匹配选中的商品
         For Each oXpointSpnoGroup As XpointSpnoList In oXpointList.Items
             nPoithzSl = 0
+            oTempXslist.Clear()
             nRepeatXpointtimes = oXpointList.GetMaxSl(oXpointSpnoGroup.sSpno)
             For Each oXsItem As XsItemInfo In XsItems
                 If oXsItem.Xs.spno.value <> oXpointSpnoGroup.sSpno Then Continue For
@@ -449,9 +450,7 @@ Partial Public Class XsSetInfo
             End If
 
             nZkCurentRow += 1
-            ' The share is multiplied by Usesl, so the rows add up to nTotalZk only when every
-            ' Usesl is 1.
-            tempmonty = nSlS * tempmonty
+            ' The share already covers the row's whole line amount, so the rows add up to nTotalZk.
             nTempKnockMney = nSumXsje + tempmonty
             xsItem.Xs.xsje.value = nTempKnockMney
 
