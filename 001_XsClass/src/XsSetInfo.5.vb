@@ -122,7 +122,7 @@ Partial Public Class XsSetInfo
                oSpXsPartner.dJustShow = dJustShow
                oSpXsPartner.sJustShowText = oReturn.sJustShowText
                oPartner.Add(oSpXsPartner)
-               nTotalCxSj = nTotalCxSj + nTmpCanUseSl
+               nTotalCxSj = nTotalCxSj + nSpCxsl
                If Not dUseOneGuid Then
                   ' nSpCxsl is above 0 here, so Mod cannot divide by zero. A new Guid starts a new
                   ' group for the later lines.
@@ -207,7 +207,7 @@ Partial Public Class XsSetInfo
                oSpXsPartner.dJustShow = dJustShow
                oSpXsPartner.sJustShowText = oReturn.sJustShowText
                oPartner.Add(oSpXsPartner)
-               nTotalCxSj = nTotalCxSj + nTmpCanUseSl
+               nTotalCxSj = nTotalCxSj + nSpCxsl
                If Not dUseOneGuid Then
                   If (nTotalCxSj Mod nSpCxsl) = 0 Then
                      Dim nGuid As New Guid

@@ -208,7 +208,7 @@ Partial Class XsSetInfo
             newGetJg = GetCxJg(oXsItem, sJgBz)
             ' The new price is applied only when it is below the current unit price, so this step
             ' never raises a line.
-            If oldLsj > newGetJg Then
+            If newGetJg > 0 AndAlso oldLsj > newGetJg Then
                 AddCxJg(oXsItem, newGetJg, oldLsj, sJgBz)
             End If
         Next
@@ -459,10 +459,10 @@ Partial Class XsSetInfo
                     ' shows "可赠送:2".
                     oPart.sJustShowText = "可赠送:" & (nCxTsl / nZb).ToString
                     oPartner.Add(oPart)
-                    nAllUseSl = nAllUseSl + nThisSl
+                    nAllUseSl = nAllUseSl + nCxTsl
                     If dUseOneGuid = False Then '如果要分开跟催不同的guid,那么一个商品和按待来自独立的GUID
-                        ' nAllUseSl adds the line's usable quantity, not the quantity used. With 6
-                        ' usable and 3 used, 6 Mod 3 = 0, so the lines after this one get a new
+                        ' nAllUseSl adds the quantity used. When the running total is a multiple of
+                        ' this line's quantity used, the lines after this one get a new
                         ' guid. sGuid is ByVal, so the caller's value is unchanged.
                         If nAllUseSl Mod nCxTsl = 0 Then
                             sGuid = Guid.NewGuid.ToString
