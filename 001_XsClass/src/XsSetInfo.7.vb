@@ -177,8 +177,12 @@ Partial Public Class XsSetInfo
             Dim sCdm As String = Proc1.ToString
             Dim sParameterArray() As Byte
             Dim aa1 As New AccWcfData(Me.XsUse.Para.WcfSetupFile)
-            sParameterArray = ZipDataTable(dTab)
-            sFlag = aa1.VipSubJfDh(Me.XsUse.Sc, Me.XsUse.Skj, Me.XsUse.Sky, Me.XsUse.Ny, sCdm, Nothing, sParameterArray)
+            Try
+                sParameterArray = ZipDataTable(dTab)
+                sFlag = aa1.VipSubJfDh(Me.XsUse.Sc, Me.XsUse.Skj, Me.XsUse.Sky, Me.XsUse.Ny, sCdm, Nothing, sParameterArray)
+            Finally
+                aa1.Dispose()
+            End Try
             ' The card has already been debited at this point, so a server failure is undone by
             ' debiting the card again with the negated amount and points. If that reversal also
             ' fails, an error slip is printed and an error returned. If it succeeds, the server's
@@ -189,7 +193,7 @@ Partial Public Class XsSetInfo
                     '需要补回扣减的积分,金额
                     sb = Me.Sub_IC_Card(oIc, -nJe, -nJf)
                     If sb = False Then
-                        Me.PrintSubError("", nVfq, nUse, "not", "兑换的积分已经扣除,请查询!")
+                        Me.PrintSubError(sCdm, nVfq, nUse, "not", "兑换的积分已经扣除,请查询!")
                         Return "ERR:兑换错误"
                     End If
                 End If
@@ -261,7 +265,9 @@ Partial Public Class XsSetInfo
         oIcFrom.nPort = Val(Replace(UCase(Me.XsUse.Para.ICCardPort.Value), "COM", ""))
         oIcFrom.CompanyID = Me.XsUse.Para.ICCardQyId.Value
         oIcFrom.ShowDialog()
-        If oIcFrom.DialogResult <> DialogResult.OK Then
+        Dim eDlgRes As DialogResult = oIcFrom.DialogResult
+        oIcFrom.Dispose()
+        If eDlgRes <> DialogResult.OK Then
             ILIc = Nothing
             Return Nothing
         End If
@@ -314,7 +320,7 @@ Partial Public Class XsSetInfo
         stp(0) = "ICCARD"
         stp(1) = "IC"
         stp(2) = oIc.vipInfo.vipId
-        If stp(1) = "" Then Exit Sub
+        If stp(2) = "" Then Exit Sub
         RaiseEvent ShowSeekICVip("IC", "IC卡查询", oIc, Me)
         oIc = Nothing
     End Sub
@@ -420,6 +426,7 @@ Partial Public Class XsSetInfo
         Finally
             ' On failure the Catch event fires first, then this one.
             RaiseEvent ShowVipForm("充值/积分", "正在登录充值/积分服务器...", "", True)
+            If aa1 IsNot Nothing Then aa1.Dispose()
         End Try
     End Function
     Private Function WriteIc_Fill_To_Xs(ByVal sMode As String, ByVal oIC As ICCard_APP.ICProperty, ByVal nJe As Decimal, ByVal nSyje As Decimal) As String
