@@ -150,6 +150,10 @@ Partial Public Class XsSetInfo
         sVipMid = oIC.vipInfo.vipMid
 
 
+        If oIC.is_Fill_Ok = True Then
+            Return "本卡本次已经充值成功!!已经重复操作!!"
+        End If
+
         Dim oFs As New GetWcfDataSet.AccWcfData(XsUse.Para.WcfSetupFile)
 
         Try
