@@ -50,6 +50,7 @@ Partial Public Class XsSetInfo
             oio.CompanyID = XsUse.Para.ICCardQyId.Value
             RaiseEvent ShowVipForm("升级IC卡", "正在启动升级程序M1", "", True)
             oio.ShowDialog()
+            oio.Dispose()
         Catch ex As Exception
             Tools.ShowErr(ex, "")
         Finally
@@ -117,15 +118,17 @@ Partial Public Class XsSetInfo
             RaiseEvent ShowVipForm("升级IC卡", "正在启动升级程序", "", False)
             Dim oio As New ICCard_APP.frmOldConvertToNewV1
             oio.d_ConvertOK = New ICCard_APP.frmOldConvertToNewV1.dd_ConvertOK(AddressOf Update4442Ok)
-            ' Enum.Parse throws when ICCardType is not an E_ICType name; the empty Catch discards
-            ' it without a message.
+            ' Enum.Parse throws when ICCardType is not an E_ICType name; the Catch below reports
+            ' it.
             oio.ICType = System.Enum.Parse(GetType(ICCard_APP.E_ICType), XsUse.Para.ICCardType.Value)
             oio.sPassword = XsUse.Para.ICCardPassword.Value
             oio.nPort = Val(Replace(UCase(XsUse.Para.ICCardPort.Value), "COM", ""))
             oio.CompanyID = XsUse.Para.ICCardQyId.Value
             RaiseEvent ShowVipForm("升级IC卡", "正在启动升级程序", "", True)
             oio.ShowDialog()
+            oio.Dispose()
         Catch ex As Exception
+            Tools.ShowErr(ex, "")
         Finally
             RaiseEvent ShowVipForm("升级IC卡", "正在启动升级程序", "", True)
         End Try
@@ -261,12 +264,11 @@ Partial Public Class XsSetInfo
             ' Without a card there is nothing to confirm, so checkout may go on.
             Return True
         End If
-        ' Reset first, so when payment was already confirmed the method returns with XfJe left at
-        ' 0.
-        Xs_IC_Card.XfJe = 0
+        ' When payment was already confirmed the method returns with XfJe kept as paid.
         If Xs_IC_Card.is_XF_OK Then
             Return True
         End If
+        Xs_IC_Card.XfJe = 0
         ' If several payment lines carry a card, only the last one's amount is kept.
         For Each oXfItemInfo1 In Me.XsFkItems
             If oXfItemInfo1.IC_Card_Property Is Nothing = False Then
