@@ -187,6 +187,7 @@ Partial Public Class XsSetInfo
                 ' Blocks until the batch exits, so the drawer command is sent before OpenBox
                 ' returns.
                 oP.WaitForExit()
+                oP.Dispose()
             Else
                 Me.EscOpenBox.PrintData.PrintData(Esc_Print._RowAttach.OpenBox)
             End If
@@ -327,9 +328,9 @@ Partial Public Class XsSetInfo
         If UCase(sName) = UCase("XS") Then
             nRowID = 0
             For Each xsItem As XsItemInfo In Me.XsItems
-                ' There is no "ALL"/"全部" shortcut here. Whether a line is included rests on InList
-                ' alone.
-                If smartOneLight.StringHelper.InList(sSend, xsItem.Sc0.flno2.value, ",") = False Then Continue For
+                ' "ALL"/"全部" includes every line. Otherwise whether a line is included rests on
+                ' InList alone.
+                If sSend <> "ALL" AndAlso sSend <> "全部" AndAlso smartOneLight.StringHelper.InList(sSend, xsItem.Sc0.flno2.value, ",") = False Then Continue For
                 nRowID = nRowID + 1
                 Dim dnewRow As DataRow = dtab.NewRow
                 xsItem.Xs.Convert(xsItem.Xs, dnewRow)
