@@ -529,7 +529,7 @@ Imports System.IO
             Return
         End If
         ' Val returns a Double, which is converted to Decimal here.
-        _Xssl = CDec(Val(Text))
+        _Xssl = If(Val(Text) > 99999, 100000D, CDec(Val(Text)))
 
         ' Unlike the two earlier rejects, this path leaves Text as it is.
         If _Xssl > 99999 Then
