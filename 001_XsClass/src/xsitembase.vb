@@ -312,9 +312,10 @@ Imports MicrocodeShared
     End Sub
     ''' <summary>
     ''' Adds UseSl to the set's count for this item code. MakeCxOk is skipped when dJumpCx is
-    ''' passed, but the parameter does not set the state's dJumpCx property.
+    ''' passed, and the parameter is copied to the state's dJumpCx property.
     ''' </summary>
     Public Sub AddCxState(ByVal oCxState As XsCxState, Optional ByVal dJumpCx As Boolean = False)
+        oCxState.dJumpCx = dJumpCx
         oCxState.XsSet.SetCxUseSl(Me.Xs.spno.value, oCxState.UseSl)
         If Not dJumpCx Then
             oCxState.Critical.MakeCxOk(Me.Xs.spno.value, oCxState.UseSl)
