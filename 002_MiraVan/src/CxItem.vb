@@ -50,7 +50,7 @@ Public Class CxItem
         Try
             ' Red shadow when the promotion applies, white otherwise; the selection border uses
             ' the same colour.
-            If oCx.IsOk Then
+            If oCx IsNot Nothing AndAlso oCx.IsOk Then
                 c1 = Color.Red
             End If
             If Parent.IsSelected Then
@@ -60,9 +60,9 @@ Public Class CxItem
                 UiTools.DropShadow(bmp, c1, Color.Black, UiTools.ShadowDirections.ARound, 250, 8, 23, True)
             End If
             br.Color = Color.Black
-            gCx.FillRectangle(br, rect)
+            gCx.FillRectangle(br, 0, 0, rect.Width, rect.Height)
             br.Color = Color.Lime
-            gCx.DrawString(strShow, ft, br, rect)
+            gCx.DrawString(strShow, ft, br, New RectangleF(0, 0, rect.Width, rect.Height))
             If Parent.IsSelected Then
                 ' A selected tile grows 2 px on every side, 4 px wider and taller.
                 e.DrawImage(bmp, x - 2, y - 2, Width + 4, Height + 4)
