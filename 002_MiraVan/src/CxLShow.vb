@@ -96,6 +96,7 @@ Public Class CxLShow
         If Ig Is Nothing Then
             Return
         End If
+        Items.Clear()
         Ig.Clear()
         Dim iIndex As Short = 0
         Dim i As Integer
@@ -274,14 +275,14 @@ Public Class CxLShow
                         oFm.Top = (Me.ParentForm.Height - oFm.Height) / 2
                         oFm.Left = (Me.ParentForm.Width - oFm.Width) / 2
                         oFm.ShowDialog()
-                        ' Only a dialog closed with isOK False stops the start. If the dialog
-                        ' throws, the message is shown and StartCx is still raised with the lists
-                        ' made above.
+                        ' A dialog closed with isOK False stops the start. If the dialog
+                        ' throws, the message is shown and nothing starts.
                         If oFm.isOK = False Then
                             Return
                         End If
                     Catch ex As Exception
                         MsgBox(ex.Message)
+                        Return
                     Finally
                         If Not oFm Is Nothing Then
                             oFm.Dispose()
