@@ -226,6 +226,7 @@ Public Class ItemCanSelect
         fnt.Dispose()
         brush.Dispose()
         strF.Dispose()
+        pen1.Dispose()
         If image2 IsNot Nothing Then image2.Dispose()
     End Sub
     Public Sub DrawHaveSon(ByVal e As System.Drawing.Graphics)
