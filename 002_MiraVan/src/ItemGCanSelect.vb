@@ -222,8 +222,8 @@ Public Class ItemGCanSelect
                 e.DrawImage(img1, Me.x, Me.y + TextHeight, TextWidth, 2)
             Else
                 ' The underline ends at the right edge, e.g. a row 300 wide with text 120 wide is
-                ' underlined from x = 180.
-                e.DrawImage(img1, Me.Width - TextWidth + PaddingAdd, Me.y + TextHeight, TextWidth, 2)
+                ' underlined from 180 past the row's x.
+                e.DrawImage(img1, Me.x + Me.Width - TextWidth + PaddingAdd, Me.y + TextHeight, TextWidth, 2)
             End If
 
         End If
@@ -231,6 +231,7 @@ Public Class ItemGCanSelect
         font1.Dispose()
         DrawBrushForeFit.Dispose()
         timeStringFormat.Dispose()
+        pen.Dispose()
         If Not img1 Is Nothing Then
             img1.Dispose()
         End If
