@@ -120,6 +120,7 @@ Partial Public Class JzZq
         Dim bimage As Bitmap = Nothing
         Dim g As Graphics = Nothing
         Dim b As SolidBrush = Nothing
+        Dim fnt As Font = Nothing
         Dim sText As String = ""
         Dim Fcolor As Color = Color.White
 
@@ -136,20 +137,24 @@ Partial Public Class JzZq
             b.Color = bColor
 
             g.FillRectangle(b, 0, 0, Me.Width, Me.Height)
-            midImage = UiTools.halotextV2(g, Me.ClientSize, sText, New Font("幼圆", 30, FontStyle.Bold), Color.FromArgb(60, 0, 0, 0), Fcolor, 4, 5, StringAlignment.Near)
+            fnt = New Font("幼圆", 30, FontStyle.Bold)
+            midImage = UiTools.halotextV2(g, Me.ClientSize, sText, fnt, Color.FromArgb(60, 0, 0, 0), Fcolor, 4, 5, StringAlignment.Near)
+            If _ZqImage IsNot Nothing Then _ZqImage.Dispose()
             _ZqImage = CType(midImage.Clone, Bitmap)
 
             ' The image is centred vertically. Example: Height 80 and an image 50 high give y = 15
             ' before yAdd.
             g.DrawImage(midImage, xAdd, CInt((Me.Height - midImage.Height) / 2) + yAdd, midImage.Width + wAdd, midImage.Height + hAdd)
 
-            hTextImage = UiTools.halotextV2(g, Me.ClientSize, "收款:" & Me.Skje.ToString(), New Font("幼圆", 30, FontStyle.Bold), Color.FromArgb(60, 0, 0, 0), Fcolor, 4, 5, StringAlignment.Near)
+            hTextImage = UiTools.halotextV2(g, Me.ClientSize, "收款:" & Me.Skje.ToString(), fnt, Color.FromArgb(60, 0, 0, 0), Fcolor, 4, 5, StringAlignment.Near)
             ' The paid amount is right-aligned, then shifted 20 px right and stretched 10 px wider
             ' than the offsets alone give.
             g.DrawImage(hTextImage, Me.Width - hTextImage.Width + xAdd + 20, CInt((Me.Height - hTextImage.Height) / 2) + yAdd, hTextImage.Width + wAdd + 10, hTextImage.Height + hAdd)
             ' Drawing straight to the screen shows each frame immediately without waiting for a
             ' Paint. The next Paint replaces it with the resting frame.
-            Me.CreateGraphics.DrawImage(bimage, 0, 0)
+            Using sg As Graphics = Me.CreateGraphics
+                sg.DrawImage(bimage, 0, 0)
+            End Using
         Catch ex As Exception
             ' A failed frame is logged and skipped, so an animation loop keeps going.
             UiTools.WriteError(ex, "")
@@ -175,6 +180,7 @@ Partial Public Class JzZq
             Else
                 b.Dispose()
             End If
+            If fnt IsNot Nothing Then fnt.Dispose()
         End Try
     End Sub
 
