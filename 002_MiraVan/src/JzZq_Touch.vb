@@ -109,8 +109,10 @@ Public Class JzZq_Touch
             SB.Color = bcl '设置背景颜色
             '(使用画刷SB绘制 背景的Rectangle)
             G.FillRectangle(SB, New Rectangle(0, 0, Me.Width, Me.Height))
-            Dim ImageZq2 As Bitmap = UiTools.halotextV2(G, Me.ClientSize, strT, New Font("幼圆", 20, FontStyle.Bold), Color.FromArgb(60, 0, 0, 0), fcl, 4, 5, StringAlignment.Near)
+            Dim Fnt As New Font("幼圆", 20, FontStyle.Bold)
+            Dim ImageZq2 As Bitmap = UiTools.halotextV2(G, Me.ClientSize, strT, Fnt, Color.FromArgb(60, 0, 0, 0), fcl, 4, 5, StringAlignment.Near)
             ' A copy of the last change or prompt image is kept after the drawn one is disposed.
+            If _ZqImage IsNot Nothing Then _ZqImage.Dispose()
             _ZqImage = ImageZq2.Clone
             ' The text is vertically centred, then shifted and stretched by the offsets. A
             ' negative wAdd or hAdd shrinks it.
@@ -119,15 +121,18 @@ Public Class JzZq_Touch
 
             '销售应收
             Dim Ybz As String = "收款:" + Me.Skje.ToString
-            Dim ImageZq21 As Bitmap = UiTools.halotextV2(G, Me.ClientSize, Ybz, New Font("幼圆", 20, FontStyle.Bold), Color.FromArgb(60, 0, 0, 0), fcl, 4, 5, StringAlignment.Near)
+            Dim ImageZq21 As Bitmap = UiTools.halotextV2(G, Me.ClientSize, Ybz, Fnt, Color.FromArgb(60, 0, 0, 0), fcl, 4, 5, StringAlignment.Near)
             ' Skje is right-aligned against the panel edge, and the extra 10 px widens only this
             ' image.
             G.DrawImage(ImageZq21, Me.Width - ImageZq21.Width + xAdd, _
                         CInt((Me.Height - ImageZq21.Height) / 2) + yAdd, ImageZq21.Width + wAdd + 10, ImageZq21.Height + hAdd) '绘制背景图片
             '显示到界面
-            CreateGraphics().DrawImage(BackM, 0, 0)
+            Using GS As Graphics = CreateGraphics()
+                GS.DrawImage(BackM, 0, 0)
+            End Using
             ImageZq21.Dispose()
             ImageZq2.Dispose()
+            Fnt.Dispose()
             G.Dispose() '同时释放这个2个
             BackM.Dispose()
             SB.Dispose()
