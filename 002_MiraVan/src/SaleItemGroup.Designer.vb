@@ -45,7 +45,7 @@ Partial Class SaleItemGroup
         Me.textXsdj.BackColor = System.Drawing.Color.Transparent
         Me.textXsdj.Cursor = System.Windows.Forms.Cursors.Hand
         Me.textXsdj.Font = New System.Drawing.Font("Arial", 10.5!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.textXsdj.ForeColor = System.Drawing.Color.Transparent
+        Me.textXsdj.ForeColor = System.Drawing.Color.White
         Me.textXsdj.Location = New System.Drawing.Point(339, 10)
         Me.textXsdj.Name = "textXsdj"
         Me.textXsdj.Size = New System.Drawing.Size(66, 19)

@@ -145,7 +145,7 @@ Partial Class SaleItemGroup_Touch
         Me.textXsdj.BackColor = System.Drawing.Color.Transparent
         Me.textXsdj.Cursor = System.Windows.Forms.Cursors.Hand
         Me.textXsdj.Font = New System.Drawing.Font("宋体", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
-        Me.textXsdj.ForeColor = System.Drawing.Color.Transparent
+        Me.textXsdj.ForeColor = System.Drawing.Color.White
         Me.textXsdj.Location = New System.Drawing.Point(195, 3)
         Me.textXsdj.Name = "textXsdj"
         Me.textXsdj.Size = New System.Drawing.Size(51, 26)
