@@ -65,10 +65,10 @@ Public Class Chain_Squared
             ' Two statements are sent in one call. Tables(0) is the group list and Tables(1) is
             ' the item list, in the order the names are given.
             ds = Acc.getDataSet(groupsql & ";" & sql, New String() {"SpGroup", "Spgroupmx"})
-            frmQSV2.setDatatableV2(ds.Tables(0), ds.Tables(1), Nothing)
-            '加上分组条件，这样两边的翻页才能一致 加入2017.01.18
-            frmQSV2.GroupBz = "@SaleGroup"
             If frmQSV2 IsNot Nothing Then
+                frmQSV2.setDatatableV2(ds.Tables(0), ds.Tables(1), Nothing)
+                '加上分组条件，这样两边的翻页才能一致 加入2017.01.18
+                frmQSV2.GroupBz = "@SaleGroup"
                 frmQSV2.Visible = True
                 ' The window is kept 70 px shorter than the right-hand panel, so a 600 px panel
                 ' gives 530. _ParentRight must be set before a tile is touched.
@@ -78,7 +78,7 @@ Public Class Chain_Squared
                 frmQSV2.Activate()
             End If
         Catch ex As Exception
-            ' Any failure lands here with this one message, including an unset Acc, frmQSV2 or
+            ' Any failure lands here with this one message, including an unset Acc or
             ' _ParentRight.
             MsgBox("数据有问题，可能正在下载!")
         End Try
@@ -100,8 +100,8 @@ Public Class Chain_Squared
             End If
             sql = String.Format(sql, Replace(_Sc, "'", "''"))
             ds = Acc.getDataSet(groupsql & ";" & sql, New String() {"SpGroup", "Spgroupmx"})
-            frmQSV2.setDatatableV2(ds.Tables(0), ds.Tables(1), Nothing)
             If frmQSV2 IsNot Nothing Then
+                frmQSV2.setDatatableV2(ds.Tables(0), ds.Tables(1), Nothing)
                 frmQSV2.GroupBz = "@Platform"
                 frmQSV2.Visible = True
                 frmQSV2.Height = _ParentRight.Height - 70
@@ -129,8 +129,8 @@ Public Class Chain_Squared
             End If
             sql = String.Format(sql, Replace(_Sc, "'", "''"))
             ds = Acc.getDataSet(groupsql & ";" & sql, New String() {"SpGroup", "Spgroupmx"})
-            frmQSV2.setDatatableV2(ds.Tables(0), ds.Tables(1), Nothing)
             If frmQSV2 IsNot Nothing Then
+                frmQSV2.setDatatableV2(ds.Tables(0), ds.Tables(1), Nothing)
                 frmQSV2.GroupBz = "@FreshGroup"
                 frmQSV2.Visible = True
                 frmQSV2.Height = _ParentRight.Height - 70

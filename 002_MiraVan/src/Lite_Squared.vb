@@ -18,8 +18,8 @@ Public Class Lite_Squared
             ' The two queries run as one batch; Tables(0) holds the groups and Tables(1) their
             ' products, in that order.
             Dim dt = Acc.getDataSet(sql & ";" & sql2, {"SpGroup", "Spgroupmx"})
-            frmQSV2.setDatatableV2(dt.Tables(0), dt.Tables(1), Nothing)
             If Not frmQSV2 Is Nothing Then
+                frmQSV2.setDatatableV2(dt.Tables(0), dt.Tables(1), Nothing)
                 ' GroupBz must match the bz marker used in both queries above.
                 frmQSV2.GroupBz = "@SaleGroup"
                 frmQSV2.Visible = True
@@ -47,8 +47,8 @@ Public Class Lite_Squared
 
             sql2 = String.Format(sql2, _Sc)
             Dim dt = Acc.getDataSet(sql & ";" & sql2, {"SpGroup", "Spgroupmx"})
-            frmQSV2.setDatatableV2(dt.Tables(0), dt.Tables(1), Nothing)
             If Not frmQSV2 Is Nothing Then
+                frmQSV2.setDatatableV2(dt.Tables(0), dt.Tables(1), Nothing)
                 frmQSV2.GroupBz = "@Platform"
                 frmQSV2.Visible = True
                 frmQSV2.Height = _ParentRight.Height - 70
