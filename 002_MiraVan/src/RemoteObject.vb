@@ -127,7 +127,8 @@ Public Class RemoteObject
             If Mid(UCase(obox.Name), 1, 3) = "COM" Then
                 Dim mComb As ComboBox = CType(obox, ComboBox)
                 ostr = Replace(UCase(obox.Name), "COM", "") '显示控件
-                mComb.SelectedValue = oInfo.getValue(ostr)
+                oNewInfo = mComb.SelectedValue
+                oOldInfo = oInfo.getOldValue(ostr)
             End If
             If oNewInfo <> oOldInfo Then Return True
         Next
