@@ -201,8 +201,11 @@ Public Class SaleItemGroup_Touch
 
         Else
             If oSaveState Is Nothing Then
-                Me.SaleItemSon.Items.Clear()
-                Me.SaleItemSon.Controls.Clear()
+                Do While Me.SaleItemSon.Items.Count > 0
+                    Dim oSon As SaleItemSon = CType(Me.SaleItemSon.Items.Item(0), SaleItemSon)
+                    Me.SaleItemSon.RemoveItem(oSon)
+                    oSon.Dispose()
+                Loop
             Else
                 Dim iRmsave As Integer = 0
                 Dim bCanDel As Boolean = True
