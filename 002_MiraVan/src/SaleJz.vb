@@ -168,12 +168,16 @@ Public Class SaleJz
             G.Clear(Color.Black)
             G.FillRectangle(Sb, 0, 0, PTop.Width, PTop.Height)
 
-            Dim Bim As Bitmap = UiTools.halotextV2(G, Me.ClientSize, "本次销售额:" & Xsje.ToString & "元", New Font("幼圆", 40, FontStyle.Bold), Color.FromArgb(60, 0, 0, 0), Color.Lime, 4, 5, StringAlignment.Near)
+            Dim Fnt As New Font("幼圆", 40, FontStyle.Bold)
+            Dim Bim As Bitmap = UiTools.halotextV2(G, Me.ClientSize, "本次销售额:" & Xsje.ToString & "元", Fnt, Color.FromArgb(60, 0, 0, 0), Color.Lime, 4, 5, StringAlignment.Near)
+            Fnt.Dispose()
             G.DrawImage(Bim, 0 + xAdd, 0 + yAdd, Bim.Width + wAdd, Bim.Height + hAdd)
 
             ' The frame is composed off-screen and drawn straight onto the panel, so it is not
             ' retained. The Paint handlers redraw it at zero offset.
-            PTop.CreateGraphics.DrawImage(Bm, 0, 0)
+            Using Pg As Graphics = PTop.CreateGraphics
+                Pg.DrawImage(Bm, 0, 0)
+            End Using
             Bim.Dispose()
             Bm.Dispose()
             G.Dispose()
@@ -199,20 +203,25 @@ Public Class SaleJz
             CType(Sb, SolidBrush).Color = BackColor
             G.FillRectangle(Sb, 0, 0, PBottom.Width, PBottom.Height)
 
-            Dim Bzq As Bitmap = UiTools.halotextV2(G, Me.ClientSize, cx, New Font("幼圆", 40, FontStyle.Bold), Color.FromArgb(60, 0, 0, 0), txtColor, 4, 5, StringAlignment.Near)
+            Dim Fnt As New Font("幼圆", 40, FontStyle.Bold)
+            Dim Bzq As Bitmap = UiTools.halotextV2(G, Me.ClientSize, cx, Fnt, Color.FromArgb(60, 0, 0, 0), txtColor, 4, 5, StringAlignment.Near)
             ' A copy is kept after Bzq is disposed below.
+            If _ZqImage IsNot Nothing Then _ZqImage.Dispose()
             _ZqImage = Bzq.Clone
 
             ' The change text is centred vertically. With the 76-pixel panel and a 50-pixel image,
             ' it is drawn at y = 13 plus yAdd.
             G.DrawImage(Bzq, -5 + xAdd, CInt((PBottom.Height - Bzq.Height) / 2) + yAdd, Bzq.Width + wAdd, Bzq.Height + hAdd)
 
-            Dim Bim As Bitmap = UiTools.halotextV2(G, Me.ClientSize, "收款:" & Skje.ToString, New Font("幼圆", 40, FontStyle.Bold), Color.FromArgb(60, 0, 0, 0), txtColor, 4, 5, StringAlignment.Far)
+            Dim Bim As Bitmap = UiTools.halotextV2(G, Me.ClientSize, "收款:" & Skje.ToString, Fnt, Color.FromArgb(60, 0, 0, 0), txtColor, 4, 5, StringAlignment.Far)
+            Fnt.Dispose()
 
             ' Right-aligned, so the received amount ends at the panel's right edge whatever its
             ' width.
             G.DrawImage(Bim, PBottom.Width - Bim.Width + xAdd, CInt((PBottom.Height - Bim.Height) / 2) + yAdd, Bim.Width + wAdd, Bim.Height + hAdd)
-            PBottom.CreateGraphics.DrawImage(Bm, 0, 0)
+            Using Pg As Graphics = PBottom.CreateGraphics
+                Pg.DrawImage(Bm, 0, 0)
+            End Using
             Bim.Dispose()
             Bzq.Dispose()
             G.Dispose()
