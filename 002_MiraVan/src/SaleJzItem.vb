@@ -74,10 +74,14 @@ Public Class SaleJzItem
 
             g = Graphics.FromImage(img)
             g.Clear(Me.Parent.BackColor)
-            bmpFkIndex = halotextV2(Me.CreateGraphics, Me.ClientSize, MicrocodeShared.MicrocodeStrIoClass.GetS.BcString(Me.FkIndex.ToString, 3, "0", "Q"), New Font("幼圆", 40, FontStyle.Bold), Color.FromArgb(60, 0, 0, 0), Color.White, 5, 5, StringAlignment.Center)
-            bmpFkId = halotextV2(Me.CreateGraphics, Me.ClientSize, FkIdShow, New Font("幼圆", 22, FontStyle.Bold), Color.FromArgb(60, 0, 0, 0), Color.White, 4, 5, StringAlignment.Near)
-            bmpFkFs = halotextV2(Me.CreateGraphics, Me.ClientSize, FkFsShow, New Font("幼圆", 30, FontStyle.Bold), Color.FromArgb(60, 0, 0, 0), Color.White, 4, 5, StringAlignment.Near)
-            bmpFkJe = halotextV2(Me.CreateGraphics, Me.ClientSize, F2(oXsFkItem.Xsfk.fkje.value), New Font("幼圆", 45, FontStyle.Bold), Color.FromArgb(60, 0, 0, 0), Color.White, 4, 5, StringAlignment.Far)
+            Using gText As Graphics = Me.CreateGraphics
+                Using fIndex As New Font("幼圆", 40, FontStyle.Bold), fId As New Font("幼圆", 22, FontStyle.Bold), fFs As New Font("幼圆", 30, FontStyle.Bold), fJe As New Font("幼圆", 45, FontStyle.Bold)
+                    bmpFkIndex = halotextV2(gText, Me.ClientSize, MicrocodeShared.MicrocodeStrIoClass.GetS.BcString(Me.FkIndex.ToString, 3, "0", "Q"), fIndex, Color.FromArgb(60, 0, 0, 0), Color.White, 5, 5, StringAlignment.Center)
+                    bmpFkId = halotextV2(gText, Me.ClientSize, FkIdShow, fId, Color.FromArgb(60, 0, 0, 0), Color.White, 4, 5, StringAlignment.Near)
+                    bmpFkFs = halotextV2(gText, Me.ClientSize, FkFsShow, fFs, Color.FromArgb(60, 0, 0, 0), Color.White, 4, 5, StringAlignment.Near)
+                    bmpFkJe = halotextV2(gText, Me.ClientSize, F2(oXsFkItem.Xsfk.fkje.value), fJe, Color.FromArgb(60, 0, 0, 0), Color.White, 4, 5, StringAlignment.Far)
+                End Using
+            End Using
             ' Centred vertically. For example, with Height 72 and a 50-pixel image, y is 11.
             g.DrawImage(bmpFkIndex, 0, 0 + CInt((Height - bmpFkIndex.Height) / 2), bmpFkIndex.Width, bmpFkIndex.Height)
 
@@ -91,7 +95,11 @@ Public Class SaleJzItem
             g.DrawImage(bmpFkJe, Width - bmpFkJe.Width, 0, bmpFkJe.Width, Height)
 
             ' img is disposed in Finally, so the background must be a copy of it.
+            Dim oldBackground As Image = Me.BackgroundImage
             Me.BackgroundImage = img.Clone
+            If oldBackground IsNot Nothing Then
+                oldBackground.Dispose()
+            End If
 
         Catch ex As Exception
             WriteError(ex, "")
@@ -104,6 +112,9 @@ Public Class SaleJzItem
             End If
             If Not bmpFkIndex Is Nothing Then
                 bmpFkIndex.Dispose()
+            End If
+            If Not bmpFkJe Is Nothing Then
+                bmpFkJe.Dispose()
             End If
 
 
