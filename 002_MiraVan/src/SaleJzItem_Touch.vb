@@ -84,11 +84,16 @@ Public Class SaleJzItem_Touch
             bp = Drawing.Graphics.FromImage(Bmp)
             bp.Clear(Color.DarkGray)
             '-----------------------------------------
-            bmp_outer_Name = halotextV2(Me.CreateGraphics, Me.ClientSize, MicrocodeShared.MicrocodeStrIoClass.GetS.BcString(FkIndex.ToString, 3, "0", "Q"), New Font("幼圆", 20, FontStyle.Bold), Color.FromArgb(60, 0, 0, 0), Color.White, 5, 5, StringAlignment.Center)
+            Using g1 As Graphics = Me.CreateGraphics, oFont1 As New Font("幼圆", 20, FontStyle.Bold), _
+                  g2 As Graphics = Me.CreateGraphics, oFont2 As New Font("宋体", 16, FontStyle.Bold), _
+                  g3 As Graphics = Me.CreateGraphics, oFont3 As New Font("宋体", 18, FontStyle.Bold), _
+                  g4 As Graphics = Me.CreateGraphics, oFont4 As New Font("宋体", 30, FontStyle.Bold)
+                bmp_outer_Name = halotextV2(g1, Me.ClientSize, MicrocodeShared.MicrocodeStrIoClass.GetS.BcString(FkIndex.ToString, 3, "0", "Q"), oFont1, Color.FromArgb(60, 0, 0, 0), Color.White, 5, 5, StringAlignment.Center)
 
-            bmp_outer_FkId = halotextV2(Me.CreateGraphics, Me.ClientSize, FkIdShow(), New Font("宋体", 16, FontStyle.Bold), Color.FromArgb(60, 0, 0, 0), Color.White, 4, 5, StringAlignment.Near)
-            bmp_outer_JE = halotextV2(Me.CreateGraphics, Me.ClientSize, FkFsShow(), New Font("宋体", 18, FontStyle.Bold), Color.FromArgb(60, 0, 0, 0), Color.White, 4, 5, StringAlignment.Near)
-            pb_money = halotextV2(Me.CreateGraphics, Me.ClientSize, F2(oXsFkItem.Xsfk.fkje.value), New Font("宋体", 30, FontStyle.Bold), Color.FromArgb(60, 0, 0, 0), Color.White, 4, 5, StringAlignment.Far)
+                bmp_outer_FkId = halotextV2(g2, Me.ClientSize, FkIdShow(), oFont2, Color.FromArgb(60, 0, 0, 0), Color.White, 4, 5, StringAlignment.Near)
+                bmp_outer_JE = halotextV2(g3, Me.ClientSize, FkFsShow(), oFont3, Color.FromArgb(60, 0, 0, 0), Color.White, 4, 5, StringAlignment.Near)
+                pb_money = halotextV2(g4, Me.ClientSize, F2(oXsFkItem.Xsfk.fkje.value), oFont4, Color.FromArgb(60, 0, 0, 0), Color.White, 4, 5, StringAlignment.Far)
+            End Using
 
             ' Centred vertically: a 40-pixel image on a 52-pixel row starts at y 6.
             bp.DrawImage(bmp_outer_Name, 0, CInt(0 + (Me.Height - bmp_outer_Name.Height) / 2), bmp_outer_Name.Width, bmp_outer_Name.Height)
@@ -101,7 +106,11 @@ Public Class SaleJzItem_Touch
             bp.DrawImage(pb_money, Me.Width - pb_money.Width - 10, 0, pb_money.Width, Me.Height)
 
             ' A copy is kept because Bmp is disposed in Finally.
+            Dim oldImage As Image = Me.BackgroundImage
             Me.BackgroundImage = Bmp.Clone
+            If Not oldImage Is Nothing Then
+                oldImage.Dispose()
+            End If
 
 
         Catch ex As Exception
