@@ -373,6 +373,8 @@ Public Class SaleView
             oSaleTotal.Xsje = 0
 
             UiTools.WriteString("Isale.Visible True")
+            ClearJzzq()
+            oJzZq.Visible = False
             If oSaleTotal.Visible = False Then oSaleTotal.Visible = True
             UiTools.WriteString("oxjZk.Clear")
             oXjzk.Clear()

@@ -465,6 +465,8 @@ Public Class SaleView_Touch
         _IsJz = False
 
         oSaleTotal.Xsje = 0
+        ClearJzzq()
+        oJzZq.Visible = False
         oSaleTotal.Visible = True
 
         oXjzk.Clear()
