@@ -188,7 +188,9 @@ Public Class SaleView_Touch
     ''' </summary>
     Private Sub DrawLightObj()
         _Timer.Stop()
-        DrawShowxx(pShowXx.CreateGraphics)
+        Using gPanel As Graphics = pShowXx.CreateGraphics
+            DrawShowxx(gPanel)
+        End Using
 
     End Sub
 
@@ -252,7 +254,7 @@ Public Class SaleView_Touch
                 RemoveHandler CType(oDel, SaleItemGroup_Touch).DbClickItem, AddressOf DbClickItem
 
             End If
-            If oDel.GetType Is GetType(SaleXjItem) Then
+            If oDel.GetType Is GetType(SaleXj) Then
                 CType(oDel, SaleXj).Dispose()
             End If
         End If
@@ -646,13 +648,14 @@ Public Class SaleView_Touch
         Dim oB As SolidBrush = New SolidBrush(Color.FromArgb(180, Color.Lime))
         Dim oP As Pen = New Pen(Color.Red, 4)
         Dim bTextBmp As Bitmap = Nothing
+        Dim oFont As Font = New Font("黑体", 20, FontStyle.Bold)
 
         Try
             g.Clear(Color.Black)
             g.FillRectangle(oB, 0, 0, bmp.Width, bmp.Height)
             g.DrawRectangle(oP, 0, 0, bmp.Width, bmp.Height)
 
-            bTextBmp = UiTools.halotextV2(g, pShowXx.ClientSize, _ShowXx, New Font("黑体", 20, FontStyle.Bold), Color.FromArgb(80, Color.Black), Color.White, 2, 3, StringAlignment.Near)
+            bTextBmp = UiTools.halotextV2(g, pShowXx.ClientSize, _ShowXx, oFont, Color.FromArgb(80, Color.Black), Color.White, 2, 3, StringAlignment.Near)
 
 
             ' _OffSetY, which is 3, shifts the text down from the top edge.
@@ -666,6 +669,7 @@ Public Class SaleView_Touch
             If Not oP Is Nothing Then oP.Dispose()
             If Not oB Is Nothing Then oB.Dispose()
             If Not bTextBmp Is Nothing Then bTextBmp.Dispose()
+            If Not oFont Is Nothing Then oFont.Dispose()
         End Try
     End Sub
 End Class
