@@ -75,6 +75,7 @@ Public Class SaleXjItem
 
         SF.Dispose()
         BrushText.Dispose()
+        FontText.Dispose()
         ImageRec = Nothing
         TextRec = Nothing
 
