@@ -167,7 +167,9 @@ Public Class SaleXjZk
                 i = i + 1
             Next
 
-            Parent.CreateGraphics.DrawImage(OnceBitMap, 0, 0)
+            Using ParentGraph As Graphics = Parent.CreateGraphics()
+                ParentGraph.DrawImage(OnceBitMap, 0, 0)
+            End Using
         Catch ex As Exception
             UiTools.WriteError(ex, "")
             MsgBox(ex.Message)
