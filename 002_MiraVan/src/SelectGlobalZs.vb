@@ -266,9 +266,9 @@ Public Class SelectGlobalZs
         If oGroup Is Nothing Then
             Exit Sub
         End If
-        ' The page is sized from the form, not from pShow.
-        oGroup.Page.Height = Me.Height - 1
-        oGroup.Page.Width = Me.Width - 1
+        ' The page is sized from pShow, the area it draws in.
+        oGroup.Page.Height = Me.pShow.Height - 1
+        oGroup.Page.Width = Me.pShow.Width - 1
         oGroup.DrawMe()
     End Sub
 
