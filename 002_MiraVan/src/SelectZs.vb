@@ -306,8 +306,8 @@ Public Class SelectZs
         If Me.oGroup Is Nothing Then
             Return
         End If
-        Me.oGroup.Page.Height = Me.Height - 1
-        Me.oGroup.Page.Width = Me.Width - 1
+        Me.oGroup.Page.Height = Me.pShow.Height - 1
+        Me.oGroup.Page.Width = Me.pShow.Width - 1
         Me.oGroup.DrawMe()
     End Sub
 
