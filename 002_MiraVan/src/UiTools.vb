@@ -215,8 +215,10 @@ Module UiTools
         Dim sf As New StringFormat
         sf.Alignment = StringAlignment.Center
         tempPath.AddString(text, fnt.FontFamily, fnt.Style, fnt.Size, rect, sf)
-        g.DrawPath(New Pen(haloColor, 1), tempPath)
-        g.FillPath(New SolidBrush(haloColor), tempPath)
+        Using haloPen As New Pen(haloColor, 1), haloBrush As New SolidBrush(haloColor)
+            g.DrawPath(haloPen, tempPath)
+            g.FillPath(haloBrush, tempPath)
+        End Using
         g.Dispose()
         Dim destBitMap As New Bitmap(rect.Width, rect.Height)
         g = Graphics.FromImage(destBitMap)
@@ -226,7 +228,10 @@ Module UiTools
         g.DrawImage(tempBitmap, rect)
         ' tempPath keeps full-size coordinates, because the scale lived only in the scratch
         ' Graphics. The crisp text is filled over the stretched halo.
-        g.FillPath(New SolidBrush(foreColor), tempPath)
+        Using foreBrush As New SolidBrush(foreColor)
+            g.FillPath(foreBrush, tempPath)
+        End Using
+        tempBitmap.Dispose()
         tempPath.Dispose()
         sf.Dispose()
         g.Dispose()
@@ -265,7 +270,8 @@ Module UiTools
         Runtime.InteropServices.Marshal.Copy(_ptr, _rgbValues, 0, _byte) '从输入指针复制源,结果存放于数组rgbValues中
 
         newX = 0
-        For i = 0 To _byte - pixSize Step pixSize
+        For k = 0 To _rect.Width * _rows - 1
+            i = (k \ _rect.Width) * _bmpInfo.Stride + (k Mod _rect.Width) * pixSize
             r = _rgbValues(i)
             g = _rgbValues(i + 1)
             b = _rgbValues(i + 2)
@@ -411,8 +417,9 @@ Module UiTools
         End If
         ' The shape is spread outward by about iOffset / 2 pixels and then box-blurred with nBlur
         ' as the box size.
-        tBitMap = OffSetImageOk(tBitMap, Tcolor, iOffset)
-        poutBitMap = GetBlurBitMapV2(tBitMap, nBlur)
+        Dim spreadBitMap As Bitmap = OffSetImageOk(tBitMap, Tcolor, iOffset)
+        poutBitMap = GetBlurBitMapV2(spreadBitMap, nBlur)
+        spreadBitMap.Dispose()
         tBitMap.Dispose()
         myBrush.Dispose()
         g.Dispose()
@@ -540,6 +547,7 @@ Module UiTools
             Dim daos As Point = GetTyXy(0, 0, iOffSet, iOffSet, i)
             g.DrawImage(tBitMap, daos.X, daos.Y)
         Next
+        g.Dispose()
         tBitMap.Dispose()
         Return oNewBitMap
     End Function
@@ -789,7 +797,7 @@ Module UiTools
                         oShadowGraphics = Graphics.FromImage(oShadow2Bitmap)
                         oShadowGraphics.DrawImage(SourceImage, New Rectangle(0, ShadowDistance, SourceImage.Width, SourceImage.Height), 0, 0, SourceImage.Width, SourceImage.Height, GraphicsUnit.Pixel)
                     Case UiTools.ShadowDirections.BOTTOM_RIGHT
-
+                        oShadowGraphics.DrawImage(SourceImage, New Rectangle(0, 0, SourceImage.Width, SourceImage.Height), 0, 0, SourceImage.Width, SourceImage.Height, GraphicsUnit.Pixel)
                     Case UiTools.ShadowDirections.BOTTOM_LEFT
                         oShadowGraphics.Dispose()
                         ' Horizontal flip sends the shadow to the left, so the source is drawn
@@ -808,6 +816,7 @@ Module UiTools
                         oShadowGraphics.Dispose()
                         oShadow2Bitmap.RotateFlip(RotateFlipType.RotateNoneFlipNone)
                         oShadowGraphics = Graphics.FromImage(oShadow2Bitmap)
+                        oShadowGraphics.DrawImage(SourceImage, New Rectangle(ShadowDistance, ShadowDistance, SourceImage.Width, SourceImage.Height), 0, 0, SourceImage.Width, SourceImage.Height, GraphicsUnit.Pixel)
                 End Select
 
                 oShadowGraphics.Dispose()
@@ -847,8 +856,8 @@ Module UiTools
         Dim textSize As Size = Size.Round(g.MeasureString(text, fnt, oSizeF))
         Dim drawPoint As New Point(5, 5)
         Dim rect As New Rectangle(drawPoint, textSize)
-        ' Height is divided by 4 and width by 5 while the matrix still scales by 0.2 both ways.
-        Dim tempBitmap As New Bitmap(textSize.Width \ 5, textSize.Height \ 4)
+        ' Width and height are both divided by 5 to match the 0.2 scale of the matrix.
+        Dim tempBitmap As New Bitmap(textSize.Width \ 5, textSize.Height \ 5)
 
         Dim myPen As New Pen(haloColor, 1)
         Dim halBr As New SolidBrush(haloColor)
@@ -879,6 +888,7 @@ Module UiTools
         rect.Offset(OffX, OFFy)
         g.DrawImage(tempBitmap, rect)
         g.FillPath(txtBr, tempPath)
+        tempBitmap.Dispose()
 
         tempPath.Dispose()
         sf.Dispose()
@@ -1104,9 +1114,9 @@ Module UiTools
         For x As Integer = 0 To image_original.Width - 1 Step 1
             For y As Integer = 0 To image_original.Height - 1 Step 1
                 mColor = image_original.GetPixel(x, y)
-                ' A pixel is kept only if all three channels are non-zero. Any colour with a zero
-                ' channel, such as pure red (255,0,0), is left as empty and blurs as black.
-                If mColor.R <> 0 And mColor.G <> 0 And mColor.B <> 0 Then
+                ' A pixel is kept unless all three channels are zero. Pure black is left as empty,
+                ' which blurs the same as black.
+                If mColor.R <> 0 Or mColor.G <> 0 Or mColor.B <> 0 Then
                     grayarr1(x, y) = mColor
                 End If
             Next
