@@ -59,7 +59,13 @@ Public Class WindowKeys
                 ' Decimal (110), Add (107) and Subtract (109) minus 64 give ".", "+" and "-".
                 sKey = Convert.ToChar(e.KeyValue - 64)
             Case Keys.Oem1 To Keys.Oem102
-                sKey = Convert.ToChar(e.KeyValue - 144)
+                ' Oem1 (186) to Oemtilde (192) and OemOpenBrackets (219) to OemQuotes (222) give their
+                ' US layout characters, except that Oemplus gives "+", as Add does.
+                If e.KeyValue <= Keys.Oemtilde Then
+                    sKey = ";+,-./`".Substring(e.KeyValue - Keys.Oem1, 1)
+                ElseIf e.KeyValue >= Keys.OemOpenBrackets AndAlso e.KeyValue <= Keys.OemQuotes Then
+                    sKey = "[\]'".Substring(e.KeyValue - Keys.OemOpenBrackets, 1)
+                End If
             Case Else
         End Select
 
