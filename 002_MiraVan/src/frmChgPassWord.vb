@@ -55,6 +55,12 @@ Public Class frmChgPassWord
                 Exit Sub
             End If
 
+            If Me.text_PasswordNew.Text = "" Then
+                MsgBox("【新密码】不能为空!!", , "密码检测")
+                text_PasswordNew.Focus()
+                Exit Sub
+            End If
+
             If Me.text_PasswordNew.Text = Me.textPassword.Text Then
                 MsgBox("设置的【新密码】和【原密码】一致!!", , "密码检测")
                 text_PasswordNew.Focus()
