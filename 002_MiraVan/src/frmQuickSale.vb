@@ -210,7 +210,7 @@ Public Class frmQuickSale
             dTouch.SetNowPage(dTouch.NowPage + 1, dTab.Rows.Count)
             ShowData()
         Else
-            dTouch2.SetNowPage(dTouch2.NowPage + 1, dTab2.Rows.Count)
+            dTouch2.SetNowPage(dTouch2.NowPage + 1, dTab2Rows.Length)
             ShowData2()
         End If
         sender.backcolor = bCoColoro
