@@ -342,7 +342,7 @@ Public Class frmQuickSaleV2
         ' Each new index is written into the row before the next lookup. Select sees modified
         ' rows, so two unindexed rows never get the same slot.
         For Each oRow As DataRow In dTab.Rows
-            sRowIndex = oRow("RowIndex")
+            sRowIndex = oRow("RowIndex").ToString()
             If sRowIndex.Contains("--") = False Then
                 sRowIndex = checkRowIndexInTable(dTab)
                 If sRowIndex <> "" Then
@@ -413,7 +413,7 @@ Public Class frmQuickSaleV2
         Dim oRow As DataRow
         Dim sRowIndex As String = ""
         For Each oRow In oRows
-            sRowIndex = oRow("RowIndex")
+            sRowIndex = oRow("RowIndex").ToString()
             If sRowIndex.Contains("--") = False Then
                 sRowIndex = checkRowIndexInTable2(dTab2, sId)
                 If sRowIndex <> "" Then
