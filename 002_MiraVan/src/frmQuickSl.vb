@@ -253,6 +253,7 @@ Public Class frmQuickSl
             Case "ENTER"
                 Me.SetXs()
                 Exit Sub
+            Case "ESC"
             Case Else
                 Me.labText.Text += sKeyString
         End Select
