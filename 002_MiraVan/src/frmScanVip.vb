@@ -26,9 +26,9 @@ Public Class frmScanVip
             If UCase(value) = "SEEK" Then
                 Dim number As Int16 = 0
                 Dim obj As New Random '产生一个Seed（随机数种子）
-                ' LoadColor must run before MMM is set to "SEEK". With an empty list, Next gets -1
-                ' and throws.
-                number = obj.Next(_colorList.Count - 1) '产生随机数
+                ' LoadColor must run before MMM is set to "SEEK". With an empty list, Item(0)
+                ' throws.
+                number = obj.Next(_colorList.Count) '产生随机数
                 obj = Nothing
                 Me.BackColor = _colorList.Item(number)
                 Me.labTitle.Text = "(会员查询)请刷卡..."
@@ -263,14 +263,16 @@ Public Class frmScanVip
             If Para.kqScanMode.Value Then timer.Start()
         Else
             If Para.vipScanMode.Value Then timer.Start()
-            ' The IC dialog is modal and opens during Load. A successful read fills the box and
-            ' submits it at once.
+            ' The IC dialog is modal and opens during Load. A successful read is accepted at
+            ' once.
             If Para.isTrue(Para.ICVipId.Value) Then
                 Dim IC As New ICCard_APP.ICProperty
                 '开始扫描IC卡
                 If GetICVipId(IC) Then
-                    Me.textId.Text = IC.vipInfo.vipId.Trim
-                    EnteYes()
+                    timer.Stop()
+                    timer.Dispose()
+                    _Id = IC.vipInfo.vipId.Trim
+                    Me.Close()
                 End If
             End If
         End If

@@ -75,9 +75,9 @@ Public Class frmSeekVip
         Dim sType As String = ""
         Dim mValue As Int16 = 0
         Dim mRandom As New Random
-        ' LoadColor must run before this. With the 26 colours it adds, Next(25) gives an index
-        ' from 0 to 24. If the list is empty, Next gets -1 and throws.
-        mValue = mRandom.Next(_colorList.Count - 1)
+        ' LoadColor must run before this. With the 26 colours it adds, Next(26) gives an index
+        ' from 0 to 25. If the list is empty, _colorList(0) throws.
+        mValue = mRandom.Next(_colorList.Count)
         mRandom = Nothing
         Me.BackColor = _colorList(mValue)
         Dim sLy As String = ""
