@@ -100,7 +100,7 @@ Public Class frmSeekVip
                     If Val(Yw_item.valuefield.value.ToString) > 0 Then
                         sJb = Yw_item.valuefield.value.ToString
                     End If
-                    If Val(Yw_item.valuemain.ToString) > 0 Then
+                    If Val(Yw_item.valuemain.value.ToString) > 0 Then
                         sJf = Yw_item.valuemain.value.ToString
                     End If
                     lab_Jf.Visible = True
