@@ -12,6 +12,8 @@ Public Class frmSr
     Sub setValue()
         Me.labMS.Text = Me._show
         Me.textValue.Text = ""
+        Me._Value = "@_CANC_@"
+        Me._Canc = False
         If Me._isPassword Then
             Me.textValue.PasswordChar = "*"
         Else
@@ -19,15 +21,15 @@ Public Class frmSr
         End If
     End Sub
     Sub SrOk()
-        _Value = Me.textValue.Text
-        ' _Value already holds the rejected text here, so closing the form later without CancSr no
-        ' longer returns the cancel marker. Empty text also fails IsNumeric.
-        If Not (IsNumeric(_Value)) Then
+        ' _Value is only set once the text is accepted, so closing the form later without CancSr
+        ' still returns the cancel marker. Empty text also fails IsNumeric.
+        If Me._isNumeric AndAlso Not (IsNumeric(Me.textValue.Text)) Then
             MsgBox("请输入有效的数字!!")
             Me.textValue.Focus()
             Me.textValue.SelectAll()
             Exit Sub
         End If
+        _Value = Me.textValue.Text
         Me._Canc = False
         Me.Close()
     End Sub

@@ -195,7 +195,7 @@ Public Class CheckoutTests
 
     <Fact>
     Public Sub InputDialogRefusesTextThatIsNoNumberOrCancels()
-        Using f As New frmSr With {._show = "充值金额"}
+        Using f As New frmSr With {._show = "充值金额", ._isNumeric = True}
             f.setValue()
             f.Show()
             Find(f, "textValue").Text = "x"
