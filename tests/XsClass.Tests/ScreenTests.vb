@@ -39,9 +39,12 @@ Public Class ScreenTests
                                     End Function)
     End Function
 
-    ''' <summary>A picker (SelectZs/SelectGlobalZs/SelectCx): the keys, then Enter.</summary>
+    ''' <summary>A picker (SelectZs/SelectGlobalZs/SelectCx): the keys, then Enter, once its choices are
+    ''' listed (its Load calls DoEvents, which lets the answer in before them; labSM keeps its designer text till then).</summary>
     Private Shared Function Pick(sForm As String, ParamArray k() As Keys) As KeyValuePair(Of String, Func(Of Form, Boolean))
         Return Answer(sForm, Function(f)
+                                 If f.Controls.Find("labSM", True).Any(Function(c) c.Text = "Label1") Then Return False
+                                 If f.Controls.Find("ISelect", True).Any(Function(c) CType(c, GroupTools.IGroupI).SelectItem Is Nothing) Then Return False
                                  Press(f, k.Concat({Keys.Enter}).ToArray)
                                  Return True
                              End Function)
