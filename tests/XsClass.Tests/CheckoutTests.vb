@@ -52,6 +52,11 @@ Public Class CheckoutTests
         Key(t, "ZKXJ_BFB", "90")
         Assert.Equal(9D, t.Sale.Hjje(XsSetInfo.HjMode.XS))
         Assert.Equal("小计折扣减(90)", t.Sale.XjZkItems(0).XjZk.longmc.value)
+        t = Till("00000002") ' after an amount off, before a round-off
+        Key(t, "ZKXJ_JE", "2.05")
+        Key(t, "ZKXJ_BFB", "90")
+        Key(t, "ZKXJ_XJ0")
+        Assert.Equal(9.2D, t.Sale.Hjje(XsSetInfo.HjMode.XS))
     End Sub
 
     <Fact>
@@ -61,6 +66,11 @@ Public Class CheckoutTests
         Key(t, "ZKXJ_BFB", "90")
         Key(t, "ZKXJ_BFB", "80")
         Assert.Equal(8D, t.Sale.Hjje(XsSetInfo.HjMode.XS))
+        t = Till("00000002") ' replaced after a round-off
+        Key(t, "ZKXJ_BFB", "90")
+        Key(t, "ZKXJ_XJ0")
+        Key(t, "ZKXJ_BFB", "80")
+        Assert.Equal(9.9D, t.Sale.Hjje(XsSetInfo.HjMode.XS))
     End Sub
 
     <Fact>
@@ -178,7 +188,7 @@ Public Class CheckoutTests
     End Sub
 
     <Fact>
-    Public Sub ChangePasswordDialogRefusesUnequalNewPasswords()
+    Public Sub ChangePasswordDialogRefusesUnequalOrEmptyNewPasswords()
         Using f As New frmChgPassWord With {.sOldPassword = "111"}
             f.SetValue("修改会员密码")
             f.Show()
@@ -190,11 +200,18 @@ Public Class CheckoutTests
             End Using
             Assert.Contains("【新密码】和【确认密码】不一致!!", Boxes)
             Assert.Equal("NO_PASS", f.sPassWord)
+            Find(f, "text_PasswordNew").Text = ""
+            Find(f, "text_PasswordNewTow").Text = ""
+            Using Answering()
+                CType(Find(f, "buttYes"), Button).PerformClick()
+            End Using
+            Assert.Contains("【新密码】不能为空!!", Boxes)
+            Assert.Equal("NO_PASS", f.sPassWord)
         End Using
     End Sub
 
     <Fact>
-    Public Sub InputDialogRefusesTextThatIsNoNumberOrCancels()
+    Public Sub InputDialogRefusesTextThatIsNoNumberOnlyWhereOneIsAskedOrCancels()
         Using f As New frmSr With {._show = "充值金额", ._isNumeric = True}
             f.setValue()
             f.Show()
@@ -206,6 +223,15 @@ Public Class CheckoutTests
             Assert.True(f.Visible)
             f.CancSr()
             Assert.Equal("@_CANC_@", f._Value)
+        End Using
+        Using f As New frmSr With {._show = "请输入充值密码", ._isPassword = True} ' a password need not be a number
+            f.setValue()
+            f.Show()
+            Find(f, "textValue").Text = "ab12"
+            Using Answering()
+                Raise(Find(f, "labOk"), "OnClick", EventArgs.Empty)
+            End Using
+            Assert.Equal("ab12", f._Value)
         End Using
     End Sub
 

@@ -80,6 +80,8 @@ Public Class DeviceTests
         t.Run("XJ")
         t.Run("IC_JZ")
         Assert.Equal("IC", t.Sale.XsFkItems(0).Xsfk.fkid.value)
+        ' Confirmed before checkout: checkout does not debit again and records the amount paid.
+        Assert.True(t.Sale.IC_Card_JZ_OK())
         t.Run("JZOK")
         Assert.Equal("15", CardValue(f, "Cash_data_Syje"))
         t.AccXs.SetMode(IAccSqliteInterFace.E_SetMode.Xs)
@@ -122,6 +124,8 @@ Public Class DeviceTests
         Assert.Equal("80", CardValue(f, "Cash_data_Syje"))
         Assert.Contains("充值后金额:80.00", s)
         Assert.Contains("备份打印" & sId, s)
+        Assert.Equal("本卡本次已经充值成功!!已经重复操作!!", t.Sale.VipICFill("JE", oIc, "", "30"))
+        Assert.Equal(80D, CDec(Hq(t, "select syje from card where id=@p0", sId)))
     End Sub
 
     <Fact>
@@ -245,6 +249,7 @@ Public Class DeviceTests
         Dim oList As New PrintList With {.saveFile = IO.Path.Combine(sBin, "..", "PrintList.Xml")}
         oList.items.Add(New PrinterItem With {.printerName = sId & "A", .BmId = "A", .printerTemplate = IO.Path.Combine(sBin, "Setup", "Receipt.txt")})
         oList.items.Add(New PrinterItem With {.printerName = sId & "B", .BmId = "B", .printerTemplate = sFrx})
+        oList.items.Add(New PrinterItem With {.printerName = sId & "C", .BmId = "ALL", .printerTemplate = sFrx})
         Try
             oList.SaveToFile()
             t.Para.usePrintAid.Value = "Y"
@@ -259,5 +264,6 @@ Public Class DeviceTests
         Assert.Contains("00000001 可乐", sA)
         Assert.DoesNotContain("雪碧", sA)
         Assert.Contains(String.Join(Environment.NewLine, "[Table_XS]", "编号" & vbTab & "品名" & vbTab & "金额", "00000002" & vbTab & "雪碧" & vbTab & "4"), IO.File.ReadAllText(IO.Path.Combine(sBin, sId & "B.txt")))
+        Assert.Contains("00000001" & vbTab & "可乐", IO.File.ReadAllText(IO.Path.Combine(sBin, sId & "C.txt")))
     End Sub
 End Class

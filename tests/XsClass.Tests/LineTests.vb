@@ -112,9 +112,15 @@ Public Class LineTests
         Key(t, "ZKQT_ZDJE", "7")
         Assert.Equal(7D, CDec(t.Sale.NowXs.Xs.xsje.value))
         Assert.Equal(-3D, CDec(t.Sale.NowXs.Xs.zkje.value))
+        Key(t, "ZKQT_ZDJE", "6")
+        Assert.Equal(6D, CDec(t.Sale.NowXs.Xs.xsje.value))
+        Assert.Equal(-4D, CDec(t.Sale.NowXs.Xs.zkje.value))
         Key(t, "ZKQT_ZDJESL", "25")
         Assert.Equal(2.5D, CDec(t.Sale.NowXs.Xs.xssl.value))
         Assert.Equal(25D, CDec(t.Sale.NowXs.Xs.xsje.value))
+        Key(t, "ZKQT_ZDJESL", "30")
+        Assert.Equal(3D, CDec(t.Sale.NowXs.Xs.xssl.value))
+        Assert.Equal(30D, CDec(t.Sale.NowXs.Xs.xsje.value))
         Assert.Equal("所指定的价格不能是【0】或负数!", Key(t, "ZKQT_ZDJESL", "-1"))
     End Sub
 

@@ -43,6 +43,17 @@ Public Class PromotionTests
         Assert.Equal(nTotal, Total(t))
     End Sub
 
+    ''' <summary>E1: the amount off is spread by line amount, also over a line of several units (A and 2 x B in a set of A and 2 B, 3 off).</summary>
+    <Fact>
+    Public Sub AmountOffOverALineOfSeveralUnits()
+        Dim t = CxTill()
+        Rule(t, "C1", "整体优惠", A & ",2*" & B, 3, 0, "", 0)
+        Sell(t, A)
+        Key(t, "XSBZ", "2")
+        Sell(t, B)
+        Assert.Equal(19D, Total(t))
+    End Sub
+
     ''' <summary>E1: a rule short of a set changes nothing; removing a promoted line first undoes the promotion
     ''' (gift line gone, prices back), then the line; its units are given back, so one more unit gives the gift again.</summary>
     <Fact>
@@ -113,6 +124,18 @@ Public Class PromotionTests
         Sell(t, A)
         t.Sale.GlobalSale.GlobalJz()
         Assert.Equal(-5D, CDec(t.Sale.XjZkItems(0).XjZk.zkje.value))
+    End Sub
+
+    ''' <summary>E3: a whole-order price change leaves the lines at their price when the item has no such price.</summary>
+    <Fact>
+    Public Sub WholeOrderPriceChangeWithoutThatPrice()
+        Dim t = CxTill()
+        Hq(t.Acc, "update sc0 set pfj=0")
+        GlobalRule(t, "金额", 20, "改变价格:批发价,,0")
+        Sell(t, A)
+        Sell(t, A)
+        t.Sale.GlobalSale.GlobalJz()
+        Assert.Equal(20D, Total(t))
     End Sub
 
     ''' <summary>E3: the gift chosen at XJ stays through the first payment and is written with the sale.</summary>

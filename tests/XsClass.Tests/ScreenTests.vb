@@ -234,12 +234,13 @@ Public Class ScreenTests
         Assert.All(f.oSale.XsItems, Sub(x) Assert.Equal(f.oXsUse.Lsh, x.Xs.lsh.value))
     End Sub
 
-    ''' <summary>A sold line shows its unit price in the 单价 column.</summary>
+    ''' <summary>A sold line shows its unit price in the 单价 column, in a colour that can be seen.</summary>
     <Fact>
     Public Sub LineShowsItsUnitPrice()
         Dim f As Pos.MainForm = NewForm()
         Key(f, "XS", A)
         Assert.Equal("10.00", Find(f.oView, "textXsdj").Text)
+        Assert.NotEqual(0, CInt(Find(f.oView, "textXsdj").ForeColor.A))
     End Sub
 
     ''' <summary>Presses the dialog's OK (pOk).</summary>

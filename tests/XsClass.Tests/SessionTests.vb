@@ -97,7 +97,7 @@ Public Class SessionTests
     Public Sub WrongQuantityFallsBackToOne()
         Dim t = NewTill()
         Dim u = t.Sale.XsUse
-        For Each c In New String()() {({"abc", "数量输入错误!!!设置为原数量:1.00"}), ({"-2", "设置为原数量:1.00"}), ({"100000", "销售数量不能大于99999!!重新设置为1.00"})}
+        For Each c In New String()() {({"abc", "数量输入错误!!!设置为原数量:1.00"}), ({"-2", "设置为原数量:1.00"}), ({"100000", "销售数量不能大于99999!!重新设置为1.00"}), ({New String("9"c, 30), "销售数量不能大于99999!!重新设置为1.00"})}
             u.Text = "5"
             t.Run("XSBZ")
             u.Text = c(0)
