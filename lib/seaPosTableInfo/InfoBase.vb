@@ -41,7 +41,7 @@ Public Class InfoBase
 End Class
 
 Namespace Global.VipTableInfo
-    ''' <summary>XsSetInfo.2.vb reads the member card's columns as VipTableInfo.InfoBase. The type sits in a module
+    ''' <summary>XsSetInfo.PrintFields.vb reads the member card's columns as VipTableInfo.InfoBase. The type sits in a module
     ''' so that a file importing both VipTableInfo and seaPosTableInfo still finds InfoBase as seaPosTableInfo.InfoBase.</summary>
     Public Module VipInfo
         Public Interface InfoBase
