@@ -47,7 +47,7 @@ Public Class Chain_Squared
         RaiseEvent ClickMode("QDT")
     End Sub
 
-    Private Sub QuickItem5_MeClick() Handles quick.MeClick, butt_Quick.Click
+    Private Sub quick_MeClick() Handles quick.MeClick, butt_Quick.Click
         Try
             Acc.SetMode(IAccSqliteInterFace.E_SetMode.Demo)
             Dim ds As DataSet

@@ -13,11 +13,11 @@ Public Class JzError
         End Set
     End Property
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttQuit.Click
+    Private Sub buttQuit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttQuit.Click
         Me.Close()
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttPrint.Click
+    Private Sub buttPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttPrint.Click
         ' This form only raises the event. The handler does the printing.
         RaiseEvent PrintVipOnlyid(textVipOnlyid.Text)
     End Sub

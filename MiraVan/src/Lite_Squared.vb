@@ -8,7 +8,7 @@ Public Class Lite_Squared
     ''' <summary>
     ''' Both the text item and the picture open the same view.
     ''' </summary>
-    Private Sub QuickItem5_MeClick() Handles quick.MeClick, butt_Quick.Click
+    Private Sub quick_MeClick() Handles quick.MeClick, butt_Quick.Click
         Try
             Acc.SetMode(IAccSqliteInterFace.E_SetMode.DownLoad)
             Dim sql = "select id,mc,RowIndex,'@@' as meid,other1 from spgroup where bz='@SaleGroup' order by id"

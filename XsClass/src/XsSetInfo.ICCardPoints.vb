@@ -176,12 +176,12 @@ Partial Public Class XsSetInfo
             Dim Proc1 As Guid = Guid.NewGuid
             Dim sCdm As String = Proc1.ToString
             Dim sParameterArray() As Byte
-            Dim aa1 As New AccWcfData(Me.XsUse.Para.WcfSetupFile)
+            Dim oWcf As New AccWcfData(Me.XsUse.Para.WcfSetupFile)
             Try
                 sParameterArray = ZipDataTable(dTab)
-                sFlag = aa1.VipSubJfDh(Me.XsUse.Sc, Me.XsUse.Skj, Me.XsUse.Sky, Me.XsUse.Ny, sCdm, Nothing, sParameterArray)
+                sFlag = oWcf.VipSubJfDh(Me.XsUse.Sc, Me.XsUse.Skj, Me.XsUse.Sky, Me.XsUse.Ny, sCdm, Nothing, sParameterArray)
             Finally
-                aa1.Dispose()
+                oWcf.Dispose()
             End Try
             ' The card has already been debited at this point, so a server failure is undone by
             ' debiting the card again with the negated amount and points. If that reversal also
@@ -397,7 +397,7 @@ Partial Public Class XsSetInfo
         End Try
     End Function
     Public Function getFilldataTable(ByVal sNy As String, ByVal sMode As String, ByVal sXz As String, ByVal sSkj As String, ByVal sSky As String) As DataTable
-        Dim aa1 As New AccWcfData(Me.XsUse.Para.WcfSetupFile)
+        Dim oWcf As New AccWcfData(Me.XsUse.Para.WcfSetupFile)
         Dim dTab As DataTable = Nothing
         Dim sSql As String = ""
         ' "SKY" adds the operator (czy) to the filter; "SKJ" filters by register only.
@@ -417,8 +417,8 @@ Partial Public Class XsSetInfo
         Dim sUpString() As Byte
         Try
             RaiseEvent ShowVipForm("充值/积分", "正在访问公司充值服务器.(20秒后超时.)", "", False)
-            sUpString = aa1.GetZipDataTable(sSql)
-            dTab = aa1.UnZipDataTable(sUpString)
+            sUpString = oWcf.GetZipDataTable(sSql)
+            dTab = oWcf.UnZipDataTable(sUpString)
             Return dTab
         Catch ex As Exception
             RaiseEvent ShowVipForm("充值/积分", "登录充值服务器失败...", "", True)
@@ -426,7 +426,7 @@ Partial Public Class XsSetInfo
         Finally
             ' On failure the Catch event fires first, then this one.
             RaiseEvent ShowVipForm("充值/积分", "正在登录充值/积分服务器...", "", True)
-            If aa1 IsNot Nothing Then aa1.Dispose()
+            If oWcf IsNot Nothing Then oWcf.Dispose()
         End Try
     End Function
     Private Function WriteIc_Fill_To_Xs(ByVal sMode As String, ByVal oIC As ICCard_APP.ICProperty, ByVal nJe As Decimal, ByVal nSyje As Decimal) As String

@@ -38,19 +38,19 @@ Partial Public Class XsSetInfo
         ''开始升级--------------
         Try
             RaiseEvent ShowVipForm("升级IC卡", "正在启动升级程序M1", "", False)
-            Dim oio As New ICCard_APP.frm_Update_OtherM1
-            oio.d_ConvertOK = New ICCard_APP.frm_Update_OtherM1.dd_ConvertOK(AddressOf UpdateOtherM1)
+            Dim oFrm As New ICCard_APP.frm_Update_OtherM1
+            oFrm.d_ConvertOK = New ICCard_APP.frm_Update_OtherM1.dd_ConvertOK(AddressOf UpdateOtherM1)
             ' Enum.Parse throws when ICCardType is not an E_ICType name; the Catch below handles
             ' it.
-            oio.ICType = System.Enum.Parse(GetType(ICCard_APP.E_ICType), XsUse.Para.ICCardType.Value)
-            oio.sPassword = XsUse.Para.ICCardPassword.Value
+            oFrm.ICType = System.Enum.Parse(GetType(ICCard_APP.E_ICType), XsUse.Para.ICCardType.Value)
+            oFrm.sPassword = XsUse.Para.ICCardPassword.Value
             ' The port is set from the number in the setting, e.g. "com3" gives 3; a value with no
             ' number gives 0.
-            oio.nPort = Val(Replace(UCase(XsUse.Para.ICCardPort.Value), "COM", ""))
-            oio.CompanyID = XsUse.Para.ICCardQyId.Value
+            oFrm.nPort = Val(Replace(UCase(XsUse.Para.ICCardPort.Value), "COM", ""))
+            oFrm.CompanyID = XsUse.Para.ICCardQyId.Value
             RaiseEvent ShowVipForm("升级IC卡", "正在启动升级程序M1", "", True)
-            oio.ShowDialog()
-            oio.Dispose()
+            oFrm.ShowDialog()
+            oFrm.Dispose()
         Catch ex As Exception
             Tools.ShowErr(ex, "")
         Finally
@@ -116,17 +116,17 @@ Partial Public Class XsSetInfo
         Try
 
             RaiseEvent ShowVipForm("升级IC卡", "正在启动升级程序", "", False)
-            Dim oio As New ICCard_APP.frmOldConvertToNewV1
-            oio.d_ConvertOK = New ICCard_APP.frmOldConvertToNewV1.dd_ConvertOK(AddressOf Update4442Ok)
+            Dim oFrm As New ICCard_APP.frmOldConvertToNewV1
+            oFrm.d_ConvertOK = New ICCard_APP.frmOldConvertToNewV1.dd_ConvertOK(AddressOf Update4442Ok)
             ' Enum.Parse throws when ICCardType is not an E_ICType name; the Catch below reports
             ' it.
-            oio.ICType = System.Enum.Parse(GetType(ICCard_APP.E_ICType), XsUse.Para.ICCardType.Value)
-            oio.sPassword = XsUse.Para.ICCardPassword.Value
-            oio.nPort = Val(Replace(UCase(XsUse.Para.ICCardPort.Value), "COM", ""))
-            oio.CompanyID = XsUse.Para.ICCardQyId.Value
+            oFrm.ICType = System.Enum.Parse(GetType(ICCard_APP.E_ICType), XsUse.Para.ICCardType.Value)
+            oFrm.sPassword = XsUse.Para.ICCardPassword.Value
+            oFrm.nPort = Val(Replace(UCase(XsUse.Para.ICCardPort.Value), "COM", ""))
+            oFrm.CompanyID = XsUse.Para.ICCardQyId.Value
             RaiseEvent ShowVipForm("升级IC卡", "正在启动升级程序", "", True)
-            oio.ShowDialog()
-            oio.Dispose()
+            oFrm.ShowDialog()
+            oFrm.Dispose()
         Catch ex As Exception
             Tools.ShowErr(ex, "")
         Finally

@@ -16,9 +16,9 @@ Partial Public Class XsSetInfo
 
     Public Function VipChangePassword(ByVal sCardId As String, ByVal sNewPassword As String) As Boolean
         Dim AccWcfData As New GetWcfDataSet.AccWcfData(XsUse.Para.WcfSetupFile)
-        Dim mytestda As DataSet = Nothing
-        Dim nn As Byte()
-        nn = Nothing
+        Dim dsVip As DataSet = Nothing
+        Dim bVip As Byte()
+        bVip = Nothing
         Dim sySyRq As String
         XsUse.DisplayText = "正在查找并更新会员消费密码..."
         RaiseEvent ShowVipForm("会员", "正在查找并更新会员消费密码...(20秒后超时.)", "", False)
@@ -46,27 +46,27 @@ Partial Public Class XsSetInfo
     ''' </summary>
     Private Function VipZSeekok(ByVal sVipId() As String) As Boolean
         Dim AccWcfData As New GetWcfDataSet.AccWcfData(XsUse.Para.WcfSetupFile)
-        Dim mytestda As DataSet = Nothing
-        Dim nn As Byte()
-        nn = Nothing
+        Dim dsVip As DataSet = Nothing
+        Dim bVip As Byte()
+        bVip = Nothing
         XsUse.DisplayText = "正在查找会员..."
         RaiseEvent ShowVipForm("会员", "正在查找会员...(20秒后超时.)", "", False)
-        nn = AccWcfData.GetSeekZVip(sVipId(0), XsUse.Sc, XsUse.Skj, XsUse.Sky, sVipId(1), sVipId(2))
+        bVip = AccWcfData.GetSeekZVip(sVipId(0), XsUse.Sc, XsUse.Skj, XsUse.Sky, sVipId(1), sVipId(2))
         RaiseEvent ShowVipForm("会员", "正在查找会员...", "", True)
-        If nn Is Nothing Then
+        If bVip Is Nothing Then
             XsUse.DisplayText = "无法连接服务器.网络错误!"
             Return False
         End If
         ' A reply of two bytes or fewer is a status code such as "NO" or "GQ" rather than a zipped
         ' data set. A short code that CheckReturnOk does not list still passes on to
         ' GetZipSDataSet.
-        If nn.Length <= 2 Then
-            If CheckReturnOk(sVipId(0), System.Text.Encoding.Default.GetString(nn)) = False Then Return False
+        If bVip.Length <= 2 Then
+            If CheckReturnOk(sVipId(0), System.Text.Encoding.Default.GetString(bVip)) = False Then Return False
         End If
-        mytestda = AccWcfData.GetZipSDataSet(nn)
+        dsVip = AccWcfData.GetZipSDataSet(bVip)
         '取物品信息
         Dim TmpinfoItem As New XsCardItemInfo
-        TmpinfoItem.MakeInfoByDataSet(mytestda, sVipId)
+        TmpinfoItem.MakeInfoByDataSet(dsVip, sVipId)
         RaiseEvent ShowSeekVip("会员", "会员查询", TmpinfoItem, Me)
         Return True
     End Function
@@ -121,29 +121,29 @@ Partial Public Class XsSetInfo
 
     Private Function VipQok(ByVal sVipId() As String) As Boolean
         Dim AccWcfData As New GetWcfDataSet.AccWcfData(XsUse.Para.WcfSetupFile)
-        Dim mytestda As DataSet = Nothing
-        Dim nn As Byte()
-        nn = Nothing
+        Dim dsVip As DataSet = Nothing
+        Dim bVip As Byte()
+        bVip = Nothing
         XsUse.DisplayText = "正在查找票券..."
         Dim TS As String
         ' Drops the leading Q/O prefix before the voucher lookup, so "Q12345" is sent as "12345".
         TS = Mid(sVipId(2), 2, sVipId(2).Length - 1)
 
         RaiseEvent ShowVipForm("票券", "正在查找票券...(20秒后超时.)", "", False)
-        nn = AccWcfData.GetQVip(sVipId(0), XsUse.Sc, XsUse.Skj, XsUse.Sky, sVipId(1), TS)
+        bVip = AccWcfData.GetQVip(sVipId(0), XsUse.Sc, XsUse.Skj, XsUse.Sky, sVipId(1), TS)
         RaiseEvent ShowVipForm("票券", "正在查找票券...", "", True)
-        If nn Is Nothing Then
+        If bVip Is Nothing Then
             ShowFormFix("会员刷卡【失败】", "无法连接服务器.网络错误!" & vbCrLf & "造失败的原因最大的可能是网络延迟问题!!", "会员刷卡【失败】", False)
             XsUse.DisplayText = "无法连接服务器.网络错误!"
             Return False
         End If
-        If nn.Length <= 2 Then
-            If CheckReturnOk(sVipId(0), System.Text.Encoding.Default.GetString(nn)) = False Then Return False
+        If bVip.Length <= 2 Then
+            If CheckReturnOk(sVipId(0), System.Text.Encoding.Default.GetString(bVip)) = False Then Return False
         End If
-        mytestda = AccWcfData.GetZipSDataSet(nn)
+        dsVip = AccWcfData.GetZipSDataSet(bVip)
         '取物品信息
         Dim TmpinfoItem As New XsCardItemInfo
-        TmpinfoItem.MakeInfoByDataSet(mytestda, sVipId)
+        TmpinfoItem.MakeInfoByDataSet(dsVip, sVipId)
         ' "XS" stores the card and turns on member mode. "JZ" runs JzVipLy before JzVip. Any other
         ' mode builds the item and discards it.
         If UCase(sVipId(0)) = "XS" Then
@@ -159,25 +159,25 @@ Partial Public Class XsSetInfo
 
     Private Function VipZok(ByVal sVipId() As String) As Boolean
         Dim AccWcfData As New GetWcfDataSet.AccWcfData(XsUse.Para.WcfSetupFile)
-        Dim mytestda As DataSet = Nothing
-        Dim nn As Byte()
-        nn = Nothing
+        Dim dsVip As DataSet = Nothing
+        Dim bVip As Byte()
+        bVip = Nothing
         XsUse.DisplayText = "正在查找会员..."
 
         RaiseEvent ShowVipForm("会员", "正在查找会员...(20秒后超时.)", "", False)
-        nn = AccWcfData.GetZVip(sVipId(0), XsUse.Sc, XsUse.Skj, XsUse.Sky, sVipId(1), sVipId(2))
+        bVip = AccWcfData.GetZVip(sVipId(0), XsUse.Sc, XsUse.Skj, XsUse.Sky, sVipId(1), sVipId(2))
         RaiseEvent ShowVipForm("会员", "正在查找会员...", "", True)
-        If nn Is Nothing Then
+        If bVip Is Nothing Then
             XsUse.DisplayText = "无法连接服务器.网络错误!"
             Return False
         End If
-        If nn.Length <= 2 Then
-            If CheckReturnOk(sVipId(0), System.Text.Encoding.Default.GetString(nn)) = False Then Return False
+        If bVip.Length <= 2 Then
+            If CheckReturnOk(sVipId(0), System.Text.Encoding.Default.GetString(bVip)) = False Then Return False
         End If
-        mytestda = AccWcfData.GetZipSDataSet(nn)
+        dsVip = AccWcfData.GetZipSDataSet(bVip)
         '取物品信息
         Dim TmpinfoItem As New XsCardItemInfo
-        TmpinfoItem.MakeInfoByDataSet(mytestda, sVipId)
+        TmpinfoItem.MakeInfoByDataSet(dsVip, sVipId)
         If UCase(sVipId(0)) = "XS" Then
             XsUse.DisplayText = "刷卡成功!"
             _SaleCardItems.Add(TmpinfoItem)

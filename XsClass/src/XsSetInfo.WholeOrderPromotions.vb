@@ -46,17 +46,17 @@ Partial Class XsSetInfo
 
     End Sub
     Public Sub DelGlobalItem(oGlobalSaleItem As GlobalSaleItem)
-        Dim tes = From c In XjZkItems Where Not c.oGlobalSale Is Nothing AndAlso
+        Dim oFind = From c In XjZkItems Where Not c.oGlobalSale Is Nothing AndAlso
                        Not c.oGlobalSale.CstA0 Is Nothing AndAlso
                        Not c.oGlobalSale.CstA0.guid Is Nothing AndAlso
                        c.oGlobalSale.CstA0.guid.value = oGlobalSaleItem.CstA0.guid.value
                      Where Not c.dDeleted
 
         ' Nothing happens when no live entry matches. Only the first match is removed.
-        If tes.Count <= 0 Then
+        If oFind.Count <= 0 Then
             Exit Sub
         End If
-        Dim oCstXjZkOld As XjZkItemInfo = tes(0)
+        Dim oCstXjZkOld As XjZkItemInfo = oFind(0)
         XjZkBeginChange()
 
         ' The event is raised before the removal, so handlers still find the entry in XjZkItems.
@@ -81,9 +81,9 @@ Partial Class XsSetInfo
         For Each oCItem As CanSelectInfo In oCxList
             sJustType = oCItem.GlobalId
             ' A selection whose id matches no global sale item is skipped without notice.
-            Dim tes = From c In _GlobalSale.Items Where c.CstA0.id.value = sJustType
-            If tes.Count > 0 Then
-                oGSaleItem = tes(0)
+            Dim oFind = From c In _GlobalSale.Items Where c.CstA0.id.value = sJustType
+            If oFind.Count > 0 Then
+                oGSaleItem = oFind(0)
                 AddCxState(oGSaleItem, oCItem)
             End If
         Next
@@ -157,19 +157,19 @@ Partial Class XsSetInfo
     Private Sub MakeZkCx(oGItem As GlobalSaleItem, nJeZk As Decimal, sCxBz As String, nTjje As Decimal, sUseTjje As String)
         '整单促销折如XJZK
 
-        Dim tes = From c In XjZkItems Where Not c.oGlobalSale Is Nothing AndAlso
+        Dim oFind = From c In XjZkItems Where Not c.oGlobalSale Is Nothing AndAlso
                        Not c.oGlobalSale.CstA0 Is Nothing AndAlso
                        Not c.oGlobalSale.CstA0.guid Is Nothing AndAlso
                        c.oGlobalSale.CstA0.guid.value = oGItem.CstA0.guid.value
                        Where Not c.dDeleted
         ' This needs the entry made by AddGlobalItem. Without it the discount has nowhere to go
         ' and is dropped.
-        If tes.Count <= 0 Then
+        If oFind.Count <= 0 Then
             Exit Sub
         End If
         XjZkBeginChange()
 
-        Dim oCstXjZkOld As XjZkItemInfo = tes(0)
+        Dim oCstXjZkOld As XjZkItemInfo = oFind(0)
 
 
         ' A fixed-amount discount goes into both zkje and xsje, negative as it lowers the total. Any
@@ -196,12 +196,12 @@ Partial Class XsSetInfo
 
         ' Only lines with a positive total are repriced, which leaves returns and zero lines as
         ' they are.
-        Dim tes = From c As XsItemInfo In oGitem.oXsList Where c.Xs.xsje.value > 0
+        Dim oFind = From c As XsItemInfo In oGitem.oXsList Where c.Xs.xsje.value > 0
         '只对正数的生效
-        If tes.Count <= 0 Then Exit Sub
+        If oFind.Count <= 0 Then Exit Sub
         oldLsj = 0
         newGetJg = 0
-        For Each oXsItem As XsItemInfo In tes
+        For Each oXsItem As XsItemInfo In oFind
             ' The current unit price comes from the line total, not from xsdj, so any earlier
             ' change to xsje is included.
             oldLsj = oXsItem.Xs.xsje.value / oXsItem.Xs.xssl.value
@@ -282,12 +282,12 @@ Partial Class XsSetInfo
             If CheckTableHave("JgVer") = False Then
                 Return 0
             End If
-            Dim tes = From c In OffSet.Tables("JgVer").Rows Where c("SPNO") = sSpno AndAlso
+            Dim oFind = From c In OffSet.Tables("JgVer").Rows Where c("SPNO") = sSpno AndAlso
                                                         c("ID") = sJgVerId
-            If tes.Count <= 0 Then
+            If oFind.Count <= 0 Then
                 Return 0
             End If
-            Return IIf(IsDBNull(tes(0)("lsj")), 0, tes(0)("lsj"))
+            Return IIf(IsDBNull(oFind(0)("lsj")), 0, oFind(0)("lsj"))
         Catch ex As Exception
             WriteError(ex, "")
             MsgBox(ex.Message)
