@@ -300,7 +300,7 @@ Public Class GlobalSaleS
         ' The date and time-of-day window is checked again per row, so a promotion outside its
         ' hours does not apply even on a valid date.
         If oRow("Ny1").ToString() <= sNow And oRow("Ny2").ToString() >= sNow And oRow("time1").ToString() <= sTimeNow And oRow("time2").ToString() >= sTimeNow Then
-            If GlobalTools.CheckStrInList(oRow("no1").ToString(), oXsItem.Xs.sc.value, 4) Then
+            If GlobalTools.CheckStrInList(oRow("no1").ToString(), oXsItem.Xs.sc.value, EvAll.ENUM_STRINLIST.SCLIST) Then
                 Return IfInList(oRow("cxmode").ToString(), oRow("spz").ToString, oXsItem)
             End If
         End If
@@ -382,7 +382,7 @@ Public Class GlobalSaleS
         Return False
     End Function
     Private Function CheckNO1InString(ByVal sStr As String, ByVal sNo1 As String) As Boolean
-        Return GlobalTools.CheckStrInList(sStr, sNo1, 4)
+        Return GlobalTools.CheckStrInList(sStr, sNo1, EvAll.ENUM_STRINLIST.SCLIST)
     End Function
     Private _items As New List(Of GlobalSaleItem)
     Private _JzGroup As New List(Of GlobalGroup)

@@ -104,7 +104,7 @@ Partial Public Class XsSetInfo
             If sAppId.Trim = "" Then
                 Exit For
             End If
-            If CheckStrInList(sMd, XsUse.Para.Scno.Value, 4) Then
+            If CheckStrInList(sMd, XsUse.Para.Scno.Value, EvAll.ENUM_STRINLIST.SCLIST) Then
                 Dim sPKey As String = "YOUR_WEIXINPAY_P_KEY"
                 Dim sKKey As String = "YOUR_WEIXINPAY_K_KEY"
                 Dim sMchIdKey As String = "YOUR_WEIXINPAY_MCH_ID_KEY"
@@ -149,7 +149,7 @@ Partial Public Class XsSetInfo
             If sPartner.Trim = "" Then
                 Exit For
             End If
-            If CheckStrInList(sMd, XsUse.Para.Scno.Value, 4) Then
+            If CheckStrInList(sMd, XsUse.Para.Scno.Value, EvAll.ENUM_STRINLIST.SCLIST) Then
                 Dim sPKey As String = "YOUR_ALIPAY_P_KEY"
                 Dim sKKey As String = "YOUR_ALIPAY_K_KEY"
                 Dim sSidKey As String = "YOUR_ALIPAY_SID_KEY"

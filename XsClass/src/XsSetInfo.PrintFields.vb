@@ -82,7 +82,7 @@ Partial Public Class XsSetInfo
         If sText.Trim = "" Then Return ""
 
         '检查是否在扫描枪清单内.
-        If CheckStrInList(sText, XsUse.Sc, 4) = False Then
+        If CheckStrInList(sText, XsUse.Sc, EvAll.ENUM_STRINLIST.SCLIST) = False Then
             Return ""
 
         End If
