@@ -178,10 +178,7 @@ Public Class SaleItemGroup
         If Me.SaleItemSon.Items.Count <= 0 Then Exit Sub
         ' Nothing means drop every sub-row.
         If oSaveState Is Nothing Then
-            Dim oOldItems As New System.Collections.Generic.List(Of SaleItemSon)
-            For Each oOldItem As SaleItemSon In Me.SaleItemSon.Items
-                oOldItems.Add(oOldItem)
-            Next
+            Dim oOldItems = Me.SaleItemSon.Items.ToList
             Me.SaleItemSon.Items.Clear()
             Me.SaleItemSon.Controls.Clear()
             For Each oOldItem As SaleItemSon In oOldItems

@@ -84,15 +84,13 @@ Public Class SaleJzItem_Touch
             bp = Drawing.Graphics.FromImage(Bmp)
             bp.Clear(Color.DarkGray)
             '-----------------------------------------
-            Using g1 As Graphics = Me.CreateGraphics, oFont1 As New Font("幼圆", 20, FontStyle.Bold), _
-                  g2 As Graphics = Me.CreateGraphics, oFont2 As New Font("宋体", 16, FontStyle.Bold), _
-                  g3 As Graphics = Me.CreateGraphics, oFont3 As New Font("宋体", 18, FontStyle.Bold), _
-                  g4 As Graphics = Me.CreateGraphics, oFont4 As New Font("宋体", 30, FontStyle.Bold)
-                bmp_outer_Name = halotextV2(g1, Me.ClientSize, MicrocodeShared.MicrocodeStrIoClass.GetS.BcString(FkIndex.ToString, 3, "0", "Q"), oFont1, Color.FromArgb(60, 0, 0, 0), Color.White, 5, 5, StringAlignment.Center)
+            Using gText As Graphics = Me.CreateGraphics, oFont1 As New Font("幼圆", 20, FontStyle.Bold), oFont2 As New Font("宋体", 16, FontStyle.Bold), _
+                  oFont3 As New Font("宋体", 18, FontStyle.Bold), oFont4 As New Font("宋体", 30, FontStyle.Bold)
+                bmp_outer_Name = halotextV2(gText, Me.ClientSize, MicrocodeShared.MicrocodeStrIoClass.GetS.BcString(FkIndex.ToString, 3, "0", "Q"), oFont1, Color.FromArgb(60, 0, 0, 0), Color.White, 5, 5, StringAlignment.Center)
 
-                bmp_outer_FkId = halotextV2(g2, Me.ClientSize, FkIdShow(), oFont2, Color.FromArgb(60, 0, 0, 0), Color.White, 4, 5, StringAlignment.Near)
-                bmp_outer_JE = halotextV2(g3, Me.ClientSize, FkFsShow(), oFont3, Color.FromArgb(60, 0, 0, 0), Color.White, 4, 5, StringAlignment.Near)
-                pb_money = halotextV2(g4, Me.ClientSize, F2(oXsFkItem.Xsfk.fkje.value), oFont4, Color.FromArgb(60, 0, 0, 0), Color.White, 4, 5, StringAlignment.Far)
+                bmp_outer_FkId = halotextV2(gText, Me.ClientSize, FkIdShow(), oFont2, Color.FromArgb(60, 0, 0, 0), Color.White, 4, 5, StringAlignment.Near)
+                bmp_outer_JE = halotextV2(gText, Me.ClientSize, FkFsShow(), oFont3, Color.FromArgb(60, 0, 0, 0), Color.White, 4, 5, StringAlignment.Near)
+                pb_money = halotextV2(gText, Me.ClientSize, F2(oXsFkItem.Xsfk.fkje.value), oFont4, Color.FromArgb(60, 0, 0, 0), Color.White, 4, 5, StringAlignment.Far)
             End Using
 
             ' Centred vertically: a 40-pixel image on a 52-pixel row starts at y 6.

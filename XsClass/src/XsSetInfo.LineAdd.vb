@@ -307,10 +307,7 @@ Partial Public Class XsSetInfo
         Finally
             ' The database is closed here on every path out of the Try, including early returns
             ' and exceptions.
-            If bInChange Then
-                bInChange = False
-                EndChange("CHANGE")
-            End If
+            If bInChange Then EndChange("CHANGE")
             Acc.Close()
         End Try
     End Function
