@@ -334,7 +334,7 @@ Public Class VipDhItemV2
             ' as modified.
             _dRow.Table.AcceptChanges()
             RaiseEvent EE_AddDh(1, jg)
-
+            Return True
         End If
 
     End Function
@@ -347,8 +347,8 @@ Public Class VipDhItemV2
         _dRow("usesl") -= 1
         _dRow("usejf") -= jg
         _dRow.Table.AcceptChanges()
-        RaiseEvent EE_AddDh(1, jg)
-
+        RaiseEvent EE_AddDh(-1, -jg)
+        Return True
     End Function
     ''' <summary>
     ''' Every child control forwards its click so that the whole tile acts as one button.

@@ -282,15 +282,15 @@ Public Class SaleStateClass
     ''' lost on a round trip.
     ''' </summary>
     <XmlElement("M_State", GetType(M_SaleStateItem))> _
-     Public Property M_State() As IList(Of M_SaleStateItem)
+     Public Property M_State() As List(Of M_SaleStateItem)
         Get
             Return _M_State
         End Get
-        Set(ByVal value As IList(Of M_SaleStateItem))
+        Set(ByVal value As List(Of M_SaleStateItem))
             _M_State = value
         End Set
     End Property
-    Private _M_State As IList(Of M_SaleStateItem)
+    Private _M_State As List(Of M_SaleStateItem)
 
     <XmlIgnore()> _
     Public Property A_State() As IList(Of A_SaleStateItem)

@@ -396,7 +396,7 @@ Partial Public Class XsSetInfo
         End If
 
         '1.1 折扣大于总金额时
-        If Val(sValue) > Hjje(XsSetInfo.HjMode.XS) Then
+        If Math.Abs(Val(sValue)) > Hjje(XsSetInfo.HjMode.XS) Then
             XsUse.DisplayText = "优惠金额超出销售金额->" & sValue
             Exit Sub
         End If

@@ -38,6 +38,7 @@ Public Class CheckoutTests
         Assert.Equal("您输入的信息不是有效的数字->x", Key(t, "ZKXJ_JE", "x"))
         Assert.Equal("优惠为0", Key(t, "ZKXJ_JE", "0"))
         Assert.Equal("优惠金额超出销售金额->20", Key(t, "ZKXJ_JE", "20"))
+        Assert.Equal("优惠金额超出销售金额->-20", Key(t, "ZKXJ_JE", "-20"))
         Key(t, "ZKXJ_JE", "2")
         Assert.Equal(8D, t.Sale.Hjje(XsSetInfo.HjMode.XS))
         Key(t, "ZKXJ_JE", "3")

@@ -130,8 +130,12 @@ Public Class ScreenTests
         Dim sSpno = "J" & sId
         Hq(f.oTill, "delete from jfdh") ' the catalogue shows this item alone, first
         Hq(f.oTill, "insert into jfdh(onlyid,parentid,spno,longmc,dssl,jg) values(@p0,'G1',@p0,'雨伞',5,30)", sSpno)
+        Dim nSl As Decimal, bDh As Boolean
         Dim dh = Answer("frmVipDh", Function(d)
                                         If Not Find(d, "labMid").Text.Contains(sId) Then Return False
+                                        Dim oTile As MiraVan.VipDhItemV2 = Raise(d, "getSelectItem")
+                                        AddHandler oTile.EE_AddDh, Sub(n, j) nSl += n
+                                        bDh = oTile.AddDh() And oTile.DelDh() ' one unit added and taken back, each done
                                         Press(d, Keys.Add, Keys.Y)
                                         Return True
                                     End Function)
@@ -144,6 +148,8 @@ Public Class ScreenTests
         Assert.Equal(70D, CDec(Hq(f.oTill, "select jfds from card where id=@p0", sId)))
         Assert.Equal(4D, CDec(Hq(f.oTill, "select dssl from jfdh where onlyid=@p0", sSpno)))
         Assert.Contains("★兑换成功★", Boxes)
+        Assert.True(bDh)
+        Assert.Equal(1D, nSl) ' the units the tile reported: +1, -1, +1
     End Sub
 
     ''' <summary>QT_QUICK opens the touch keys; the cash tile pays with the typed amount.</summary>
